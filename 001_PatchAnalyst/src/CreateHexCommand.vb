@@ -14,8 +14,6 @@ Imports System.Windows.Forms
 ''' covering the selected layer.
 ''' </summary>
 <ComClass(CreateHexCommand.ClassId, CreateHexCommand.InterfaceId, CreateHexCommand.EventsId)>
-<ClassInterface(ClassInterfaceType.None)>
-<Guid("bd2354c8-7c32-449d-ac06-9110d61b038f")>
 <ProgId("PatchAnalyst.CreateHexCommand")>
 Public NotInheritable Class CreateHexCommand
     Inherits ESRI.ArcGIS.ADF.BaseClasses.BaseCommand

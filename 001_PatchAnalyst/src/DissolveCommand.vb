@@ -13,8 +13,6 @@ Imports System.Runtime.InteropServices
 ''' object model is used here.
 ''' 
 ''' </summary>
-<Guid("68572575-e7f4-44c9-b0b2-1880864b1721")> _
-<ClassInterface(ClassInterfaceType.None)> _
 <ComClass(DissolveCommand.ClassId, DissolveCommand.InterfaceId, DissolveCommand.EventsId)> _
 <ProgId("PatchAnalyst.DissolveCommand")> _
 Public NotInheritable Class DissolveCommand
