@@ -52,32 +52,34 @@ Public Module Helpers
         Return values
     End Function
 
-    ''' <summary>The host stand-in with the files added to its map and the first one selected in the table of contents.</summary>
+    ''' <summary>The host stand-in's main window with the files added to its map and the first one selected in the table of contents.</summary>
     Public Function HostWith(ParamArray files As String()) As HostApplication
-        Dim host As New HostApplication
-        Dim first As ILayer = Nothing
-        For Each file As String In files
-            Dim layer As ILayer = host.AddData(file)
-            If first Is Nothing Then first = layer
-        Next
-        DirectCast(host.Document, MxDocument).SelectedItem = first
-        Return host
+        Dim window As New MainForm(files)
+        Dim map As IMap = DirectCast(window.Host.Document, MxDocument).FocusMap
+        DirectCast(window.Host.Document, MxDocument).SelectedItem = map.Layer(map.LayerCount - 1)
+        Return window.Host
     End Function
 End Module
 
 ''' <summary>
-''' Answers the modal dialogs a job opens, in order: a timer on the test's thread looks for the next
-''' open form each answer accepts and hands it over. Each answer returns True once it has dealt with
-''' a form. What the message boxes said is kept in Seen.
+''' Answers the modal dialogs a job opens, in order: a timer on the test's thread hands the topmost
+''' open form to the next answer, which returns True once it has dealt with it. What the answered
+''' forms and message boxes said is kept in Seen.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
-    Private ReadOnly m_timer As New Timer With {.Interval = 100}
-    Private ReadOnly m_answers As Queue(Of Func(Of Form, Boolean))
+    Private m_timer As Timer
+    Private ReadOnly m_answers As LinkedList(Of Func(Of Form, Boolean))
     Public ReadOnly Seen As New List(Of String)
+    Private m_lastAnswer As DateTime = DateTime.Now
 
     Public Sub New(ParamArray answers As Func(Of Form, Boolean)())
-        m_answers = New Queue(Of Func(Of Form, Boolean))(answers)
+        m_answers = New LinkedList(Of Func(Of Form, Boolean))(answers)
+        StartTimer()
+    End Sub
+
+    Private Sub StartTimer()
+        m_timer = New Timer With {.Interval = 100}
         AddHandler m_timer.Tick, AddressOf Tick
         m_timer.Start()
     End Sub
@@ -88,12 +90,30 @@ Public Class Dialogs
         End Get
     End Property
 
+    ''' <summary>Hands the topmost open form to the next answer; an answer may itself open dialogs, which later ticks answer.</summary>
     Private Sub Tick(ByVal sender As Object, ByVal e As EventArgs)
-        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If m_answers.Count = 0 OrElse Not form.Visible Then Exit For
-            Seen.Add(form.Text & ": " & MessageText(form))
-            If m_answers.Peek()(form) Then m_answers.Dequeue()
-        Next
+        ' A timer does not tick again inside its own handler, so a fresh one answers the dialogs this answer opens.
+        DirectCast(sender, Timer).Dispose()
+        StartTimer()
+        Dim form As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+        If form Is Nothing Then Return
+        If m_answers.Count = 0 OrElse (DateTime.Now - m_lastAnswer).TotalSeconds > 10 Then
+            ' A dialog no answer expects would keep the job waiting for ever: close it, and the test fails.
+            If form.Modal AndAlso (DateTime.Now - m_lastAnswer).TotalSeconds > 10 Then
+                Seen.Add("closed unanswered: " & form.Text)
+                form.Close()
+            End If
+            Return
+        End If
+        Dim answer As Func(Of Form, Boolean) = m_answers.First.Value
+        m_answers.RemoveFirst()
+        Seen.Add(form.Text & ": " & MessageText(form))
+        If answer(form) Then
+            m_lastAnswer = DateTime.Now
+        Else
+            Seen.RemoveAt(Seen.Count - 1)
+            m_answers.AddFirst(answer)
+        End If
     End Sub
 
     ''' <summary>A message box's text (Mono draws it rather than putting it in a label).</summary>
@@ -107,12 +127,31 @@ Public Class Dialogs
         Return Function(form) Press(form, caption)
     End Function
 
-    ''' <summary>Fills the form (when it is of the given type), then clicks the button.</summary>
-    Public Shared Function Fill(Of T As Form)(ByVal action As Action(Of T), ByVal caption As String) As Func(Of Form, Boolean)
+    ''' <summary>Types the text into the form's first text or combo box (an input box, a list input), then clicks the button.</summary>
+    Public Shared Function Type(ByVal text As String, Optional ByVal caption As String = "OK") As Func(Of Form, Boolean)
+        Return Function(form)
+                   Dim box As Control = FirstEditable(form)
+                   If box Is Nothing Then Return False
+                   box.Text = text
+                   Return Press(form, caption)
+               End Function
+    End Function
+
+    Private Shared Function FirstEditable(ByVal container As Control) As Control
+        For Each control As Control In container.Controls
+            If (TypeOf control Is TextBox AndAlso Not DirectCast(control, TextBox).ReadOnly) OrElse (TypeOf control Is ComboBox AndAlso DirectCast(control, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList) Then Return control
+            Dim inner As Control = FirstEditable(control)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Works the form (when it is of the given type), then clicks the button if one is named.</summary>
+    Public Shared Function Fill(Of T As Form)(ByVal action As Action(Of T), Optional ByVal caption As String = Nothing) As Func(Of Form, Boolean)
         Return Function(form)
                    If Not TypeOf form Is T Then Return False
                    action(DirectCast(form, T))
-                   Return Press(form, caption)
+                   Return caption Is Nothing OrElse Press(form, caption)
                End Function
     End Function
 

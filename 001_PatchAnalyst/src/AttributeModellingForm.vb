@@ -211,16 +211,16 @@ Public Class AttributeModellingForm
 
         ' Get filename to save to.
         On Error Resume Next
-        ' Reading element 0 is only a probe: error 9 (subscript out of range) means no set was
-        ' chosen, so nothing is written. On Error Resume Next stays in force for the rest of the
-        ' routine.
+        ' Reading element 0 is only a probe: error 91 (MultiChoiceListInput returned Nothing) means
+        ' no set was chosen, so nothing is written. On Error Resume Next stays in force for the rest
+        ' of the routine.
         If strCritters(0) = "whatever" Then
         End If
-        If Err.Number = 9 Then
+        If Err.Number = 91 Then
             Exit Sub
         End If
         cmnDlgSave.OverwritePrompt = True
-        cmnDlgSave.ShowDialog()
+        If cmnDlgSave.ShowDialog() = DialogResult.Cancel Then Exit Sub
 
         ' If a file was given.
         cmnDlgOpen.FileName = cmnDlgSave.FileName
@@ -852,7 +852,7 @@ Public Class AttributeModellingForm
         On Error Resume Next
         strHeaders = GetHeaders()
         If strHeaders(0) = "<!-BAD -*- DATA-!>" Then
-            If Err.Number = 9 Then
+            If Err.Number = 91 Then
                 cboCritterBox.Items.Clear()
                 Exit Sub
             End If

@@ -456,7 +456,7 @@ Module CommonProcesses
 
     Public Sub Release(ByRef target As Object)
         If Not target Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(target)
+            If System.Runtime.InteropServices.Marshal.IsComObject(target) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(target)
             ' Because target is ByRef, the caller's own variable is cleared once the COM object
             ' has been released.
             target = Nothing

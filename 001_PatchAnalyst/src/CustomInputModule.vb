@@ -20,8 +20,9 @@ Module CustomInputModule
             .lblDescription.Text = IIf(Description <> "", Description, "")
             .lstDataSet.Text = ""
             .ShowDialog()
-            ' The answer is taken from the list's selected item once the dialog closes.
-            ListInput = .lstDataSet.SelectedItem.ToString
+            ' The answer is the list's text once the dialog closes: the item chosen or typed, or ""
+            ' after Cancel.
+            ListInput = .lstDataSet.Text
         End With
     End Function
 

@@ -9,11 +9,11 @@ Public Class MultiSelectForm
 
     Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
         lstDataSet.ClearSelected()
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
 End Class

@@ -45,7 +45,7 @@ Module CustomInputModule
         dsform.lblDescription.Text = IIf(Description <> "", Description, "")
         dsform.lstDataSet.Text = ""
         dsform.ShowDialog()
-        selection = dsform.lstDataSet.SelectedItem.ToString
+        selection = dsform.lstDataSet.Text
         dsform = Nothing
         Return selection
     End Function

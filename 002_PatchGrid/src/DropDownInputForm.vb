@@ -10,7 +10,7 @@ Public Class DropDownInputForm
     ''' </summary>
     Private Sub CancelButton_Renamed_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CancelButton_Renamed.Click
         lstDataSet.Text = ""
-        Me.Hide()
+        Me.Close()
     End Sub
 	
 	Private Sub frmDropdownInputBox_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
@@ -19,7 +19,7 @@ Public Class DropDownInputForm
 	End Sub
 	
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
 End Class
