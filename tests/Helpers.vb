@@ -56,7 +56,7 @@ Public Module Helpers
     Public Function HostWith(ParamArray files As String()) As HostApplication
         Dim window As New MainForm(files)
         Dim map As IMap = DirectCast(window.Host.Document, MxDocument).FocusMap
-        DirectCast(window.Host.Document, MxDocument).SelectedItem = map.Layer(map.LayerCount - 1)
+        If map.LayerCount > 0 Then DirectCast(window.Host.Document, MxDocument).SelectedItem = map.Layer(map.LayerCount - 1)
         Return window.Host
     End Function
 End Module

@@ -8,7 +8,7 @@ Imports ESRI.ArcGIS.ArcMapUI
 
 
 ''' <summary>
-''' Toolbar command that opens the sample data folder in Windows Explorer.
+''' Toolbar command that opens the sample data folder in the desktop's file manager.
 ''' </summary>
 <ProgId("PatchAnalyst.OpenSampleDataCommand")> _
 <ComClass(OpenSampleDataCommand.ClassId, OpenSampleDataCommand.InterfaceId, OpenSampleDataCommand.EventsId)> _
@@ -90,9 +90,9 @@ Public NotInheritable Class OpenSampleDataCommand
     ''' </summary>
     Public Overrides Sub OnClick()
         ' Checks that the folder exists first, so a missing install gives a message instead of
-        ' Explorer receiving a path that does not exist.
+        ' the file manager receiving a path that does not exist.
         If System.IO.Directory.Exists(CommonProcesses.sampleDataLocation) Then
-            System.Diagnostics.Process.Start("explorer.exe", CommonProcesses.sampleDataLocation)
+            System.Diagnostics.Process.Start(CommonProcesses.sampleDataLocation)
         Else
             MsgBox("The Sample Data does not appear to be installed on this computer")
         End If

@@ -113,7 +113,7 @@ Public NotInheritable Class HelpCommand
 
         ' Starting a .chm path opens it through its file association, since UseShellExecute
         ' defaults to True in .NET Framework.
-        Dim psi As ProcessStartInfo = New ProcessStartInfo(My.Application.Info.DirectoryPath & "\pa_help.chm")
+        Dim psi As ProcessStartInfo = New ProcessStartInfo(IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm"))
         m_helpProcess.StartInfo = psi
         ' With ErrorDialog False, a missing file or missing association makes Start throw instead
         ' of showing the Windows error dialog.

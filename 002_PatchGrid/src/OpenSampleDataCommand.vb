@@ -16,7 +16,7 @@ Imports ESRI.ArcGIS.DataSourcesRaster
 Imports ESRI.ArcGIS.DataSourcesFile
 
 ''' <summary>
-''' Toolbar command that opens the installed sample data folder in Windows Explorer, or reports that
+''' Toolbar command that opens the installed sample data folder in the desktop's file manager, or reports that
 ''' it is absent.
 ''' </summary>
 <ComClass(OpenSampleDataCommand.ClassId, OpenSampleDataCommand.InterfaceId, OpenSampleDataCommand.EventsId), _
@@ -104,8 +104,8 @@ Public NotInheritable Class OpenSampleDataCommand
         ' Directory.Exists returns False rather than throwing for a missing path or one the user
         ' cannot read, so both cases get the message below.
         If IO.Directory.Exists(CommonGridProcesses.sampleDataLocation) Then
-            ' Explorer opens its own window on the folder. The call does not wait for it to close.
-            System.Diagnostics.Process.Start("explorer.exe", CommonGridProcesses.sampleDataLocation)
+            ' The file manager opens its own window on the folder. The call does not wait for it to close.
+            System.Diagnostics.Process.Start(CommonGridProcesses.sampleDataLocation)
         Else
             MsgBox("The Sample Data does not appear to be installed on this computer", MsgBoxStyle.OkOnly)
         End If
