@@ -111,9 +111,8 @@ Public NotInheritable Class HelpCommand
             Exit Sub
         End If
 
-        ' Starting a .chm path opens it through its file association, since UseShellExecute
-        ' defaults to True in .NET Framework.
-        Dim psi As ProcessStartInfo = New ProcessStartInfo(IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm"))
+        ' xdg-open opens the .chm path in the viewer associated with .chm files.
+        Dim psi As ProcessStartInfo = New ProcessStartInfo("xdg-open", IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm"))
         m_helpProcess.StartInfo = psi
         ' With ErrorDialog False, a missing file or missing association makes Start throw instead
         ' of showing the Windows error dialog.
