@@ -158,4 +158,111 @@ Public Class PatchAnalystTests
         Assert.Equal({"'Moose", "$5|[CLASS] = 'forest'", ";1|[CLASS] = 'water'", ""}, IO.File.ReadAllLines(exported))
     End Sub
 
+    Private Shared Function PatchesForCores() As String
+        ' A square, a dumbbell whose 10 m wide handle vanishes under a 10 m buffer, and a patch too small to keep a core.
+        Return WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")},
+            {Square(0, 0, 100), 1},
+            {Polygon({200, 0, 200, 100, 300, 100, 300, 55, 350, 55, 350, 100, 450, 100, 450, 0, 350, 0, 350, 45, 300, 45, 300, 0, 200, 0}), 2},
+            {Square(500, 0, 15), 3})
+    End Function
+
+    Private Shared Sub FillCores(ByVal form As CreateCoresForm, ByVal output As String)
+        form.lstLayers.SelectedIndex = 0
+        form.txtFilenameOut.Text = output
+        form.cboIdField.SelectedItem = "ID"
+        form.txtBufferSize.Text = "10"
+        form.chkDetach.Checked = True
+        form.chkAddLayer.Checked = True
+    End Sub
+
+    <Fact>
+    Public Sub CoresShrinkEachPatchAndSplitWhereTheCoreSplits()
+        Dim host As HostApplication = HostWith(PatchesForCores())
+        Dim output As String = Path.Combine(TempFolder(), "cores.shp")
+
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f) FillCores(f, output), "OK"))
+            host.CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+
+        Dim dbf As String = Path.ChangeExtension(output, ".dbf")
+        Assert.Equal(New Object() {1, 2, 2}, ReadColumn(dbf, "ID").ToArray())
+        Assert.Equal({10000.0, 20500.0, 20500.0}, ReadColumn(dbf, "Patch_Area").Select(Function(v) CDbl(v)))
+        Dim cores As Double() = ReadColumn(dbf, "Core_Area").Select(Function(v) CDbl(v)).ToArray()
+        Dim parts As Double() = ReadColumn(dbf, "Area").Select(Function(v) CDbl(v)).ToArray()
+        Assert.Equal(6400.0, cores(0), 3)
+        Assert.Equal(6400.0, parts(0), 3)
+        ' Each half of the dumbbell keeps an 80 m square core, and a sliver where the handle met it.
+        Assert.InRange(parts(1), 6400.0, 6405.0)
+        Assert.Equal(parts(1), parts(2), 3)
+        Assert.Equal(parts(1) + parts(2), cores(1), 3)
+        Assert.Equal("cores", DirectCast(host.Document, MxDocument).FocusMap.Layer(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub CoresBatchAppendsTheRunToTheBatchFileTheIniNames()
+        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Dim folder As String = TempFolder()
+        Dim batch As String = Path.Combine(folder, "batch.txt")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
+        Try
+            Directory.CreateDirectory(Path.Combine(folder, "PatchAnalyst"))
+            File.WriteAllLines(Path.Combine(folder, "PatchAnalyst", "PatchAnalyst.ini"), {"[PatchBatch]", "Location=" & batch})
+            Dim output As String = Path.Combine(folder, "cores.shp")
+
+            Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f) FillCores(f, output), "Batch"))
+                HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()
+                Assert.Equal(0, answers.Unanswered)
+            End Using
+
+            Assert.Equal({"CreateCores " & folder & ", cores, patches, ID, 10, True, True"}, File.ReadAllLines(batch))
+            Assert.False(File.Exists(output))
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HexagonsOfTheGivenAreaCoverTheLayersExtent()
+        Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")}, {Square(0, 0, 1000), 1})
+        Dim host As HostApplication = HostWith(input)
+
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("10"), Dialogs.Type("0.5"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"))
+            host.CreateCommand("PatchAnalyst.CreateHexCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+
+        Dim hexes = NetTopologySuite.IO.Esri.Shapefile.ReadAllGeometries(Path.Combine(Path.GetDirectoryName(input), "hexes.shp"))
+        Dim extent As NetTopologySuite.Geometries.Geometry = Square(0, 0, 1000)
+        Assert.All(hexes, Sub(h)
+                              Assert.Equal(100000.0, h.Area, 3)
+                              Assert.True(h.Intersection(extent).Area > 0)
+                          End Sub)
+        ' The hexagons tile the plane without overlap, so they cover the extent when their parts inside it add up to it.
+        Assert.Equal(extent.Area, hexes.Sum(Function(h) h.Intersection(extent).Area), 3)
+        Assert.InRange(hexes.Length, 10, 30)
+        Assert.Equal("hexes", DirectCast(host.Document, MxDocument).FocusMap.Layer(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub HexagonsLargerThanTheExtentAreRefusedWithTheGeneratorsStatus()
+        Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")}, {Square(0, 0, 100), 1})
+
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("10"), Dialogs.Type("0"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"), Dialogs.Click("OK"))
+            HostWith(input).CreateCommand("PatchAnalyst.CreateHexCommand").OnClick()
+            Assert.Contains("Hexagon area larger than coverage bounding box", answers.Seen.Last())
+        End Using
+        Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(input), "hexes.shp")))
+    End Sub
+
+    <Fact>
+    Public Sub DissolveOpensTheToolWithSinglePartOutputPreset()
+        HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.DissolveCommand").OnClick()
+
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "dissolve_management")
+        Dim values = DirectCast(dialog.Controls(0), ListBox).Items.Cast(Of String)().ToArray()
+        dialog.Close()
+        Assert.Equal({"in_features: ", "out_feature_class: ", "dissolve_field: ", "statistics_fields: ", "multi_part: SINGLE_PART", "unsplit_lines: "}, values)
+    End Sub
+
 End Class

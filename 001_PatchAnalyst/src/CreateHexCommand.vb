@@ -177,8 +177,8 @@ Public Overrides Sub OnClick()
     Dim SFileName As String
     ' Splits at the last backslash, so "C:\data\hex.shp" gives workspace "C:\data" and class
     ' "hex.shp".
-    SName = Left(strHexOutput, InStrRev(strHexOutput, "\") - 1)
-    SFileName = Mid(strHexOutput, InStrRev(strHexOutput, "\") + 1)
+    SName = Left(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) - 1)
+    SFileName = Mid(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) + 1)
 
     Dim pWorkspaceFact As IWorkspaceFactory = New ShapefileWorkspaceFactory
 
@@ -204,9 +204,9 @@ End Property
 Public Function CreateHex(ByRef strShapeInFilename As String, ByRef strArea As String, ByRef strOffest As String) As String
 
     Dim strDirectory As String
-    ' The path must contain a backslash. Otherwise InStrRev returns 0 and Left is given -1, which
+    ' The path must contain a directory separator. Otherwise InStrRev returns 0 and Left is given -1, which
     ' throws.
-    strDirectory = Left(strShapeInFilename, InStrRev(strShapeInFilename, "\") - 1)
+    strDirectory = Left(strShapeInFilename, InStrRev(strShapeInFilename, IO.Path.DirectorySeparatorChar) - 1)
     Dim hexOutFilename As String
     Try
         hexOutFilename = Path.Combine(strDirectory, "hex.shp")
@@ -246,7 +246,7 @@ Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilenam
     End If
 
     Dim strDirectory As String
-    strDirectory = Left(strShapeInFilename, InStrRev(strShapeInFilename, "\") - 1)
+    strDirectory = Left(strShapeInFilename, InStrRev(strShapeInFilename, IO.Path.DirectorySeparatorChar) - 1)
     Dim fileOut As String
     Try
         fileOut = CommonProcesses.MakeFileName(strDirectory, Path.GetFileNameWithoutExtension(strShapeOutFilename), "shp")

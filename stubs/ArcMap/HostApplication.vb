@@ -27,7 +27,8 @@ Public Class HostApplication
         End Get
     End Property
     Public Function FindExtensionByCLSID(ByVal extensionCLSID As UID) As IExtension Implements IApplication.FindExtensionByCLSID
-        Throw New NotImplementedException("IApplication.FindExtensionByCLSID")
+        If CStr(extensionCLSID.Value) = "esriGeoprocessingUI.ArcToolboxExtension" Then Return New ArcToolboxExtension
+        Return Nothing
     End Function
 
     ''' <summary>Adds a shapefile to the focus map as a layer named after the file.</summary>
