@@ -12,18 +12,14 @@ Public Class BothPartsTests
 
     <Fact>
     Public Sub OpenSampleDataSaysSoWhenTheDataIsMissing()
-        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", TempFolder())
-        Try
-            For Each progId As String In {"PatchAnalyst.OpenSampleDataCommand", "PatchGrid.OpenSampleDataCommand"}
-                Using answers As New Dialogs(Dialogs.Click("OK"))
-                    HostWith().CreateCommand(progId).OnClick()
-                    Assert.Contains("The Sample Data does not appear to be installed on this computer", answers.Seen.Single())
-                End Using
-            Next
-        Finally
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
-        End Try
+        InConfigHome(TempFolder(), Sub()
+                                       For Each progId As String In {"PatchAnalyst.OpenSampleDataCommand", "PatchGrid.OpenSampleDataCommand"}
+                                           Using answers As New Dialogs(Dialogs.Click("OK"))
+                                               HostWith().CreateCommand(progId).OnClick()
+                                               Assert.Contains("The Sample Data does not appear to be installed on this computer", answers.Seen.Single())
+                                           End Using
+                                       Next
+                                   End Sub)
     End Sub
 
 End Class

@@ -52,6 +52,17 @@ Public Module Helpers
         Return values
     End Function
 
+    ''' <summary>Runs the action with the user's application-data folder (ini file, sample data) moved to the folder.</summary>
+    Public Sub InConfigHome(ByVal folder As String, ByVal action As Action)
+        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
+        Try
+            action()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
+        End Try
+    End Sub
+
     ''' <summary>The host stand-in's main window with the files added to its map and the first one selected in the table of contents.</summary>
     Public Function HostWith(ParamArray files As String()) As HostApplication
         Dim window As New MainForm(files)

@@ -201,25 +201,21 @@ Public Class PatchAnalystTests
 
     <Fact>
     Public Sub CoresBatchAppendsTheRunToTheBatchFileTheIniNames()
-        Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Dim folder As String = TempFolder()
         Dim batch As String = Path.Combine(folder, "batch.txt")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", folder)
-        Try
-            Directory.CreateDirectory(Path.Combine(folder, "PatchAnalyst"))
-            File.WriteAllLines(Path.Combine(folder, "PatchAnalyst", "PatchAnalyst.ini"), {"[PatchBatch]", "Location=" & batch})
-            Dim output As String = Path.Combine(folder, "cores.shp")
+        InConfigHome(folder, Sub()
+                                 Directory.CreateDirectory(Path.Combine(folder, "PatchAnalyst"))
+                                 File.WriteAllLines(Path.Combine(folder, "PatchAnalyst", "PatchAnalyst.ini"), {"[PatchBatch]", "Location=" & batch})
+                                 Dim output As String = Path.Combine(folder, "cores.shp")
 
-            Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f) FillCores(f, output), "Batch"))
-                HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()
-                Assert.Equal(0, answers.Unanswered)
-            End Using
+                                 Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f) FillCores(f, output), "Batch"))
+                                     HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()
+                                     Assert.Equal(0, answers.Unanswered)
+                                 End Using
 
-            Assert.Equal({"CreateCores " & folder & ", cores, patches, ID, 10, True, True"}, File.ReadAllLines(batch))
-            Assert.False(File.Exists(output))
-        Finally
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", configHome)
-        End Try
+                                 Assert.Equal({"CreateCores " & folder & ", cores, patches, ID, 10, True, True"}, File.ReadAllLines(batch))
+                                 Assert.False(File.Exists(output))
+                             End Sub)
     End Sub
 
     <Fact>
@@ -263,6 +259,100 @@ Public Class PatchAnalystTests
         Dim values = DirectCast(dialog.Controls(0), ListBox).Items.Cast(Of String)().ToArray()
         dialog.Close()
         Assert.Equal({"in_features: ", "out_feature_class: ", "dissolve_field: ", "statistics_fields: ", "multi_part: SINGLE_PART", "unsplit_lines: "}, values)
+    End Sub
+
+    Private Shared Function TwoClasses() As String
+        Return WriteShapefile(Path.Combine(TempFolder(), "cover.shp"), {New DbfCharacterField("CLASS", 10), New DbfNumericInt32Field("REGION")},
+            {Square(0, 0, 100), "A", 1}, {Square(300, 0, 100), "A", 2}, {Square(600, 0, 200), "B", 1})
+    End Function
+
+    Private Shared Function Column(ByVal dbf As String, ByVal field As String) As Double()
+        Return ReadColumn(dbf, field).Select(Function(v) CDbl(v)).ToArray()
+    End Function
+
+    Private Shared Sub CloseTableWindows()
+        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub SpatialStatisticsWritesOneRowPerClass()
+        Dim host As HostApplication = HostWith(TwoClasses())
+        Dim table As String = Path.Combine(TempFolder(), "stats.dbf")
+
+        Using answers As New Dialogs(Dialogs.Click("OK"),
+                                     Dialogs.Fill(Of SpatialStatisticsForm)(Sub(f)
+                                                                               f.lstLayers.SelectedIndex = 0
+                                                                               f.cboClass.SelectedItem = "CLASS"
+                                                                               f.txtTableName.Text = table
+                                                                               For Each box In {f.chkCA, f.chkTLA, f.chkNumP, f.chkMPS, f.chkTE, f.chkED, f.chkMSI}
+                                                                                   box.Checked = True
+                                                                               Next
+                                                                           End Sub, "OK"))
+            host.CreateCommand("PatchAnalyst.SpatialStatsCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+        CloseTableWindows()
+
+        Assert.Equal(New Object() {"A", "B"}, ReadColumn(table, "Class").ToArray())
+        Assert.Equal({20000.0, 40000.0}, Column(table, "CA"))
+        Assert.Equal({60000.0, 60000.0}, Column(table, "TLA"))
+        Assert.Equal({2.0, 1.0}, Column(table, "NumP"))
+        Assert.Equal({10000.0, 40000.0}, Column(table, "MPS"))
+        Assert.Equal({800.0, 800.0}, Column(table, "TE"))
+        Assert.Equal(800 / 60000, Column(table, "ED")(0), 6)
+        ' A square's shape index is its perimeter over that of a circle of its area: 2 / sqrt(pi).
+        Assert.All(Column(table, "MSI"), Sub(v) Assert.Equal(2 / Math.Sqrt(Math.PI), v, 5))
+        Assert.Equal("stats", DirectCast(DirectCast(host.Document, MxDocument).FocusMap, ESRI.ArcGIS.Carto.Map).StandaloneTable(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisByRegionsWritesOneRowPerRegionAndClass()
+        Dim host As HostApplication = HostWith(TwoClasses())
+        Dim table As String = Path.Combine(TempFolder(), "regions.dbf")
+
+        Using answers As New Dialogs(Dialogs.Click("OK"),
+                                     Dialogs.Fill(Of RegionalAnalysisForm)(Sub(f)
+                                                                              f.lstLayers.SelectedIndex = 0
+                                                                              f.cboClass.SelectedItem = "CLASS"
+                                                                              f.cboRegion.SelectedItem = "REGION"
+                                                                              f.txtTableName.Text = table
+                                                                              f.cmdOK.PerformClick()
+                                                                          End Sub, "Close"))
+            host.CreateCommand("PatchAnalyst.RegionalAnalysisCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+        CloseTableWindows()
+
+        Assert.Equal({1.0, 1.0, 2.0}, Column(table, "REGION"))
+        Assert.Equal(New Object() {"A", "B", "A"}, ReadColumn(table, "Class").ToArray())
+        Assert.Equal({10000.0, 40000.0, 10000.0}, Column(table, "CA"))
+        Assert.Equal({50000.0, 50000.0, 10000.0}, Column(table, "TLA"))
+        Assert.Equal({1.0, 1.0, 1.0}, Column(table, "NumP"))
+    End Sub
+
+    <Fact>
+    Public Sub BatchRunsEachLineAsItsFormWould()
+        Dim folder As String = TempFolder()
+        Dim patches As String = TwoClasses()
+        Dim batch As String = Path.Combine(folder, "batch.txt")
+        File.WriteAllLines(batch, {"CreateCores " & folder & ", cores, cover, CLASS, 10, False, False",
+                                   "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", False, [CA,NumP], False, False"})
+
+        InConfigHome(folder, Sub()
+                                 Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of BatchForm)(Sub(f)
+                                                                                             f.txtBatchFileName.Text = batch
+                                                                                             f.cmdRun.PerformClick()
+                                                                                             f.Close()
+                                                                                         End Sub))
+                                     HostWith(patches).CreateCommand("PatchAnalyst.BatchParameterCommand").OnClick()
+                                     Assert.Equal(0, answers.Unanswered)
+                                 End Using
+                             End Sub)
+
+        Assert.Equal(New Object() {"A", "A", "B"}, ReadColumn(Path.Combine(folder, "cores.dbf"), "CLASS").ToArray())
+        Assert.Equal({6400.0, 6400.0, 32400.0}, Column(Path.Combine(folder, "cores.dbf"), "Area"))
+        Assert.Equal({20000.0, 40000.0}, Column(Path.Combine(folder, "stats.dbf"), "CA"))
+        Assert.Equal({2.0, 1.0}, Column(Path.Combine(folder, "stats.dbf"), "NumP"))
     End Sub
 
 End Class

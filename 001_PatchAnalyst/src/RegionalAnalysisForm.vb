@@ -174,7 +174,7 @@ Public Class RegionalAnalysisForm
                     ' An exception in one region's run is caught with no message, and the loop
                     ' moves on to the next region.
                     Call Me.RunRegionalSpatialStats(m_pArcMapHook, pFLayer.Name, ClassField, False, _
-                        False, txtTableName.Text, blnFirstTime, strFunctList, Not optClass.Checked, False, RegionField, lRegionValues(i))
+                        False, txtTableName.Text, blnFirstTime, strFunctList, Not optClass.Checked, False, RegionField, (lRegionValues(i)))
                 Catch ex As Exception
                 End Try
                 blnFirstTime = True             'the remaining runs will append to existing table
@@ -198,7 +198,7 @@ Public Class RegionalAnalysisForm
 
         Dim pOutputTable As ITable
         ' The table name is the text after the last backslash, extension included.
-        pOutputTable = pFWorkspace.OpenTable(Mid(txtTableName.Text, InStrRev(txtTableName.Text, "\") + 1))
+        pOutputTable = pFWorkspace.OpenTable(Mid(txtTableName.Text, InStrRev(txtTableName.Text, IO.Path.DirectorySeparatorChar) + 1))
         Call Add_Table_TOC(m_pArcMapHook, pOutputTable, True)
 
     End Sub
@@ -233,7 +233,7 @@ Public Class RegionalAnalysisForm
     ''' Handles one region value, or the whole layer when blnLandscape is True. It copies the layer,
     ''' writes one row per class that has features, and deletes the copy.
     ''' </summary>
-    Private Sub RunRegionalSpatialStats(ByRef ArcMapApp As ESRI.ArcGIS.Framework.IApplication, _
+    Friend Sub RunRegionalSpatialStats(ByRef ArcMapApp As ESRI.ArcGIS.Framework.IApplication, _
                 ByRef ThemeName As String, ByRef ClassField As String, ByRef blnRaster As Boolean, _
                 ByRef blnAddNewLayerToMap As Boolean, ByRef NewTableFileName As String, _
                 ByRef blnAppend As Boolean, ByRef CheckedBoxes() As String, ByRef blnLandscape As Boolean, _
@@ -583,7 +583,7 @@ NextClassValue:
                 If Len(strTempFileName) > 25 Then strTempFileName = strTempFileName.Substring(0, 25)
                 For i = 1 To 9999
                     If i = 10 Then strTempFileName = strTempFileName.Substring(0, 24)
-                    If File.Exists(strDirName + "\" + strTempFileName + "_" + i.ToString + ".shp") = False Then Exit For
+                    If File.Exists(strDirName + IO.Path.DirectorySeparatorChar + strTempFileName + "_" + i.ToString + ".shp") = False Then Exit For
                 Next
                 pNewDataset = pOriginalDataset.Copy(strTempFileName + "_" + i.ToString, pFWorkspace)
             Else
@@ -606,8 +606,8 @@ NextClassValue:
         ' The copied files get Normal attributes so that later field deletions and the final
         ' Delete are not blocked by read-only flags carried from the source.
         For k = 0 To UBound(FileExtensions)
-            If File.Exists(strDirName + "\" + pNewDataset.Name + FileExtensions(k)) = True Then
-                File.SetAttributes(strDirName + "\" + pNewDataset.Name + FileExtensions(k), FileAttributes.Normal)
+            If File.Exists(strDirName + IO.Path.DirectorySeparatorChar + pNewDataset.Name + FileExtensions(k)) = True Then
+                File.SetAttributes(strDirName + IO.Path.DirectorySeparatorChar + pNewDataset.Name + FileExtensions(k), FileAttributes.Normal)
             End If
         Next
 
@@ -739,7 +739,7 @@ NextClassValue:
         ' deleted, a message is shown and Nothing is returned.
         If File.Exists(TableLocation) = True Then
             strPath = System.IO.Path.GetDirectoryName(TableLocation)
-            strTableName = Mid(TableLocation, InStrRev(TableLocation, "\") + 1)
+            strTableName = Mid(TableLocation, InStrRev(TableLocation, IO.Path.DirectorySeparatorChar) + 1)
             pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
             pFWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
             On Error Resume Next
@@ -761,7 +761,7 @@ NextClassValue:
             pTable = pFWorkspace.CreateTable(strTableName.Substring(0, InStrRev(strTableName, ".") - 1), pNewFields, Nothing, Nothing, "")
         Else
             strPath = System.IO.Path.GetDirectoryName(TableLocation)
-            strTableName = Mid(TableLocation, InStrRev(TableLocation, "\") + 1)
+            strTableName = Mid(TableLocation, InStrRev(TableLocation, IO.Path.DirectorySeparatorChar) + 1)
             pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
             pFWorkspace = pWorkspaceFactory.OpenFromFile(strPath, 0)
             pTable = pFWorkspace.CreateTable(strTableName.Substring(0, InStrRev(strTableName, ".") - 1), pNewFields, Nothing, Nothing, "")
@@ -821,7 +821,7 @@ NextClassValue:
         ' A missing file shows a message, and the function returns Nothing.
         If File.Exists(TableFileName) = True Then
             pDirectoryName = System.IO.Path.GetDirectoryName(TableFileName)
-            pTableName = Mid(TableFileName, InStrRev(TableFileName, "\") + 1)
+            pTableName = Mid(TableFileName, InStrRev(TableFileName, IO.Path.DirectorySeparatorChar) + 1)
             pWorkspaceFactory = New ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
             pFWorkspace = pWorkspaceFactory.OpenFromFile(pDirectoryName, 0)
             pOutputTable = pFWorkspace.OpenTable(pTableName)

@@ -198,11 +198,12 @@ Namespace ArcObjectsStandIn
                 Case esriFieldType.esriFieldTypeInteger
                     Return New DbfNumericInt32Field(f.Name, If(width > 0, Math.Min(width, 10), 9))
                 Case esriFieldType.esriFieldTypeSingle
+                    ' dBASE numbers are at most 20 characters wide: half of them at most go to decimals.
                     width = If(width > 0, Math.Min(width, 20), 13)
-                    Return New DbfFloatField(f.Name, width, Math.Min(If(f.Scale > 0, f.Scale, 6), width - 2))
+                    Return New DbfFloatField(f.Name, width, Math.Min(If(f.Scale > 0, f.Scale, 6), width \ 2))
                 Case esriFieldType.esriFieldTypeDouble
                     width = If(width > 0, Math.Min(width, 20), 19)
-                    Return New DbfNumericDoubleField(f.Name, width, Math.Min(If(f.Scale > 0, f.Scale, 11), width - 2))
+                    Return New DbfNumericDoubleField(f.Name, width, Math.Min(If(f.Scale > 0, f.Scale, 11), width \ 2))
                 Case esriFieldType.esriFieldTypeDate
                     Return DbfField.Create(f.Name, GetType(DateTime))
                 Case Else
@@ -354,8 +355,13 @@ Namespace ArcObjectsStandIn
                 Return True
             End Get
         End Property
+        ''' <summary>Copies the table's files into another folder under a new name and opens the copy.</summary>
         Public Function Copy(ByVal copyName As String, ByVal copyWorkspace As IWorkspace) As IDataset Implements IDataset.Copy
-            Throw New NotImplementedException("StandInTable.Copy")
+            Dim target As String = Path.Combine(copyWorkspace.PathName, copyName & Path.GetExtension(m_file))
+            For Each ext As String In {".shp", ".shx", ".dbf", ".prj", ".cpg"}
+                If IO.File.Exists(Path.ChangeExtension(m_file, ext)) Then IO.File.Copy(Path.ChangeExtension(m_file, ext), Path.ChangeExtension(target, ext), True)
+            Next
+            Return Open(target)
         End Function
         Public Sub Delete() Implements IDataset.Delete
             DeleteFiles(m_file)
