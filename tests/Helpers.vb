@@ -111,7 +111,7 @@ Public Class Dialogs
         If m_answers.Count = 0 OrElse (DateTime.Now - m_lastAnswer).TotalSeconds > 10 Then
             ' A dialog no answer expects would keep the job waiting for ever: close it, and the test fails.
             If form.Modal AndAlso (DateTime.Now - m_lastAnswer).TotalSeconds > 10 Then
-                Seen.Add("closed unanswered: " & form.Text)
+                Seen.Add("closed unanswered: " & form.Text & ": " & MessageText(form))
                 form.Close()
             End If
             Return

@@ -168,9 +168,9 @@ Module CommonGridProcesses
 
             ' A leftover .aux file for the target name is removed only when no grid folder of that
             ' name exists yet.
-            If Not Directory.Exists(sOutputPath & "\" & sOutputName) Then
-                If File.Exists(sOutputPath & "\" & sOutputName & ".aux") = True Then
-                    File.Delete(sOutputPath & "\" & sOutputName & ".aux")
+            If Not Directory.Exists(sOutputPath & IO.Path.DirectorySeparatorChar & sOutputName) Then
+                If File.Exists(sOutputPath & IO.Path.DirectorySeparatorChar & sOutputName & ".aux") = True Then
+                    File.Delete(sOutputPath & IO.Path.DirectorySeparatorChar & sOutputName & ".aux")
                 End If
             End If
 
@@ -245,8 +245,8 @@ Module CommonGridProcesses
             ' Splits at the last backslash, e.g. "C:\data\out" gives folder "C:\data" and
             ' workspace "out". A path with no backslash makes Left fail, and the result is
             ' Nothing.
-            sPathOnly = Left$(sPath, InStrRev(sPath, "\") - 1)
-            sWorkspaceName = Mid$(sPath, InStrRev(sPath, "\") + 1)
+            sPathOnly = Left$(sPath, InStrRev(sPath, IO.Path.DirectorySeparatorChar) - 1)
+            sWorkspaceName = Mid$(sPath, InStrRev(sPath, IO.Path.DirectorySeparatorChar) + 1)
             pWSF = New ArcInfoWorkspaceFactoryClass
             pWSF.Create(sPathOnly, sWorkspaceName, Nothing, 0)
             'Now.... Go get the workspace....
@@ -282,8 +282,8 @@ Module CommonGridProcesses
                 OpenRasterDataset = Nothing
                 Exit Function
             End If
-            Dim sOutputPath As String = rasterFilename.Substring(0, rasterFilename.LastIndexOf("\"))
-            Dim sOutputName As String = rasterFilename.Substring(rasterFilename.LastIndexOf("\") + 1)
+            Dim sOutputPath As String = rasterFilename.Substring(0, rasterFilename.LastIndexOf(IO.Path.DirectorySeparatorChar))
+            Dim sOutputName As String = rasterFilename.Substring(rasterFilename.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
             Dim pWS As IWorkspace = SetRasterWorkspace(sOutputPath)
             Dim pRasterWS As IRasterWorkspace = pWS
@@ -476,7 +476,7 @@ Module CommonGridProcesses
     ''' </summary>
     Public Sub Release(ByRef target As Object)
         If Not (target Is Nothing) Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(target)
+            If System.Runtime.InteropServices.Marshal.IsComObject(target) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(target)
             target = Nothing
         End If
     End Sub

@@ -465,7 +465,7 @@ Public NotInheritable Class CreatePatchCommand
             Dim Foldername As String
             Dim TrueName As Boolean
             TrueName = False
-            Foldername = sworkspace & "\" & InGrid.Name
+            Foldername = sworkspace & IO.Path.DirectorySeparatorChar & InGrid.Name
             Dim fnum As Integer
 
             If Directory.Exists(Foldername) = True Then
@@ -473,7 +473,7 @@ Public NotInheritable Class CreatePatchCommand
                 ' plus "_nnn". For example, an existing "vegetationmap" becomes "vegetationm_1".
                 ' If every suffix up to 999 is taken, the 9-character base with no suffix is used.
                 ' When the plain name is free, it is used whole and not truncated.
-                Foldername = sworkspace & "\" & Left(InGrid.Name, 11)
+                Foldername = sworkspace & IO.Path.DirectorySeparatorChar & Left(InGrid.Name, 11)
                 For fnum = 1 To 9
                     If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                         Foldername = Foldername & "_" & CStr(fnum)
@@ -483,7 +483,7 @@ Public NotInheritable Class CreatePatchCommand
 
                 Next
                 If TrueName = False Then
-                    Foldername = sworkspace & "\" & Left(InGrid.Name, 10)
+                    Foldername = sworkspace & IO.Path.DirectorySeparatorChar & Left(InGrid.Name, 10)
                     For fnum = 10 To 99
                         If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                             Foldername = Foldername & "_" & CStr(fnum)
@@ -494,7 +494,7 @@ Public NotInheritable Class CreatePatchCommand
                     Next
                 End If
                 If TrueName = False Then
-                    Foldername = sworkspace & "\" & Left(InGrid.Name, 9)
+                    Foldername = sworkspace & IO.Path.DirectorySeparatorChar & Left(InGrid.Name, 9)
                     For fnum = 100 To 999
                         If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                             Foldername = Foldername & "_" & CStr(fnum)
@@ -510,7 +510,7 @@ Public NotInheritable Class CreatePatchCommand
             Try
                 ' MakePermanentRaster takes the workspace and the name separately, so only the
                 ' folder name is kept here.
-                Foldername = Replace(Foldername, sworkspace & "\", "")
+                Foldername = Replace(Foldername, sworkspace & IO.Path.DirectorySeparatorChar, "")
                 ' DblTest is True only when MakePermanentRaster returns False, and then the
                 ' unsaved pOut is shown. If the call throws, DblTest stays False and the layer is
                 ' opened from disk.

@@ -210,8 +210,8 @@ Public NotInheritable Class GridIntersectCommand
 
         ' The directory is everything before the last backslash and the name everything after,
         ' e.g. D:\work\combo gives D:\work and combo. The path must contain a backslash.
-        outDir = Microsoft.VisualBasic.Left(sFileName, InStrRev(sFileName, "\") - 1)
-        outName = Microsoft.VisualBasic.Mid(sFileName, InStrRev(sFileName, "\") + 1)
+        outDir = Microsoft.VisualBasic.Left(sFileName, InStrRev(sFileName, IO.Path.DirectorySeparatorChar) - 1)
+        outName = Microsoft.VisualBasic.Mid(sFileName, InStrRev(sFileName, IO.Path.DirectorySeparatorChar) + 1)
         CommonGridProcesses.MakePermanentRaster(pOutRaster, outDir, outName)
 
         Dim pTmpRLayer As IRasterLayer

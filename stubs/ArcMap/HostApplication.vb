@@ -31,14 +31,18 @@ Public Class HostApplication
         Return Nothing
     End Function
 
-    ''' <summary>Adds a shapefile to the focus map as a layer named after the file.</summary>
+    ''' <summary>Adds a shapefile or an ESRI ASCII grid to the focus map as a layer named after the file.</summary>
     Public Function AddData(ByVal file As String) As ILayer
         Dim layer As ILayer
         Select Case Path.GetExtension(file).ToLowerInvariant()
             Case ".shp"
                 layer = New FeatureLayer With {.FeatureClass = StandInTable.Open(file), .Name = Path.GetFileNameWithoutExtension(file)}
+            Case ".asc"
+                Dim raster As New RasterLayer
+                raster.CreateFromDataset(StandInRaster.Open(file))
+                layer = raster
             Case Else
-                Throw New ArgumentException("Only shapefiles (.shp) can be added: " & file)
+                Throw New ArgumentException("Only shapefiles (.shp) and ESRI ASCII grids (.asc) can be added: " & file)
         End Select
         m_document.FocusMap.AddLayer(layer)
         Return layer

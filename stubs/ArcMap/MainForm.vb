@@ -59,7 +59,7 @@ Public Class MainForm
     End Function
 
     Private Sub AddDataClicked(ByVal sender As Object, ByVal e As EventArgs)
-        Using dialog As New OpenFileDialog With {.Filter = "Shapefiles (*.shp)|*.shp", .Multiselect = True}
+        Using dialog As New OpenFileDialog With {.Filter = "Shapefiles and ASCII grids (*.shp;*.asc)|*.shp;*.asc", .Multiselect = True}
             If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
             For Each file As String In dialog.FileNames
                 Host.AddData(file)

@@ -363,12 +363,14 @@ Namespace ESRI.ArcGIS.DataSourcesFile
             Return IO.Directory.Exists(fileName)
         End Function
         Public Function Create(ByVal parentDirectory As String, ByVal name As String, ByVal connectionProperties As Object, ByVal hWnd As Integer) As Object Implements ESRI.ArcGIS.Geodatabase.IWorkspaceFactory.Create
-            Throw New NotImplementedException("ShapefileWorkspaceFactory.Create")
+            IO.Directory.CreateDirectory(IO.Path.Combine(parentDirectory, name))
+            Return New FolderWorkspace(IO.Path.Combine(parentDirectory, name))
         End Function
     End Class
     Public Class ShapefileWorkspaceFactoryClass
         Inherits ShapefileWorkspaceFactory
     End Class
     Public Class ArcInfoWorkspaceFactoryClass
+        Inherits ShapefileWorkspaceFactory
     End Class
 End Namespace

@@ -1,7 +1,9 @@
 ' Stand-in for the ArcObjects raster types PatchGrid calls (Carto raster layers and renderers,
-' DataSourcesRaster, GeoAnalyst, SpatialAnalyst, SpatialAnalystUI, Display). Declarations only:
-' the classes come with the raster jobs, and until then a cast to their interfaces fails.
+' DataSourcesRaster, GeoAnalyst, SpatialAnalyst, SpatialAnalystUI, Display). Rasters are ESRI ASCII
+' grids (RasterGrids.vb); the operations are computed on them. A class still empty here belongs to
+' a job that has not landed: a cast to its interface fails.
 Imports ESRI.ArcGIS.Geodatabase
+Imports ArcObjectsStandIn
 
 Namespace ESRI.ArcGIS.Carto
     Public Interface IRasterLayer
@@ -13,7 +15,49 @@ Namespace ESRI.ArcGIS.Carto
         ReadOnly Property DataFrameExtent() As ESRI.ArcGIS.Geometry.IEnvelope
         WriteOnly Property Renderer() As IRasterRenderer
     End Interface
+    ''' <summary>A layer over a raster dataset; its fields are those of the raster's value attribute table.</summary>
     Public Class RasterLayer
+        Implements IRasterLayer, ITableFields
+        Private m_raster As StandInRaster
+        Public Property Name() As String Implements ILayer.Name
+        Public Property Visible() As Boolean = True Implements ILayer.Visible
+        Public Property Renderer() As IRasterRenderer Implements IRasterLayer.Renderer
+
+        Public Sub CreateFromDataset(ByVal rasterDataset As IRasterDataset) Implements IRasterLayer.CreateFromDataset
+            m_raster = DirectCast(rasterDataset, StandInRaster)
+            Name = m_raster.Name
+        End Sub
+        Public Sub CreateFromRaster(ByVal raster As IRaster) Implements IRasterLayer.CreateFromRaster
+            CreateFromDataset(raster)
+        End Sub
+        Public ReadOnly Property Raster() As IRaster Implements IRasterLayer.Raster
+            Get
+                Return m_raster
+            End Get
+        End Property
+        Public ReadOnly Property FilePath() As String Implements IRasterLayer.FilePath
+            Get
+                Return m_raster.Location
+            End Get
+        End Property
+        Public ReadOnly Property DataFrameExtent() As ESRI.ArcGIS.Geometry.IEnvelope Implements IRasterLayer.DataFrameExtent
+            Get
+                Return m_raster.Extent
+            End Get
+        End Property
+        Public ReadOnly Property FieldCount() As Integer Implements ITableFields.FieldCount
+            Get
+                Return If(m_raster.Vat Is Nothing, 0, m_raster.Vat.Fields.FieldCount)
+            End Get
+        End Property
+        Public ReadOnly Property Field(ByVal index As Integer) As IField Implements ITableFields.Field
+            Get
+                Return m_raster.Vat.Fields.Field(index)
+            End Get
+        End Property
+        Public Function FindField(ByVal name As String) As Integer Implements ITableFields.FindField
+            Return If(m_raster.Vat Is Nothing, -1, m_raster.Vat.FindField(name))
+        End Function
     End Class
     Public Interface IRasterRenderer
         WriteOnly Property Raster() As IRaster
@@ -27,21 +71,50 @@ Namespace ESRI.ArcGIS.Carto
         WriteOnly Property Label(ByVal heading As Integer, ByVal [class] As Integer) As String
         WriteOnly Property Symbol(ByVal heading As Integer, ByVal [class] As Integer) As Object
     End Interface
+    ''' <summary>Records the classes and labels it is given; nothing is drawn.</summary>
     Public Class RasterUniqueValueRenderer
+        Implements IRasterRenderer, IRasterUniqueValueRenderer
+        Public ReadOnly Values As New Dictionary(Of Integer, Object)
+        Public ReadOnly Labels As New Dictionary(Of Integer, String)
+        Public Property Raster() As IRaster Implements IRasterRenderer.Raster
+        Public Property HeadingCount() As Integer Implements IRasterUniqueValueRenderer.HeadingCount
+        Public Property Field() As String Implements IRasterUniqueValueRenderer.Field
+        Public Sub Update() Implements IRasterRenderer.Update
+        End Sub
+        Public WriteOnly Property ClassCount(ByVal heading As Integer) As Integer Implements IRasterUniqueValueRenderer.ClassCount
+            Set(ByVal value As Integer)
+            End Set
+        End Property
+        Public Sub AddValue(ByVal heading As Integer, ByVal [class] As Integer, ByVal value As Object) Implements IRasterUniqueValueRenderer.AddValue
+            Values([class]) = value
+        End Sub
+        Public WriteOnly Property Label(ByVal heading As Integer, ByVal [class] As Integer) As String Implements IRasterUniqueValueRenderer.Label
+            Set(ByVal value As String)
+                Labels([class]) = value
+            End Set
+        End Property
+        Public WriteOnly Property Symbol(ByVal heading As Integer, ByVal [class] As Integer) As Object Implements IRasterUniqueValueRenderer.Symbol
+            Set(ByVal value As Object)
+            End Set
+        End Property
     End Class
 End Namespace
 
 Namespace ESRI.ArcGIS.DataSourcesRaster
     Public Class RasterWorkspaceFactory
+        Inherits ESRI.ArcGIS.DataSourcesFile.ShapefileWorkspaceFactory
     End Class
     Public Class RasterWorkspaceFactoryClass
+        Inherits RasterWorkspaceFactory
     End Class
     Public Interface IRasterWorkspace
         Function OpenRasterDataset(ByVal name As String) As IRasterDataset
     End Interface
     Public Class Raster
+        Inherits StandInRaster
     End Class
     Public Class RasterDataset
+        Inherits StandInRaster
     End Class
     Public Interface IPnt
         ReadOnly Property X() As Double
@@ -88,6 +161,7 @@ Namespace ESRI.ArcGIS.GeoAnalyst
         Property VerifyType() As Object
     End Interface
     Public Class RasterAnalysis
+        Inherits AnalysisEnvironment
     End Class
     Public Interface IConversionOp
         Function ToRasterDataset(ByVal geoDataset As IGeoDataset, ByVal rasterFormat As String, ByVal workspace As IWorkspace, ByVal name As String) As IRasterDataset
@@ -96,22 +170,58 @@ Namespace ESRI.ArcGIS.GeoAnalyst
         Sub ExportToFloat(ByVal raster As IRaster, ByVal fileName As String)
     End Interface
     Public Class RasterConversionOp
+        Inherits AnalysisEnvironment
+        Implements IConversionOp
+
+        ''' <summary>Polygons to a raster on the environment's cells: each cell whose centre lies in a polygon gets that feature's ID.</summary>
+        Public Function ToRasterDataset(ByVal geoDataset As IGeoDataset, ByVal rasterFormat As String, ByVal workspace As IWorkspace, ByVal name As String) As IRasterDataset Implements IConversionOp.ToRasterDataset
+            Dim features As StandInTable = DirectCast(geoDataset, StandInTable)
+            Dim grid As StandInRaster = StandInRaster.Blank(Extent, CellSize, True)
+            Dim shapes = features.Data.Rows.Cast(Of Data.DataRow)().Select(Function(r) New With {.Id = CInt(r(0)), .Shape = DirectCast(r(1), NetTopologySuite.Geometries.Geometry)}).ToList()
+            For row As Integer = 0 To grid.Rows - 1
+                For col As Integer = 0 To grid.Cols - 1
+                    Dim centre As New NetTopologySuite.Geometries.Point(grid.CentreX(col), grid.CentreY(row))
+                    Dim hit = shapes.FirstOrDefault(Function(s) s.Shape.Covers(centre))
+                    If hit IsNot Nothing Then grid.Values(row, col) = hit.Id
+                Next
+            Next
+            Return grid.SaveAs(workspace.PathName, name)
+        End Function
     End Class
     Public Interface INumberRemap
         Sub MapValue(ByVal fromValue As Double, ByVal toValue As Integer)
     End Interface
     Public Class NumberRemap
+        Implements INumberRemap
+        Friend ReadOnly Map As New Dictionary(Of Double, Integer)
+        Public Sub MapValue(ByVal fromValue As Double, ByVal toValue As Integer) Implements INumberRemap.MapValue
+            Map(fromValue) = toValue
+        End Sub
     End Class
     Public Interface IReclassOp
         Function ReclassByRemap(ByVal geoDataset As IGeoDataset, ByVal remap As INumberRemap, ByVal noDataToZero As Boolean) As IGeoDataset
     End Interface
     Public Class RasterReclassOp
+        Inherits AnalysisEnvironment
+        Implements IReclassOp
+        ''' <summary>Each cell's value through the remap; values the remap does not name become NoData.</summary>
+        Public Function ReclassByRemap(ByVal geoDataset As IGeoDataset, ByVal remap As INumberRemap, ByVal noDataToZero As Boolean) As IGeoDataset Implements IReclassOp.ReclassByRemap
+            Dim map = DirectCast(remap, NumberRemap).Map
+            Return DirectCast(geoDataset, StandInRaster).Apply(Function(v) If(map.ContainsKey(v), map(v), StandInRaster.NoData), True)
+        End Function
     End Class
     Public Interface IGridTableOp
         Function Update(ByVal rasterDataset As IRasterDataset, ByVal filter As IQueryFilter, ByVal Recycling As Boolean) As ICursor
         Sub AddField(ByVal rasterDataset As IRasterDataset, ByVal field As IField)
     End Interface
     Public Class GridTableOp
+        Implements IGridTableOp
+        Public Function Update(ByVal rasterDataset As IRasterDataset, ByVal filter As IQueryFilter, ByVal Recycling As Boolean) As ICursor Implements IGridTableOp.Update
+            Return DirectCast(rasterDataset, StandInRaster).Vat.SearchRows(filter, Recycling)
+        End Function
+        Public Sub AddField(ByVal rasterDataset As IRasterDataset, ByVal field As IField) Implements IGridTableOp.AddField
+            DirectCast(rasterDataset, StandInRaster).Vat.AddField(field)
+        End Sub
     End Class
     Public Interface IFeatureClassDescriptor
         Sub Create(ByVal featureClass As IFeatureClass, ByVal filter As IQueryFilter, ByVal fieldName As String)
@@ -126,17 +236,39 @@ Namespace ESRI.ArcGIS.SpatialAnalyst
         Function RegionGroup(ByVal geoDataset As IGeoDataset, ByVal useEightConnectedness As Boolean, ByVal withinZones As Boolean, ByVal addLink As Boolean) As IGeoDataset
     End Interface
     Public Class RasterGeneralizeOp
+        Inherits AnalysisEnvironment
+        Implements IGeneralizeOp
+        Public Function RegionGroup(ByVal geoDataset As IGeoDataset, ByVal useEightConnectedness As Boolean, ByVal withinZones As Boolean, ByVal addLink As Boolean) As IGeoDataset Implements IGeneralizeOp.RegionGroup
+            Return DirectCast(geoDataset, StandInRaster).RegionGroup(useEightConnectedness)
+        End Function
     End Class
     Public Interface IZonalOp
         Function ZonalGeometryAsTable(ByVal zoneDataset As IGeoDataset) As ITable
         Function ZonalStatisticsAsTable(ByVal zoneDataset As IGeoDataset, ByVal valueRaster As IRaster, ByVal ignoreNoData As Boolean) As ITable
     End Interface
     Public Class RasterZonalOp
+        Inherits AnalysisEnvironment
+        Implements IZonalOp
+        ''' <summary>One row per zone, its ID the zone value: Value, Area and Perimeter in map units.</summary>
+        Public Function ZonalGeometryAsTable(ByVal zoneDataset As IGeoDataset) As ITable Implements IZonalOp.ZonalGeometryAsTable
+            Return DirectCast(zoneDataset, StandInRaster).ZonalGeometry()
+        End Function
+        Public Function ZonalStatisticsAsTable(ByVal zoneDataset As IGeoDataset, ByVal valueRaster As IRaster, ByVal ignoreNoData As Boolean) As ITable Implements IZonalOp.ZonalStatisticsAsTable
+            Throw New NotImplementedException("RasterZonalOp.ZonalStatisticsAsTable")
+        End Function
     End Class
     Public Interface IExtractionOp
         Function Raster(ByVal inRaster As IRaster, ByVal maskDataset As IGeoDataset) As IGeoDataset
     End Interface
     Public Class RasterExtractionOp
+        Inherits AnalysisEnvironment
+        Implements IExtractionOp
+        ''' <summary>Extract by mask: the cells whose centre falls on a NoData (or no) cell of the mask become NoData.</summary>
+        Public Function Raster(ByVal inRaster As IRaster, ByVal maskDataset As IGeoDataset) As IGeoDataset Implements IExtractionOp.Raster
+            Dim source As StandInRaster = DirectCast(inRaster, StandInRaster)
+            Dim mask As StandInRaster = DirectCast(maskDataset, StandInRaster)
+            Return source.Apply(Function(v, x, y) If(Double.IsNaN(mask.ValueAt(x, y)), StandInRaster.NoData, v), source.IsInteger)
+        End Function
     End Class
     Public Interface ILocalOp
         Function Combine(ByVal rasters As Object) As IGeoDataset
@@ -152,6 +284,7 @@ End Namespace
 
 Namespace ESRI.ArcGIS.SpatialAnalystUI
     Public Class RasterSettings
+        Inherits AnalysisEnvironment
     End Class
 End Namespace
 
@@ -162,12 +295,35 @@ Namespace ESRI.ArcGIS.Display
         Sub CreateRamp(ByVal ok As Boolean)
         ReadOnly Property Color(ByVal index As Integer) As Object
     End Interface
+    ''' <summary>Random colours, as a plain holder: nothing is drawn.</summary>
     Public Class RandomColorRamp
+        Implements IRandomColorRamp
+        Private m_random As New Random
+        Private m_size As Integer
+        Public WriteOnly Property Size() As Integer Implements IRandomColorRamp.Size
+            Set(ByVal value As Integer)
+                m_size = value
+            End Set
+        End Property
+        Public WriteOnly Property Seed() As Integer Implements IRandomColorRamp.Seed
+            Set(ByVal value As Integer)
+                m_random = New Random(value)
+            End Set
+        End Property
+        Public Sub CreateRamp(ByVal ok As Boolean) Implements IRandomColorRamp.CreateRamp
+        End Sub
+        Public ReadOnly Property Color(ByVal index As Integer) As Object Implements IRandomColorRamp.Color
+            Get
+                Return Drawing.Color.FromArgb(m_random.Next(256), m_random.Next(256), m_random.Next(256))
+            End Get
+        End Property
     End Class
     Public Interface ISimpleFillSymbol
         WriteOnly Property Color() As Object
     End Interface
     Public Class SimpleFillSymbol
+        Implements ISimpleFillSymbol
+        Public Property Color() As Object Implements ISimpleFillSymbol.Color
     End Class
 End Namespace
 

@@ -14,7 +14,7 @@ Namespace ArcObjectsStandIn
 
     ''' <summary>A folder seen as a workspace of shapefiles and dBASE tables.</summary>
     Public Class FolderWorkspace
-        Implements IWorkspace, IFeatureWorkspace, IDataset
+        Implements IWorkspace, IFeatureWorkspace, ESRI.ArcGIS.DataSourcesRaster.IRasterWorkspace, IDataset
         Private ReadOnly m_path As String
 
         Public Sub New(ByVal folder As String)
@@ -47,6 +47,10 @@ Namespace ArcObjectsStandIn
         End Function
         Public Function CreateFeatureClass(ByVal name As String, ByVal fields As IFields, ByVal CLSID As Object, ByVal EXTCLSID As Object, ByVal featureType As esriFeatureType, ByVal shapeFieldName As String, ByVal ConfigKeyword As String) As IFeatureClass Implements IFeatureWorkspace.CreateFeatureClass
             Return StandInTable.Create(FilePath(name, ".shp"), fields)
+        End Function
+
+        Public Function OpenRasterDataset(ByVal name As String) As IRasterDataset Implements ESRI.ArcGIS.DataSourcesRaster.IRasterWorkspace.OpenRasterDataset
+            Return StandInRaster.Open(Path.Combine(m_path, name))
         End Function
 
         Public ReadOnly Property Name() As String Implements IDataset.Name, IDataset.BrowseName
@@ -347,9 +351,21 @@ Namespace ArcObjectsStandIn
         End Property
         Public ReadOnly Property FullName() As Object Implements IDataset.FullName
             Get
-                Throw New NotImplementedException("StandInTable.FullName")
+                Return New FeatureClassName With {.Name = Name, .WorkspaceName = New WorkspaceName With {.PathName = Path.GetDirectoryName(m_file)}}
             End Get
         End Property
+
+        ''' <summary>Adds a row with the given object ID and attribute values, and saves the table.</summary>
+        Friend Sub AddRow(ByVal oid As Integer, ByVal values As Object())
+            Dim row As DataRow = Data.NewRow()
+            row(0) = oid
+            For i As Integer = 0 To values.Length - 1
+                row(Data.Columns.Count - values.Length + i) = values(i)
+            Next
+            Data.Rows.Add(row)
+            m_nextOID = Math.Max(m_nextOID, oid + 1)
+            Save()
+        End Sub
         Public ReadOnly Property CanCopy() As Boolean Implements IDataset.CanCopy, IDataset.CanDelete
             Get
                 Return True

@@ -120,6 +120,16 @@ Namespace ESRI.ArcGIS.GeoDatabaseUI
         End Function
     End Class
 
+    ''' <summary>Writes the selected features of a shapefile to a new shapefile.</summary>
     Public Class ExportOperation
+        Implements IExportOperation
+        Public Sub ExportFeatureClass(ByVal inputName As IDatasetName, ByVal queryFilter As IQueryFilter, ByVal selectionSet As ISelectionSet, ByVal outGeometryDef As Object, ByVal outputName As Object, ByVal hWnd As Integer) Implements IExportOperation.ExportFeatureClass
+            Dim source As StandInTable = StandInTable.Open(IO.Path.Combine(inputName.WorkspaceName.PathName, inputName.Name & ".shp"))
+            Dim target As StandInTable = StandInTable.Create(IO.Path.Combine(outputName.WorkspaceName.PathName, outputName.Name & ".shp"), source.Fields)
+            Dim ids As New HashSet(Of Integer)(DirectCast(selectionSet, StandInSelectionSet).OIDs)
+            For Each row As Data.DataRow In source.SelectRows(queryFilter)
+                If ids.Contains(CInt(row(0))) Then target.AddRow(target.Data.Rows.Count, row.ItemArray.Skip(1).ToArray())
+            Next
+        End Sub
     End Class
 End Namespace

@@ -1,0 +1,80 @@
+' The jobs of the Patch Grid menu, each run as its menu item runs it (Create Patch from behind the
+' Spatial Analyst licence check, through RunClumper).
+Imports System.IO
+Imports ESRI.ArcGIS.Carto
+Imports NetTopologySuite.IO.Esri.Dbf.Fields
+
+Public Class PatchGridTests
+
+    ''' <summary>An ESRI ASCII grid of 10 m cells with its lower left corner at 0,0; -9999 is NoData.</summary>
+    Private Shared Function WriteGrid(ByVal file As String, ParamArray rows As String()) As String
+        IO.File.WriteAllText(file, "ncols " & rows(0).Split(" "c).Length & vbLf & "nrows " & rows.Length & vbLf & "xllcorner 0" & vbLf & "yllcorner 0" & vbLf &
+                                   "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf & String.Join(vbLf, rows) & vbLf)
+        Return file
+    End Function
+
+    ''' <summary>The cell values of a saved grid, a row a string.</summary>
+    Private Shared Function GridRows(ByVal folder As String) As String()
+        Return File.ReadAllLines(Path.Combine(folder, "grid.asc")).Skip(6).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ClipKeepsTheCellsInsideThePolygons()
+        Dim folder As String = TempFolder()
+        Dim grid As String = WriteGrid(Path.Combine(folder, "land.asc"), "1 1 2 2", "1 1 2 2", "3 3 3 3", "3 3 3 3")
+        Dim polygons As String = WriteShapefile(Path.Combine(folder, "clip.shp"), {New DbfNumericInt32Field("ID")}, {Square(10, 10, 20), 1})
+        Dim host As HostApplication = HostWith(grid, polygons)
+
+        Using answers As New Dialogs(Dialogs.Type("land"), Dialogs.Type("clip"), Dialogs.Type(Path.Combine(folder, "clipped"), "Save"))
+            host.CreateCommand("PatchGrid.GridClipCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+
+        Dim output As String = DirectCast(DirectCast(host.Document, MxDocument).FocusMap.Layer(0), IRasterLayer).FilePath
+        Assert.StartsWith(Path.Combine(folder, "clipped"), output)
+        Assert.Equal({"-9999 -9999 -9999 -9999", "-9999 1 2 -9999", "-9999 3 3 -9999", "-9999 -9999 -9999 -9999"}, GridRows(output))
+        Assert.Equal(New Object() {1, 2, 3}, ReadColumn(Path.Combine(output, "vat.dbf"), "Value").ToArray())
+        Assert.Equal(New Object() {1, 1, 2}, ReadColumn(Path.Combine(output, "vat.dbf"), "Count").ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub LicensedCommandsStopAtTheSpatialAnalystLicenceCheck()
+        Dim grid As String = WriteGrid(Path.Combine(TempFolder(), "land.asc"), "1 2", "2 1")
+        For Each progId As String In {"PatchGrid.CreatePatchCommand", "PatchGrid.GridIntersectCommand", "PatchGrid.GridRegionalStatsCommand"}
+            Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Click("OK"), Dialogs.Click("OK"))
+                HostWith(grid).CreateCommand(progId).OnClick()
+                Assert.Contains(answers.Seen, Function(text) text.Contains("Check Spatial Analyst License Error"))
+            End Using
+        Next
+    End Sub
+
+    Private Shared Function Clump(ByVal eight As Boolean, ParamArray rows As String()) As String
+        Dim folder As String = TempFolder()
+        Dim host As HostApplication = HostWith(WriteGrid(Path.Combine(folder, "land.asc"), rows))
+        Dim command As PatchGrid.CreatePatchCommand = host.CreateCommand("PatchGrid.CreatePatchCommand")
+        command.RunClumper(DirectCast(host.Document, MxDocument).FocusMap.Layer(0), "Value", eight, folder)
+        Dim patches As IRasterLayer = DirectCast(host.Document, MxDocument).FocusMap.Layer(0)
+        Assert.Equal("land by OldValue", patches.Name)
+        Return Path.Combine(patches.FilePath, "vat.dbf")
+    End Function
+
+    <Fact>
+    Public Sub CreatePatchGroupsCellsIntoPatchesWithinClasses()
+        Dim vat As String = Clump(False, "1 1 2 1 1", "1 1 2 1 1", "2 2 2 2 2")
+
+        Assert.Equal(New Object() {1, 2, 3}, ReadColumn(vat, "Value").ToArray())
+        Assert.Equal(New Object() {1, 2, 1}, ReadColumn(vat, "OldValue").ToArray())
+        Assert.Equal({400.0, 700.0, 400.0}, ReadColumn(vat, "Area").Select(Function(v) CDbl(v)))
+        Assert.Equal({80.0, 160.0, 80.0}, ReadColumn(vat, "Perimeter").Select(Function(v) CDbl(v)))
+    End Sub
+
+    <Fact>
+    Public Sub CreatePatchWithEightNeighboursJoinsBlocksTouchingAtACorner()
+        Dim rows As String() = {"1 1 2 2", "1 1 2 2", "2 2 1 1", "2 2 1 1"}
+        Assert.Equal(4, ReadColumn(Clump(False, rows), "Value").Count)
+        Dim vat As String = Clump(True, rows)
+        Assert.Equal(New Object() {1, 2}, ReadColumn(vat, "OldValue").ToArray())
+        Assert.Equal({800.0, 800.0}, ReadColumn(vat, "Area").Select(Function(v) CDbl(v)))
+    End Sub
+
+End Class
