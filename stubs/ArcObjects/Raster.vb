@@ -274,6 +274,11 @@ Namespace ESRI.ArcGIS.SpatialAnalyst
         Function Combine(ByVal rasters As Object) As IGeoDataset
     End Interface
     Public Class RasterLocalOp
+        Inherits AnalysisEnvironment
+        Implements ILocalOp
+        Public Function Combine(ByVal rasters As Object) As IGeoDataset Implements ILocalOp.Combine
+            Return StandInRaster.Combine(DirectCast(rasters, StandInRaster).Bands)
+        End Function
     End Class
     Public Interface IConditionalOp
         Function Con(ByVal conditionalRaster As IRaster, ByVal trueRaster As IRaster) As IGeoDataset

@@ -238,9 +238,41 @@ Namespace ArcObjectsStandIn
                 Return Me
             End Get
         End Property
+        ''' <summary>The datasets appended as further bands, for Combine.</summary>
+        Public ReadOnly Bands As New List(Of StandInRaster)
         Public Sub AppendBands(ByVal bands As Object) Implements IRasterBandCollection.AppendBands
-            Throw New NotImplementedException("IRasterBandCollection.AppendBands")
+            Me.Bands.Add(DirectCast(bands, StandInRaster))
         End Sub
+
+        ''' <summary>
+        ''' One value (1.. in scan order) per distinct combination of the inputs' values on the first
+        ''' input's cells, NoData where any input has none; the table has a column per input.
+        ''' </summary>
+        Public Shared Function Combine(ByVal inputs As List(Of StandInRaster)) As StandInRaster
+            Dim first As StandInRaster = inputs(0)
+            Dim combinations As New List(Of String)
+            Dim r As StandInRaster = first.Apply(Function(v, x, y)
+                                                     Dim key As Double() = inputs.Select(Function(i) i.ValueAt(x, y)).ToArray()
+                                                     If key.Any(AddressOf Double.IsNaN) Then Return NoData
+                                                     Dim text As String = String.Join(" ", key)
+                                                     If Not combinations.Contains(text) Then combinations.Add(text)
+                                                     Return combinations.IndexOf(text) + 1
+                                                 End Function, True)
+            For Each input As StandInRaster In inputs
+                r.Vat.AddField(New Field With {.Name = input.Name, .Type = esriFieldType.esriFieldTypeInteger})
+            Next
+            Dim cursor As ICursor = r.Vat.SearchRows(Nothing, False)
+            Dim row As IRow = cursor.NextRow()
+            While row IsNot Nothing
+                Dim values As String() = combinations(CInt(row.Value(1)) - 1).Split(" "c)
+                For i As Integer = 0 To inputs.Count - 1
+                    row.Value(3 + i) = CInt(CDbl(values(i)))
+                Next
+                cursor.UpdateRow(row)
+                row = cursor.NextRow()
+            End While
+            Return r
+        End Function
         Public ReadOnly Property RasterDataset() As IRasterDataset Implements IRasterBand.RasterDataset
             Get
                 Return Me
