@@ -95,6 +95,15 @@ Public Class Dialogs
         m_timer.Start()
     End Sub
 
+    ''' <summary>For a form the job shows without waiting for it: runs the message loop until every answer is used (or a minute has passed).</summary>
+    Public Sub WaitForAnswers()
+        Dim until As DateTime = DateTime.Now.AddMinutes(1)
+        While m_answers.Count > 0 AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
     Public ReadOnly Property Unanswered() As Integer
         Get
             Return m_answers.Count

@@ -77,4 +77,47 @@ Public Class PatchGridTests
         Assert.Equal({800.0, 800.0}, ReadColumn(vat, "Area").Select(Function(v) CDbl(v)))
     End Sub
 
+    <Fact>
+    Public Sub FragstatsStatisticsGoIntoOneRowPerClassAndOneForTheLandscape()
+        Dim folder As String = TempFolder()
+        Dim host As HostApplication = HostWith(WriteGrid(Path.Combine(folder, "land.asc"), "1 1 2 2", "1 1 2 2", "1 1 2 2", "1 1 2 2"))
+        Dim table As String = Path.Combine(folder, "frag.dbf")
+
+        Using answers As New Dialogs(Dialogs.Fill(Of PatchGrid.GridSpatialStatsForm)(Sub(f)
+                                                                                         f.lstLayers.SelectedItem = "land"
+                                                                                         f.cboClass.SelectedItem = "Value"
+                                                                                         f.chkLandscape.Checked = True
+                                                                                         f.chkClass.Checked = True
+                                                                                         f.cmdSelectNone.PerformClick()
+                                                                                         For Each box In {f.chkClassArea, f.chkNumOfPatches, f.chkTotalEdge, f.chkMeanShapeIndex, f.chkShannonsDiversity, f.chkAdditionalClass}
+                                                                                             box.Checked = True
+                                                                                         Next
+                                                                                         f.txtOutputTableName.Text = table
+                                                                                         f.cmdOK.PerformClick()
+                                                                                         f.cmdCancel.PerformClick()
+                                                                                     End Sub),
+                                     Dialogs.Click("OK"))
+            host.CreateCommand("PatchGrid.GridSpatialStatisticsCommand").OnClick()
+            answers.WaitForAnswers()
+            Assert.Equal(0, answers.Unanswered)
+        End Using
+        CloseTableWindows()
+
+        ' Two 2 x 4 blocks of 10 m cells: 0.08 ha each; the edge between them is 40 m and the
+        ' landscape's border 160 m, all counted; a block's shape index is 0.25 * 120 / sqrt(800).
+        Assert.Equal(New Object() {"All", "1", "2"}, ReadColumn(table, "Class").ToArray())
+        Assert.Null(ReadColumn(table, "CA")(0))
+        Assert.All(ReadColumn(table, "CA").Skip(1), Sub(v) Assert.Equal(0.08, CDbl(v), 4))
+        Assert.Equal({2.0, 1.0, 1.0}, ReadColumn(table, "NUMP").Select(Function(v) CDbl(v)))
+        Assert.Equal({200.0, 120.0, 120.0}, ReadColumn(table, "TE").Select(Function(v) CDbl(v)))
+        Assert.All(ReadColumn(table, "MSI"), Sub(v) Assert.Equal(1.06, CDbl(v), 2))
+        Assert.Equal(Math.Log(2), CDbl(ReadColumn(table, "SDI")(0)), 2)
+        Assert.Null(ReadColumn(table, "ZLAND")(0))
+        Assert.All(ReadColumn(table, "ZLAND").Skip(1), Sub(v) Assert.Equal(50.0, CDbl(v), 4))
+    End Sub
+
+    Private Shared Sub CloseTableWindows()
+        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
+    End Sub
+
 End Class

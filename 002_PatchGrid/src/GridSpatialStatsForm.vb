@@ -465,6 +465,7 @@ Public Class GridSpatialStatsForm
             pTable = CommonGridProcesses.GetRasterTable(pRasLayerIn.Raster)
             If pTable Is Nothing Then
                 MsgBox("Unable to create a table from the raster layer.  Cannot continue to Run Grid Spatial Statistics", MsgBoxStyle.Exclamation, "Cannot find table")
+                Return False
             End If
             x = pTable.FindField(strClassField)
             If x = -1 Then
@@ -522,7 +523,7 @@ Public Class GridSpatialStatsForm
             End If
 
             'assign the fragstats file location
-            envCache.Add("fragstats", My.Application.Info.DirectoryPath & "\fragstat")
+            envCache.Add("fragstats", IO.Path.Combine(My.Application.Info.DirectoryPath, "fragstat"))
 
             'assign the weight file
             If CWEDFileName = "" Or cDiag = False Then
@@ -648,8 +649,8 @@ Public Class GridSpatialStatsForm
 
 
             ' Create command string for FRAGSTATS and run
-            'Chr(34) places quotes around the text in the dictionary
-            Dim cmdLine As String = Chr(34) & envCache.Item("fragstats") & Chr(34)
+            ' The program's path goes unquoted: Process.Start takes the file name as it is.
+            Dim cmdLine As String = envCache.Item("fragstats")
             ' The arguments carry no names, so their order here is the whole contract with the
             ' executable. Adding, dropping or reordering an envCache entry needs the matching
             ' change in this sequence.

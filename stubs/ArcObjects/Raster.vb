@@ -171,7 +171,20 @@ Namespace ESRI.ArcGIS.GeoAnalyst
     End Interface
     Public Class RasterConversionOp
         Inherits AnalysisEnvironment
-        Implements IConversionOp
+        Implements IConversionOp, IRasterExportOp
+
+        ''' <summary>Writes the raster as a float grid: name.flt (32-bit floats, top row first) and name.hdr, NoData -9999.</summary>
+        Public Sub ExportToFloat(ByVal raster As IRaster, ByVal fileName As String) Implements IRasterExportOp.ExportToFloat
+            Dim grid As StandInRaster = DirectCast(raster, StandInRaster)
+            Using writer As New IO.BinaryWriter(IO.File.Create(fileName))
+                For Each v As Double In grid.Values
+                    writer.Write(CSng(If(Double.IsNaN(v), -9999, v)))
+                Next
+            End Using
+            Dim invariant As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+            IO.File.WriteAllLines(IO.Path.ChangeExtension(fileName, ".hdr"), {"NCOLS " & grid.Cols, "NROWS " & grid.Rows, "XLLCORNER " & grid.XMin.ToString(invariant),
+                "YLLCORNER " & grid.YMin.ToString(invariant), "CELLSIZE " & grid.CellSize.ToString(invariant), "NODATA_VALUE -9999", "BYTEORDER LSBFIRST"})
+        End Sub
 
         ''' <summary>Polygons to a raster on the environment's cells: each cell whose centre lies in a polygon gets that feature's ID.</summary>
         Public Function ToRasterDataset(ByVal geoDataset As IGeoDataset, ByVal rasterFormat As String, ByVal workspace As IWorkspace, ByVal name As String) As IRasterDataset Implements IConversionOp.ToRasterDataset
