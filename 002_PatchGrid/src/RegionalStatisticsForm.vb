@@ -234,7 +234,7 @@ Public Class RegionalStatisticsForm
 
         Dim FRAGStats As New System.Collections.Generic.Dictionary(Of String, String)
         ' The executable is expected in the add-in's own folder.
-        FRAGStats.Add("fragstats", My.Application.Info.DirectoryPath & "\fragstat")
+        FRAGStats.Add("fragstats", IO.Path.Combine(My.Application.Info.DirectoryPath, "fragstat"))
 
         ' "$" fills the weight-file slot when CWED is off, no file is named, or the named file is
         ' missing. A missing file only gives a warning.
@@ -348,8 +348,8 @@ Public Class RegionalStatisticsForm
 
         Dim OutBuffer As String
         Dim Program As String
-        ' The program path is quoted so a folder with spaces stays one argument.
-        Program = Chr(34) & FRAGStats("fragstats") & Chr(34)
+        ' The program path goes unquoted: Process.Start takes the file name as it is.
+        Program = FRAGStats("fragstats")
         ' The argument list is positional, so this order is what the program relies on. The
         ' dictionary only holds values by name. Each line ends in CRLF only so the verbose message
         ' box shows one argument per line.
@@ -665,14 +665,14 @@ Public Class RegionalStatisticsForm
         ' With no table named, the output goes to the temp folder as Stats, then Stats_1, Stats_2
         ' and so on, using the first name whose .dbf does not exist.
         If strOutputTable = "" Then
-            answer = strTempDir & "\Stats"
+            answer = strTempDir & IO.Path.DirectorySeparatorChar & "Stats"
             Do While File.Exists(answer & ".dbf")
                 i2 = i2 + 1
-                answer = strTempDir & "\Stats_" & i2
+                answer = strTempDir & IO.Path.DirectorySeparatorChar & "Stats_" & i2
             Loop
             i2 = 0
             strDir = strTempDir
-            strName = Replace(answer, strDir & "\", "")
+            strName = Replace(answer, strDir & IO.Path.DirectorySeparatorChar, "")
 
             TableWorkspace = New ShapefileWorkspaceFactory
             fwksFeature = TableWorkspace.OpenFromFile(strDir, 0)
@@ -1053,7 +1053,7 @@ Public Class RegionalStatisticsForm
                                                 ' A "." entry marks a metric with no value and is
                                                 ' not passed to CDbl, which cannot parse it.
                                                 If currentClass = "." Then
-                                                    pRow2.Value(RunNameLoc) = VariantType.Null
+                                                    pRow2.Value(RunNameLoc) = System.DBNull.Value
                                                 Else
                                                     pRow2.Value(RunNameLoc) = CDbl(currentClass)
 
@@ -1100,7 +1100,7 @@ Public Class RegionalStatisticsForm
                                         End If
 
                                         pRow2.Store()
-                                        System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow2)
+                                        If System.Runtime.InteropServices.Marshal.IsComObject(pRow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow2)
                                         pRow2 = Nothing
                                     End If
                                 Loop
@@ -1281,7 +1281,7 @@ Public Class RegionalStatisticsForm
             pWorkspaceName.PathName = strDir
             Dim inumber As Integer
             inumber = 1
-            Do While File.Exists(pWorkspaceName.PathName & "\" & pDatasetName.Name & ".dbf")
+            Do While File.Exists(pWorkspaceName.PathName & IO.Path.DirectorySeparatorChar & pDatasetName.Name & ".dbf")
                 pDatasetName.Name = "Join" & CStr(inumber)
                 inumber = inumber + 1
             Loop
@@ -1576,7 +1576,7 @@ Public Class RegionalStatisticsForm
 
             ' An existing crosstab table is appended to. Missing columns are added and Run becomes
             ' the highest existing Run plus one, while a new table starts at Run 0.
-            If IO.File.Exists(TableDir & "\" & LongName & ".dbf") = False Then
+            If IO.File.Exists(TableDir & IO.Path.DirectorySeparatorChar & LongName & ".dbf") = False Then
 
                 pTableDevice = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
             Else
@@ -1768,7 +1768,7 @@ Public Class RegionalStatisticsForm
         Dim fwksFeature As IFeatureWorkspace
         fwksFeature = workspaceFactory.OpenFromFile(TableDir, 0)
 
-        If IO.File.Exists(TableDir & "\" & LongName & ".dbf") = False Then
+        If IO.File.Exists(TableDir & IO.Path.DirectorySeparatorChar & LongName & ".dbf") = False Then
 
             pTableDevice = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
         Else
