@@ -52,6 +52,11 @@ Public Module Helpers
         Return values
     End Function
 
+    ''' <summary>Closes the attribute table windows a job left open.</summary>
+    Public Sub CloseTableWindows()
+        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
+    End Sub
+
     ''' <summary>Runs the action with the user's application-data folder (ini file, sample data) moved to the folder.</summary>
     Public Sub InConfigHome(ByVal folder As String, ByVal action As Action)
         Dim configHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")

@@ -56,7 +56,7 @@ Public Class PatchAnalystTests
         End Using
 
         Assert.Equal({15.0, 15.0, 50.0}, ReadColumn(Path.ChangeExtension(file, ".dbf"), "NMEAN").Select(Function(v) CDbl(v)))
-        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
+        CloseTableWindows()
     End Sub
 
     <Fact>
@@ -269,10 +269,6 @@ Public Class PatchAnalystTests
     Private Shared Function Column(ByVal dbf As String, ByVal field As String) As Double()
         Return ReadColumn(dbf, field).Select(Function(v) CDbl(v)).ToArray()
     End Function
-
-    Private Shared Sub CloseTableWindows()
-        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
-    End Sub
 
     <Fact>
     Public Sub SpatialStatisticsWritesOneRowPerClass()

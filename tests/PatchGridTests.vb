@@ -116,8 +116,4 @@ Public Class PatchGridTests
         Assert.All(ReadColumn(table, "ZLAND").Skip(1), Sub(v) Assert.Equal(50.0, CDbl(v), 4))
     End Sub
 
-    Private Shared Sub CloseTableWindows()
-        Application.OpenForms.Cast(Of Form).Where(Function(f) TypeOf f Is ESRI.ArcGIS.ArcMapUI.TableWindow).ToList().ForEach(Sub(f) f.Close())
-    End Sub
-
 End Class
