@@ -87,11 +87,9 @@ Namespace ArcObjectsStandIn
             fields.AddField(New Field With {.Name = "Count", .Type = esriFieldType.esriFieldTypeInteger})
             Dim table As StandInTable = StandInTable.Create(file, fields)
             For Each group In Cells().Where(Function(v) Not Double.IsNaN(v)).GroupBy(Function(v) v).OrderBy(Function(g) g.Key)
-                Dim row As IRow = table.CreateRow()
-                row.Value(1) = CInt(group.Key)
-                row.Value(2) = group.Count()
-                table.StoreRow(row)
+                table.AddRow(table.Data.Rows.Count, {CInt(group.Key), group.Count()})
             Next
+            table.Save()
             Return table
         End Function
 
@@ -129,10 +127,15 @@ Namespace ArcObjectsStandIn
                     r.Values(row, col) = f(Values(row, col), CentreX(col), CentreY(row))
                 Next
             Next
-            Return r.SaveAs(TempFolder(), "r" & Guid.NewGuid().ToString("N").Substring(0, 8))
+            Return r.SaveAs(TempFolder(), TempName("r"))
         End Function
         Public Function Apply(ByVal f As Func(Of Double, Double), ByVal asInteger As Boolean) As StandInRaster
             Return Apply(Function(v, x, y) If(Double.IsNaN(v), NoData, f(v)), asInteger)
+        End Function
+
+        ''' <summary>A short unique name for a dataset in the temporary folder.</summary>
+        Private Shared Function TempName(ByVal prefix As String) As String
+            Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
         End Function
 
         Private Shared Function TempFolder() As String
@@ -187,7 +190,7 @@ Namespace ArcObjectsStandIn
                     End While
                 Next
             Next
-            r = r.SaveAs(TempFolder(), "g" & Guid.NewGuid().ToString("N").Substring(0, 8))
+            r = r.SaveAs(TempFolder(), TempName("g"))
             r.Vat.AddField(New Field With {.Name = "Link", .Type = esriFieldType.esriFieldTypeInteger})
             Dim cursor As ICursor = r.Vat.SearchRows(Nothing, False)
             Dim vatRow As IRow = cursor.NextRow()
@@ -226,10 +229,11 @@ Namespace ArcObjectsStandIn
                     Next
                 Next
             Next
-            Dim table As StandInTable = StandInTable.Create(Path.Combine(TempFolder(), "z" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".dbf"), fields)
+            Dim table As StandInTable = StandInTable.Create(Path.Combine(TempFolder(), TempName("z") & ".dbf"), fields)
             For Each zone As Integer In area.Keys
                 table.AddRow(zone, {zone, area(zone), perimeter(zone)})
             Next
+            table.Save()
             Return table
         End Function
 

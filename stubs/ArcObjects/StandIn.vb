@@ -355,7 +355,7 @@ Namespace ArcObjectsStandIn
             End Get
         End Property
 
-        ''' <summary>Adds a row with the given object ID and attribute values, and saves the table.</summary>
+        ''' <summary>Adds a row with the given object ID and attribute values; Save writes it.</summary>
         Friend Sub AddRow(ByVal oid As Integer, ByVal values As Object())
             Dim row As DataRow = Data.NewRow()
             row(0) = oid
@@ -364,7 +364,6 @@ Namespace ArcObjectsStandIn
             Next
             Data.Rows.Add(row)
             m_nextOID = Math.Max(m_nextOID, oid + 1)
-            Save()
         End Sub
         Public ReadOnly Property CanCopy() As Boolean Implements IDataset.CanCopy, IDataset.CanDelete
             Get
@@ -492,21 +491,25 @@ Namespace ArcObjectsStandIn
     ''' <summary>A set of object IDs of one table.</summary>
     Public Class StandInSelectionSet
         Implements ISelectionSet2
-        Private ReadOnly m_table As StandInTable
+        Friend ReadOnly Table As StandInTable
         Friend ReadOnly OIDs As List(Of Integer)
 
         Friend Sub New(ByVal table As StandInTable, ByVal oids As List(Of Integer))
-            m_table = table
+            Me.Table = table
             Me.OIDs = oids
         End Sub
+        ''' <summary>The selected rows the filter's where clause picks.</summary>
+        Friend Function Rows(ByVal filter As IQueryFilter) As DataRow()
+            Dim ids As New HashSet(Of Integer)(OIDs)
+            Return Table.SelectRows(filter).Where(Function(r) ids.Contains(CInt(r(0)))).ToArray()
+        End Function
         Public ReadOnly Property Count() As Integer Implements ISelectionSet.Count
             Get
                 Return OIDs.Count
             End Get
         End Property
         Public Sub Search(ByVal filter As IQueryFilter, ByVal Recycling As Boolean, ByRef Cursor As ICursor) Implements ISelectionSet.Search, ISelectionSet2.Update
-            Dim ids As New HashSet(Of Integer)(OIDs)
-            Cursor = New StandInCursor(m_table, m_table.SelectRows(filter).Where(Function(r) ids.Contains(CInt(r(0)))).ToArray())
+            Cursor = New StandInCursor(Table, Rows(filter))
         End Sub
     End Class
 

@@ -101,12 +101,15 @@ Namespace ESRI.ArcGIS.GeoDatabaseUI
             Dim index As Integer = m_cursor.FindField(m_field)
             If index < 0 Then Throw New Runtime.InteropServices.COMException("Field not found: " & m_field)
             Dim row As StandInRow = m_cursor.NextRow()
+            If row Is Nothing Then Return m_cursor
+            ' One scratch table of the row's attribute columns, with the expression as a computed column.
+            Dim scratch As New Data.DataTable
+            For Each column As Data.DataColumn In row.Source.Table.Columns
+                If column.DataType IsNot GetType(Object) Then scratch.Columns.Add(column.ColumnName, column.DataType)
+            Next
+            Dim result As Data.DataColumn = scratch.Columns.Add("__result", GetType(Object), m_expression.Replace("""", "'"))
             While row IsNot Nothing
-                Dim scratch As New Data.DataTable
-                For Each column As Data.DataColumn In row.Source.Table.Columns
-                    If column.DataType IsNot GetType(Object) Then scratch.Columns.Add(column.ColumnName, column.DataType)
-                Next
-                Dim result As Data.DataColumn = scratch.Columns.Add("__result", GetType(Object), m_expression.Replace("""", "'"))
+                scratch.Rows.Clear()
                 Dim values As Data.DataRow = scratch.NewRow()
                 For Each column As Data.DataColumn In scratch.Columns
                     If column IsNot result Then values(column.ColumnName) = row.Value(row.Source.Table.Columns.IndexOf(column.ColumnName))
@@ -120,16 +123,16 @@ Namespace ESRI.ArcGIS.GeoDatabaseUI
         End Function
     End Class
 
-    ''' <summary>Writes the selected features of a shapefile to a new shapefile.</summary>
+    ''' <summary>Writes the selected features of a shapefile (the selection set's own table) to a new shapefile.</summary>
     Public Class ExportOperation
         Implements IExportOperation
         Public Sub ExportFeatureClass(ByVal inputName As IDatasetName, ByVal queryFilter As IQueryFilter, ByVal selectionSet As ISelectionSet, ByVal outGeometryDef As Object, ByVal outputName As Object, ByVal hWnd As Integer) Implements IExportOperation.ExportFeatureClass
-            Dim source As StandInTable = StandInTable.Open(IO.Path.Combine(inputName.WorkspaceName.PathName, inputName.Name & ".shp"))
-            Dim target As StandInTable = StandInTable.Create(IO.Path.Combine(outputName.WorkspaceName.PathName, outputName.Name & ".shp"), source.Fields)
-            Dim ids As New HashSet(Of Integer)(DirectCast(selectionSet, StandInSelectionSet).OIDs)
-            For Each row As Data.DataRow In source.SelectRows(queryFilter)
-                If ids.Contains(CInt(row(0))) Then target.AddRow(target.Data.Rows.Count, row.ItemArray.Skip(1).ToArray())
+            Dim selection As StandInSelectionSet = DirectCast(selectionSet, StandInSelectionSet)
+            Dim target As StandInTable = StandInTable.Create(IO.Path.Combine(outputName.WorkspaceName.PathName, outputName.Name & ".shp"), selection.Table.Fields)
+            For Each row As Data.DataRow In selection.Rows(queryFilter)
+                target.AddRow(target.Data.Rows.Count, row.ItemArray.Skip(1).ToArray())
             Next
+            target.Save()
         End Sub
     End Class
 End Namespace
