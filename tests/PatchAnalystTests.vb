@@ -35,9 +35,10 @@ Public Class PatchAnalystTests
         End Using
 
         Dim dbf As String = Path.ChangeExtension(file, ".dbf")
-        Assert.Equal(New Object() {8, Nothing, 5}, ReadColumn(dbf, "SB").ToArray())
-        Assert.Equal(New Object() {1, 10, Nothing}, ReadColumn(dbf, "BW").ToArray())
-        Assert.Equal(New Object() {1, Nothing, 5}, ReadColumn(dbf, "PO").ToArray())
+        ' A species a string lacks reads 0: a dBASE number holds no null.
+        Assert.Equal(New Object() {8, 0, 5}, ReadColumn(dbf, "SB").ToArray())
+        Assert.Equal(New Object() {1, 10, 0}, ReadColumn(dbf, "BW").ToArray())
+        Assert.Equal(New Object() {1, 0, 5}, ReadColumn(dbf, "PO").ToArray())
     End Sub
 
     <Fact>

@@ -105,15 +105,55 @@ Public Class PatchGridTests
 
         ' Two 2 x 4 blocks of 10 m cells: 0.08 ha each; the edge between them is 40 m and the
         ' landscape's border 160 m, all counted; a block's shape index is 0.25 * 120 / sqrt(800).
+        ' A metric a row has no value for reads 0: a dBASE number holds no null.
         Assert.Equal(New Object() {"All", "1", "2"}, ReadColumn(table, "Class").ToArray())
-        Assert.Null(ReadColumn(table, "CA")(0))
+        Assert.Equal(0.0, CDbl(ReadColumn(table, "CA")(0)))
         Assert.All(ReadColumn(table, "CA").Skip(1), Sub(v) Assert.Equal(0.08, CDbl(v), 4))
         Assert.Equal({2.0, 1.0, 1.0}, ReadColumn(table, "NUMP").Select(Function(v) CDbl(v)))
         Assert.Equal({200.0, 120.0, 120.0}, ReadColumn(table, "TE").Select(Function(v) CDbl(v)))
         Assert.All(ReadColumn(table, "MSI"), Sub(v) Assert.Equal(1.06, CDbl(v), 2))
         Assert.Equal(Math.Log(2), CDbl(ReadColumn(table, "SDI")(0)), 2)
-        Assert.Null(ReadColumn(table, "ZLAND")(0))
+        Assert.Equal(0.0, CDbl(ReadColumn(table, "ZLAND")(0)))
         Assert.All(ReadColumn(table, "ZLAND").Skip(1), Sub(v) Assert.Equal(50.0, CDbl(v), 4))
+    End Sub
+
+    <Fact>
+    Public Sub RegionalStatisticsRunFragstatsForEachRegionAndJoinTheResultsToTheRegions()
+        Dim folder As String = TempFolder()
+        Dim grid As String = WriteGrid(Path.Combine(folder, "land.asc"), "1 1 2 2", "1 1 2 2", "3 3 3 3", "3 3 3 3")
+        Dim regions As String = WriteShapefile(Path.Combine(folder, "regions.shp"), {New DbfNumericInt32Field("REGION")},
+                                               {Polygon({0, 0, 0, 40, 20, 40, 20, 0, 0, 0}), 1}, {Polygon({20, 0, 20, 40, 40, 40, 40, 0, 20, 0}), 2})
+        Dim host As HostApplication = HostWith(grid, regions)
+        Dim table As String = Path.Combine(folder, "regional.dbf")
+
+        ' The form as GridRegionalStatsCommand opens it behind the licence check.
+        Using answers As New Dialogs(), form As New PatchGrid.RegionalStatisticsForm With {.ArcMapHook = host}
+            form.Show()
+            form.cboClassLayer.Text = "land"
+            form.cboClass.Text = "Value"
+            form.cboRegionLayer.Text = "regions"
+            form.cboRegion.Text = "REGION"
+            form.chkLandscape.Checked = True
+            form.chkClass.Checked = True
+            form.chkCaptureResponseLayer.Checked = True
+            form.cboResponseLayer.Text = "land"
+            form.txtTableName.Text = table
+            form.cmdOk.PerformClick()
+            Assert.Empty(answers.Seen)
+        End Using
+        CloseTableWindows()
+
+        ' Each region holds two 2 x 2 blocks of classes: half of its 0.08 ha each, 80 m of edge each.
+        Assert.Equal(New Object() {1, 1, 1, 2, 2, 2}, ReadColumn(table, "REGION").ToArray())
+        Assert.Equal(New Object() {"All", "1", "3", "All", "2", "3"}, ReadColumn(table, "Class").ToArray())
+        Assert.Equal({0.0, 0.04, 0.04, 0.0, 0.04, 0.04}, ReadColumn(table, "CA").Select(Function(v) Math.Round(CDbl(v), 4)))
+        Assert.Equal({0.0, 45.0, 45.0, 0.0, 45.0, 45.0}, ReadColumn(table, "ClassHist").Select(Function(v) CDbl(v)))
+        Assert.Equal(New Object() {0, 2}, ReadColumn(Path.Combine(folder, "SStatsByRgns--HistogramTable.dbf"), "Class-3").ToArray())
+        Assert.Equal(New Object() {80, 0}, ReadColumn(Path.Combine(folder, "SStatsByRgns--TotalEdgeCrosstab.dbf"), "Class-1").ToArray())
+        Dim join As String = Path.Combine(folder, "Join.dbf")
+        Assert.Equal(New Object() {1, 2}, ReadColumn(join, "REGION").ToArray())
+        Assert.Equal({2.0, 2.5}, ReadColumn(join, "MEAN").Select(Function(v) CDbl(v)))
+        Assert.Equal("Regions analysis of land (Value) by regions", DirectCast(host.Document, MxDocument).FocusMap.Layer(0).Name)
     End Sub
 
 End Class

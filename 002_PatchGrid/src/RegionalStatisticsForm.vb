@@ -1558,11 +1558,11 @@ Public Class RegionalStatisticsForm
             Next i
             Dim TableDir As String
             ' The crosstab is written beside the output table, or to the temp folder when no table
-            ' was named. The folder is everything before the last backslash.
+            ' was named. The folder is everything before the last separator.
             If txtTableName.Text = "" Then
                 TableDir = IO.Path.GetTempPath()
             Else
-                TableDir = txtTableName.Text.Substring(0, InStrRev(txtTableName.Text, "\") - 1)
+                TableDir = txtTableName.Text.Substring(0, InStrRev(txtTableName.Text, IO.Path.DirectorySeparatorChar) - 1)
             End If
             LongName = TableName
 
@@ -1755,7 +1755,7 @@ Public Class RegionalStatisticsForm
         If txtTableName.Text = "" Then
             TableDir = IO.Path.GetTempPath()
         Else
-            TableDir = txtTableName.Text.Substring(0, InStrRev(txtTableName.Text, "\") - 1)
+            TableDir = txtTableName.Text.Substring(0, InStrRev(txtTableName.Text, IO.Path.DirectorySeparatorChar) - 1)
         End If
 
         LongName = TableName

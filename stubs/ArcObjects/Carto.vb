@@ -164,14 +164,15 @@ Namespace ESRI.ArcGIS.Carto
 
     ''' <summary>A layer over a feature class, with its own selection.</summary>
     Public Class FeatureLayer
-        Implements IFeatureLayer, IFeatureSelection, ITableFields, ITable, IDataset, IDataLayer, IGeoFeatureLayer
+        Implements IFeatureLayer, IFeatureSelection, ITableFields, ITable, IDataset, IDataLayer, IGeoFeatureLayer, IDisplayRelationshipClass
         Private m_featureClass As StandInTable
         Private m_selection As ISelectionSet
+        Private m_join As StandInRelationship
 
         Public Property Name() As String Implements ILayer.Name
         Public Property Visible() As Boolean = True Implements ILayer.Visible
 
-        Public Property FeatureClass() As IFeatureClass Implements IFeatureLayer.FeatureClass, IGeoFeatureLayer.DisplayFeatureClass
+        Public Property FeatureClass() As IFeatureClass Implements IFeatureLayer.FeatureClass
             Get
                 Return m_featureClass
             End Get
@@ -181,6 +182,15 @@ Namespace ESRI.ArcGIS.Carto
                 If Name Is Nothing Then Name = m_featureClass.Name
             End Set
         End Property
+        ''' <summary>The feature class with the joined table's fields, when a join is shown (every feature kept: a left outer join).</summary>
+        Public ReadOnly Property DisplayFeatureClass() As IFeatureClass Implements IGeoFeatureLayer.DisplayFeatureClass
+            Get
+                Return If(m_join Is Nothing, m_featureClass, m_join.Joined())
+            End Get
+        End Property
+        Public Sub DisplayRelationshipClass(ByVal relClass As IRelationshipClass, ByVal joinType As esriJoinType) Implements IDisplayRelationshipClass.DisplayRelationshipClass
+            m_join = relClass
+        End Sub
         Public Function Search(ByVal filter As IQueryFilter, ByVal Recycling As Boolean) As IFeatureCursor Implements IFeatureLayer.Search
             Return m_featureClass.Search(filter, Recycling)
         End Function

@@ -292,6 +292,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function Open(ByVal name As String, ByVal originClass As IObjectClass, ByVal originPrimaryKey As String, ByVal destinationClass As ITable, ByVal originForeignKey As String, ByVal forwardLabel As String, ByVal backwardLabel As String, ByVal cardinality As esriRelCardinality) As IRelationshipClass
     End Interface
     Public Class MemoryRelationshipClassFactory
+        Implements IMemoryRelationshipClassFactory
+        Public Function Open(ByVal name As String, ByVal originClass As IObjectClass, ByVal originPrimaryKey As String, ByVal destinationClass As ITable, ByVal originForeignKey As String, ByVal forwardLabel As String, ByVal backwardLabel As String, ByVal cardinality As esriRelCardinality) As IRelationshipClass Implements IMemoryRelationshipClassFactory.Open
+            Return New StandInRelationship With {.Origin = originClass, .OriginKey = originPrimaryKey, .Destination = destinationClass, .DestinationKey = originForeignKey}
+        End Function
     End Class
 
     Public Interface ISchemaLock

@@ -186,16 +186,23 @@ Namespace ESRI.ArcGIS.GeoAnalyst
                 "YLLCORNER " & grid.YMin.ToString(invariant), "CELLSIZE " & grid.CellSize.ToString(invariant), "NODATA_VALUE -9999", "BYTEORDER LSBFIRST"})
         End Sub
 
-        ''' <summary>Polygons to a raster on the environment's cells: each cell whose centre lies in a polygon gets that feature's ID.</summary>
+        ''' <summary>
+        ''' Polygons to a raster on the environment's cells (over the features' extent when none is
+        ''' set): each cell whose centre lies in a polygon gets that feature's ID, or for a descriptor
+        ''' its field value (a text value its place among the values, from 1).
+        ''' </summary>
         Public Function ToRasterDataset(ByVal geoDataset As IGeoDataset, ByVal rasterFormat As String, ByVal workspace As IWorkspace, ByVal name As String) As IRasterDataset Implements IConversionOp.ToRasterDataset
-            Dim features As StandInTable = DirectCast(geoDataset, StandInTable)
-            Dim grid As StandInRaster = StandInRaster.Blank(Extent, CellSize, True)
-            Dim shapes = features.Data.Rows.Cast(Of Data.DataRow)().Select(Function(r) New With {.Id = CInt(r(0)), .Shape = DirectCast(r(1), NetTopologySuite.Geometries.Geometry)}).ToList()
+            Dim zones As FeatureClassDescriptor = TryCast(geoDataset, FeatureClassDescriptor)
+            If zones Is Nothing Then
+                zones = New FeatureClassDescriptor
+                zones.Create(geoDataset, Nothing, "FID")
+            End If
+            Dim texts As List(Of Object) = zones.Zones.Select(Function(z) z.Value).Where(Function(v) Not IsNumeric(v)).Distinct().ToList()
+            Dim grid As StandInRaster = StandInRaster.Blank(If(Extent, zones.Extent), CellSize, True)
             For row As Integer = 0 To grid.Rows - 1
                 For col As Integer = 0 To grid.Cols - 1
-                    Dim centre As New NetTopologySuite.Geometries.Point(grid.CentreX(col), grid.CentreY(row))
-                    Dim hit = shapes.FirstOrDefault(Function(s) s.Shape.Covers(centre))
-                    If hit IsNot Nothing Then grid.Values(row, col) = hit.Id
+                    Dim zone As Object = zones.ZoneAt(grid.CentreX(col), grid.CentreY(row))
+                    If zone IsNot Nothing Then grid.Values(row, col) = If(IsNumeric(zone), CDbl(zone), texts.IndexOf(zone) + 1)
                 Next
             Next
             Return grid.SaveAs(workspace.PathName, name)
@@ -240,7 +247,41 @@ Namespace ESRI.ArcGIS.GeoAnalyst
         Sub Create(ByVal featureClass As IFeatureClass, ByVal filter As IQueryFilter, ByVal fieldName As String)
         Sub CreateFromSelectionSet(ByVal selectionSet As ISelectionSet, ByVal filter As IQueryFilter, ByVal fieldName As String)
     End Interface
+    ''' <summary>The features of a class or selection, each with the value of one field, as zones.</summary>
     Public Class FeatureClassDescriptor
+        Implements IFeatureClassDescriptor, IGeoDataset
+        Friend ReadOnly Zones As New List(Of KeyValuePair(Of NetTopologySuite.Geometries.Geometry, Object))
+        Friend Field As Field
+
+        Public Sub Create(ByVal featureClass As IFeatureClass, ByVal filter As IQueryFilter, ByVal fieldName As String) Implements IFeatureClassDescriptor.Create
+            Dim table As StandInTable = DirectCast(featureClass, StandInTable)
+            Fill(table, table.SelectRows(filter), fieldName)
+        End Sub
+        Public Sub CreateFromSelectionSet(ByVal selectionSet As ISelectionSet, ByVal filter As IQueryFilter, ByVal fieldName As String) Implements IFeatureClassDescriptor.CreateFromSelectionSet
+            Dim selection As StandInSelectionSet = DirectCast(selectionSet, StandInSelectionSet)
+            Fill(selection.Table, selection.Rows(filter), fieldName)
+        End Sub
+        Private Sub Fill(ByVal table As StandInTable, ByVal rows As Data.DataRow(), ByVal fieldName As String)
+            Dim index As Integer = table.FindField(fieldName)
+            Field = DirectCast(table.Fields.Field(index), Field)
+            Zones.Clear()
+            Zones.AddRange(rows.Select(Function(r) New KeyValuePair(Of NetTopologySuite.Geometries.Geometry, Object)(r(1), r(index))))
+        End Sub
+
+        ''' <summary>The value of the first zone covering the point; Nothing outside them all.</summary>
+        Friend Function ZoneAt(ByVal x As Double, ByVal y As Double) As Object
+            Dim centre As New NetTopologySuite.Geometries.Point(x, y)
+            Return Zones.FirstOrDefault(Function(z) z.Key.Covers(centre)).Value
+        End Function
+        Friend ReadOnly Property Extent() As Envelope
+            Get
+                Dim box As New NetTopologySuite.Geometries.Envelope
+                For Each zone In Zones
+                    box.ExpandToInclude(zone.Key.EnvelopeInternal)
+                Next
+                Return New Envelope With {.XMin = box.MinX, .YMin = box.MinY, .XMax = box.MaxX, .YMax = box.MaxY}
+            End Get
+        End Property
     End Class
 End Namespace
 
@@ -267,7 +308,7 @@ Namespace ESRI.ArcGIS.SpatialAnalyst
             Return DirectCast(zoneDataset, StandInRaster).ZonalGeometry()
         End Function
         Public Function ZonalStatisticsAsTable(ByVal zoneDataset As IGeoDataset, ByVal valueRaster As IRaster, ByVal ignoreNoData As Boolean) As ITable Implements IZonalOp.ZonalStatisticsAsTable
-            Throw New NotImplementedException("RasterZonalOp.ZonalStatisticsAsTable")
+            Return DirectCast(valueRaster, StandInRaster).ZonalStatistics(DirectCast(zoneDataset, ESRI.ArcGIS.GeoAnalyst.FeatureClassDescriptor))
         End Function
     End Class
     Public Interface IExtractionOp
@@ -297,6 +338,14 @@ Namespace ESRI.ArcGIS.SpatialAnalyst
         Function Con(ByVal conditionalRaster As IRaster, ByVal trueRaster As IRaster) As IGeoDataset
     End Interface
     Public Class RasterConditionalOp
+        Inherits AnalysisEnvironment
+        Implements IConditionalOp
+        ''' <summary>The true raster's value where the condition raster's cell is neither NoData nor 0; NoData elsewhere.</summary>
+        Public Function Con(ByVal conditionalRaster As IRaster, ByVal trueRaster As IRaster) As IGeoDataset Implements IConditionalOp.Con
+            Dim condition As StandInRaster = DirectCast(conditionalRaster, StandInRaster)
+            Dim source As StandInRaster = DirectCast(trueRaster, StandInRaster)
+            Return source.Apply(Function(v, x, y) If(Double.IsNaN(condition.ValueAt(x, y)) OrElse condition.ValueAt(x, y) = 0, StandInRaster.NoData, v), source.IsInteger)
+        End Function
     End Class
 End Namespace
 

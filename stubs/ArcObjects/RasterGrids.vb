@@ -134,11 +134,11 @@ Namespace ArcObjectsStandIn
         End Function
 
         ''' <summary>A short unique name for a dataset in the temporary folder.</summary>
-        Private Shared Function TempName(ByVal prefix As String) As String
+        Friend Shared Function TempName(ByVal prefix As String) As String
             Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
         End Function
 
-        Private Shared Function TempFolder() As String
+        Friend Shared Function TempFolder() As String
             Dim folder As String = Path.Combine(Path.GetTempPath(), "rasters")
             Directory.CreateDirectory(folder)
             Return folder
@@ -232,6 +232,39 @@ Namespace ArcObjectsStandIn
             Dim table As StandInTable = StandInTable.Create(Path.Combine(TempFolder(), TempName("z") & ".dbf"), fields)
             For Each zone As Integer In area.Keys
                 table.AddRow(zone, {zone, area(zone), perimeter(zone)})
+            Next
+            table.Save()
+            Return table
+        End Function
+
+        ''' <summary>
+        ''' One row per zone holding cells of this raster (a cell's zone is the first feature covering
+        ''' its centre): the zone's field value, then COUNT, AREA, MIN, MAX, RANGE, MEAN, STD, SUM,
+        ''' VARIETY, MAJORITY, MINORITY and MEDIAN (the upper middle value for an even count) of its
+        ''' cells' values, NoData cells left out.
+        ''' </summary>
+        Public Function ZonalStatistics(ByVal zones As FeatureClassDescriptor) As StandInTable
+            Dim fields As New Fields
+            fields.AddField(zones.Field.Clone())
+            For Each name As String In {"COUNT", "AREA", "MIN", "MAX", "RANGE", "MEAN", "STD", "SUM", "VARIETY", "MAJORITY", "MINORITY", "MEDIAN"}
+                fields.AddField(New Field With {.Name = name, .Type = esriFieldType.esriFieldTypeDouble})
+            Next
+            Dim cells As New Dictionary(Of Object, List(Of Double))
+            For row As Integer = 0 To Rows - 1
+                For col As Integer = 0 To Cols - 1
+                    Dim zone As Object = zones.ZoneAt(CentreX(col), CentreY(row))
+                    If Double.IsNaN(Values(row, col)) OrElse zone Is Nothing Then Continue For
+                    If Not cells.ContainsKey(zone) Then cells(zone) = New List(Of Double)
+                    cells(zone).Add(Values(row, col))
+                Next
+            Next
+            Dim table As StandInTable = StandInTable.Create(Path.Combine(TempFolder(), TempName("z") & ".dbf"), fields)
+            For Each zone In cells
+                Dim v As List(Of Double) = zone.Value.OrderBy(Function(x) x).ToList()
+                Dim byCount = v.GroupBy(Function(x) x).OrderBy(Function(g) g.Count()).ToList()
+                Dim mean As Double = v.Average()
+                table.AddRow(table.Data.Rows.Count, {zone.Key, v.Count, v.Count * CellSize * CellSize, v.First(), v.Last(), v.Last() - v.First(), mean,
+                    Math.Sqrt(v.Average(Function(x) (x - mean) ^ 2)), v.Sum(), byCount.Count, byCount.Last().Key, byCount.First().Key, v(v.Count \ 2)})
             Next
             table.Save()
             Return table

@@ -25,11 +25,23 @@ Namespace ArcObjectsStandIn
                 Return m_path
             End Get
         End Property
+        ''' <summary>The folder's shapefiles and dBASE tables, named only: their rows are not read.</summary>
         Public ReadOnly Property Datasets(ByVal datasetType As esriDatasetType) As IEnumDataset Implements IWorkspace.Datasets
             Get
-                Throw New NotImplementedException("IWorkspace.Datasets")
+                Dim tables = Directory.GetFiles(m_path, "*.dbf").Where(Function(f) Not File.Exists(Path.ChangeExtension(f, ".shp")))
+                Return New DatasetList(Directory.GetFiles(m_path, "*.shp").Concat(tables).Select(Function(f) New StandInTable(f, f.EndsWith(".shp"))))
             End Get
         End Property
+        Private Class DatasetList
+            Implements IEnumDataset
+            Private ReadOnly m_items As Queue(Of IDataset)
+            Sub New(ByVal items As IEnumerable(Of IDataset))
+                m_items = New Queue(Of IDataset)(items)
+            End Sub
+            Public Function [Next]() As IDataset Implements IEnumDataset.Next
+                Return If(m_items.Count = 0, Nothing, m_items.Dequeue())
+            End Function
+        End Class
 
         Private Function FilePath(ByVal name As String, ByVal extension As String) As String
             If Not Path.HasExtension(name) OrElse Not Path.GetExtension(name).Equals(extension, StringComparison.OrdinalIgnoreCase) Then name &= extension
@@ -95,8 +107,10 @@ Namespace ArcObjectsStandIn
         Friend ReadOnly Data As New DataTable
         Private m_file As String
         Private m_nextOID As Integer
+        Private Shared ReadOnly FileExtensions As String() = {".shp", ".shx", ".dbf", ".prj", ".cpg"}
 
-        Private Sub New(ByVal file As String, ByVal isFeatureClass As Boolean)
+        ''' <summary>The table of a file, with its ID (and shape) field only: Open and Create read or make the rest.</summary>
+        Friend Sub New(ByVal file As String, ByVal isFeatureClass As Boolean)
             m_file = Path.GetFullPath(file)
             AddColumn(New Field With {.Name = If(isFeatureClass, "FID", "OID"), .Type = esriFieldType.esriFieldTypeOID})
             If isFeatureClass Then AddColumn(New Field With {.Name = "Shape", .Type = esriFieldType.esriFieldTypeGeometry})
@@ -135,7 +149,7 @@ Namespace ArcObjectsStandIn
                 m_nextOID += 1
                 If shape IsNot Nothing Then row(1) = shape()
                 For i As Integer = 0 To dbfFields.Count - 1
-                    row(first + i) = If(dbfFields(i).Value, DBNull.Value)
+                    row(first + i) = If(dbfFields(i).Value, Data.Columns(first + i).DefaultValue)
                 Next
                 Data.Rows.Add(row)
             End While
@@ -156,8 +170,8 @@ Namespace ArcObjectsStandIn
 
         Private Shared Sub DeleteFiles(ByVal file As String)
             Dim stem As String = Path.ChangeExtension(file, Nothing)
-            For Each ext As String In {".shp", ".shx", ".dbf", ".prj", ".cpg"}
-                If Path.GetExtension(file).Equals(".dbf", StringComparison.OrdinalIgnoreCase) AndAlso ext <> ".dbf" Then Continue For
+            For Each ext As String In FileExtensions
+                If Path.GetExtension(file).Equals(".dbf", StringComparison.OrdinalIgnoreCase) AndAlso ext <> ".dbf" AndAlso ext <> ".cpg" Then Continue For
                 If IO.File.Exists(stem & ext) Then IO.File.Delete(stem & ext)
             Next
         End Sub
@@ -174,7 +188,10 @@ Namespace ArcObjectsStandIn
                 Case esriFieldType.esriFieldTypeGeometry : columnType = GetType(Object)
                 Case Else : columnType = GetType(String)
             End Select
-            Data.Columns.Add(f.Name, columnType)
+            ' A dBASE number field holds no null: an empty one is 0, in the rows there already too.
+            Dim column As New DataColumn(f.Name, columnType)
+            If f.Type <> esriFieldType.esriFieldTypeOID AndAlso {GetType(Short), GetType(Integer), GetType(Single), GetType(Double)}.Contains(columnType) Then column.DefaultValue = 0
+            Data.Columns.Add(column)
             FieldSet.AddField(f)
         End Sub
 
@@ -271,7 +288,7 @@ Namespace ArcObjectsStandIn
                 Data.Rows.Add(row.Source)
             End If
             For Each change In row.Changes
-                row.Source(change.Key) = If(change.Value, DBNull.Value)
+                row.Source(change.Key) = If(change.Value Is Nothing OrElse IsDBNull(change.Value), Data.Columns(change.Key).DefaultValue, change.Value)
             Next
             row.Changes.Clear()
             Save()
@@ -373,7 +390,7 @@ Namespace ArcObjectsStandIn
         ''' <summary>Copies the table's files into another folder under a new name and opens the copy.</summary>
         Public Function Copy(ByVal copyName As String, ByVal copyWorkspace As IWorkspace) As IDataset Implements IDataset.Copy
             Dim target As String = Path.Combine(copyWorkspace.PathName, copyName & Path.GetExtension(m_file))
-            For Each ext As String In {".shp", ".shx", ".dbf", ".prj", ".cpg"}
+            For Each ext As String In FileExtensions
                 If IO.File.Exists(Path.ChangeExtension(m_file, ext)) Then IO.File.Copy(Path.ChangeExtension(m_file, ext), Path.ChangeExtension(target, ext), True)
             Next
             Return Open(target)
@@ -381,8 +398,13 @@ Namespace ArcObjectsStandIn
         Public Sub Delete() Implements IDataset.Delete
             DeleteFiles(m_file)
         End Sub
+        ''' <summary>Gives the table's files a new name in their folder.</summary>
         Public Sub Rename(ByVal name As String) Implements IDataset.Rename
-            Throw New NotImplementedException("StandInTable.Rename")
+            Dim target As String = Path.Combine(Path.GetDirectoryName(m_file), name & Path.GetExtension(m_file))
+            For Each ext As String In FileExtensions
+                If IO.File.Exists(Path.ChangeExtension(m_file, ext)) Then IO.File.Move(Path.ChangeExtension(m_file, ext), Path.ChangeExtension(target, ext))
+            Next
+            m_file = target
         End Sub
         Public Sub ChangeSchemaLock(ByVal schemaLock As esriSchemaLock) Implements ISchemaLock.ChangeSchemaLock
         End Sub
@@ -511,6 +533,36 @@ Namespace ArcObjectsStandIn
         Public Sub Search(ByVal filter As IQueryFilter, ByVal Recycling As Boolean, ByRef Cursor As ICursor) Implements ISelectionSet.Search, ISelectionSet2.Update
             Cursor = New StandInCursor(Table, Rows(filter))
         End Sub
+    End Class
+
+    ''' <summary>A relationship of an origin feature class to a table, by a key field in each, as a join shows it.</summary>
+    Public Class StandInRelationship
+        Implements IRelationshipClass
+        Friend Origin, Destination As StandInTable
+        Friend OriginKey, DestinationKey As String
+
+        ''' <summary>
+        ''' The origin's features, each with the attributes of the first table row of the same key
+        ''' (empty where none matches), as a temporary shapefile; a table field whose name is taken
+        ''' gets "_1".
+        ''' </summary>
+        Friend Function Joined() As StandInTable
+            Dim fields As New Fields
+            For Each f As Field In Origin.FieldSet.List.Concat(Destination.FieldSet.List)
+                Dim copy As Field = f.Clone()
+                If fields.FindField(copy.Name) >= 0 Then copy.Name &= "_1"
+                fields.AddField(copy)
+            Next
+            Dim result As StandInTable = StandInTable.Create(Path.Combine(StandInRaster.TempFolder(), StandInRaster.TempName("j") & ".shp"), fields)
+            Dim originIndex As Integer = Origin.FindField(OriginKey), destinationIndex As Integer = Destination.FindField(DestinationKey)
+            For Each feature As DataRow In Origin.Data.Rows
+                Dim match As DataRow = Destination.Data.Rows.Cast(Of DataRow)().FirstOrDefault(Function(r) Convert.ToString(r(destinationIndex)) = Convert.ToString(feature(originIndex)))
+                Dim attributes As IEnumerable(Of Object) = If(match Is Nothing, Enumerable.Repeat(Of Object)(DBNull.Value, Destination.Data.Columns.Count - 1), match.ItemArray.Skip(1))
+                result.AddRow(CInt(feature(0)), feature.ItemArray.Skip(1).Concat(attributes).ToArray())
+            Next
+            result.Save()
+            Return result
+        End Function
     End Class
 
     ''' <summary>A polygon (or any other geometry) as the geometry interfaces the code casts it to.</summary>

@@ -123,11 +123,12 @@ Namespace ESRI.ArcGIS.GeoDatabaseUI
         End Function
     End Class
 
-    ''' <summary>Writes the selected features of a shapefile (the selection set's own table) to a new shapefile.</summary>
+    ''' <summary>Writes the named shapefile's features that the selection set holds (by their IDs) to a new shapefile.</summary>
     Public Class ExportOperation
         Implements IExportOperation
         Public Sub ExportFeatureClass(ByVal inputName As IDatasetName, ByVal queryFilter As IQueryFilter, ByVal selectionSet As ISelectionSet, ByVal outGeometryDef As Object, ByVal outputName As Object, ByVal hWnd As Integer) Implements IExportOperation.ExportFeatureClass
-            Dim selection As StandInSelectionSet = DirectCast(selectionSet, StandInSelectionSet)
+            Dim source As StandInTable = StandInTable.Open(IO.Path.Combine(inputName.WorkspaceName.PathName, inputName.Name & ".shp"))
+            Dim selection As New StandInSelectionSet(source, DirectCast(selectionSet, StandInSelectionSet).OIDs)
             Dim target As StandInTable = StandInTable.Create(IO.Path.Combine(outputName.WorkspaceName.PathName, outputName.Name & ".shp"), selection.Table.Fields)
             For Each row As Data.DataRow In selection.Rows(queryFilter)
                 target.AddRow(target.Data.Rows.Count, row.ItemArray.Skip(1).ToArray())
