@@ -252,8 +252,9 @@ Namespace ArcObjectsStandIn
             Dim cells As New Dictionary(Of Object, List(Of Double))
             For row As Integer = 0 To Rows - 1
                 For col As Integer = 0 To Cols - 1
+                    If Double.IsNaN(Values(row, col)) Then Continue For
                     Dim zone As Object = zones.ZoneAt(CentreX(col), CentreY(row))
-                    If Double.IsNaN(Values(row, col)) OrElse zone Is Nothing Then Continue For
+                    If zone Is Nothing Then Continue For
                     If Not cells.ContainsKey(zone) Then cells(zone) = New List(Of Double)
                     cells(zone).Add(Values(row, col))
                 Next

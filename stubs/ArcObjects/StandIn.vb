@@ -29,7 +29,7 @@ Namespace ArcObjectsStandIn
         Public ReadOnly Property Datasets(ByVal datasetType As esriDatasetType) As IEnumDataset Implements IWorkspace.Datasets
             Get
                 Dim tables = Directory.GetFiles(m_path, "*.dbf").Where(Function(f) Not File.Exists(Path.ChangeExtension(f, ".shp")))
-                Return New DatasetList(Directory.GetFiles(m_path, "*.shp").Concat(tables).Select(Function(f) New StandInTable(f, f.EndsWith(".shp"))))
+                Return New DatasetList(Directory.GetFiles(m_path, "*.shp").Concat(tables).Select(Function(f) New StandInTable(f)))
             End Get
         End Property
         Private Class DatasetList
@@ -110,10 +110,10 @@ Namespace ArcObjectsStandIn
         Private Shared ReadOnly FileExtensions As String() = {".shp", ".shx", ".dbf", ".prj", ".cpg"}
 
         ''' <summary>The table of a file, with its ID (and shape) field only: Open and Create read or make the rest.</summary>
-        Friend Sub New(ByVal file As String, ByVal isFeatureClass As Boolean)
+        Friend Sub New(ByVal file As String)
             m_file = Path.GetFullPath(file)
-            AddColumn(New Field With {.Name = If(isFeatureClass, "FID", "OID"), .Type = esriFieldType.esriFieldTypeOID})
-            If isFeatureClass Then AddColumn(New Field With {.Name = "Shape", .Type = esriFieldType.esriFieldTypeGeometry})
+            AddColumn(New Field With {.Name = If(IsFeatureClass, "FID", "OID"), .Type = esriFieldType.esriFieldTypeOID})
+            If IsFeatureClass Then AddColumn(New Field With {.Name = "Shape", .Type = esriFieldType.esriFieldTypeGeometry})
         End Sub
 
         Friend ReadOnly Property IsFeatureClass() As Boolean
@@ -125,7 +125,7 @@ Namespace ArcObjectsStandIn
         ''' <summary>Opens a .shp or .dbf file.</summary>
         Public Shared Function Open(ByVal file As String) As StandInTable
             If Not IO.File.Exists(file) Then Throw New Runtime.InteropServices.COMException("Dataset not found: " & file)
-            Dim table As New StandInTable(file, Path.GetExtension(file).Equals(".shp", StringComparison.OrdinalIgnoreCase))
+            Dim table As New StandInTable(file)
             If table.IsFeatureClass Then
                 Using reader = Shapefile.OpenRead(file)
                     table.ReadRows(reader.Fields, Function() reader.Read(), Function() reader.Geometry)
@@ -157,9 +157,8 @@ Namespace ArcObjectsStandIn
 
         ''' <summary>Creates a .shp or .dbf file with the given fields, replacing any file of that name.</summary>
         Public Shared Function Create(ByVal file As String, ByVal fields As IFields) As StandInTable
-            Dim isFeatureClass As Boolean = Path.GetExtension(file).Equals(".shp", StringComparison.OrdinalIgnoreCase)
             DeleteFiles(file)
-            Dim table As New StandInTable(file, isFeatureClass)
+            Dim table As New StandInTable(file)
             For i As Integer = 0 To fields.FieldCount - 1
                 Dim f As IField = fields.Field(i)
                 If f.Type <> esriFieldType.esriFieldTypeOID AndAlso f.Type <> esriFieldType.esriFieldTypeGeometry Then table.AddColumn(DirectCast(f, Field).Clone())
