@@ -1,4 +1,4 @@
-' Help and sample data, which both menus offer.
+' Help, sample data and the About box, which both menus offer.
 Imports System.IO
 
 Public Class BothPartsTests
@@ -20,6 +20,17 @@ Public Class BothPartsTests
                                            End Using
                                        Next
                                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AboutBoxesNameTheirOwnPlugIn()
+        For Each plugIn As String() In {({"PatchAnalyst.AboutCommand", "Patch Analyst"}), ({"PatchGrid.AboutCommand", "Patch Grid"})}
+            Dim shown As String = Nothing
+            Using answers As New Dialogs(Dialogs.Fill(Of Form)(Sub(f) shown = f.Text & ": " & f.Controls.Find("lblProduct", True).Single().Text, "OK"))
+                HostWith().CreateCommand(plugIn(0)).OnClick()
+            End Using
+            Assert.Equal("About " & plugIn(1) & ": " & plugIn(1) & vbNewLine & "Version 1.0.0.0", shown)
+        Next
     End Sub
 
 End Class

@@ -252,14 +252,25 @@ Public Class PatchAnalystTests
         Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(input), "hexes.shp")))
     End Sub
 
-    <Fact>
-    Public Sub DissolveOpensTheToolWithSinglePartOutputPreset()
-        HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.DissolveCommand").OnClick()
-
-        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "dissolve_management")
+    ''' <summary>Runs the command from its menu item and reads the parameter values its tool's dialog shows, then closes the dialog.</summary>
+    Private Shared Function ToolDialogValues(ByVal progId As String, ByVal tool As String) As String()
+        HostWith(PatchesForCores()).CreateCommand(progId).OnClick()
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = tool)
         Dim values = DirectCast(dialog.Controls(0), ListBox).Items.Cast(Of String)().ToArray()
         dialog.Close()
-        Assert.Equal({"in_features: ", "out_feature_class: ", "dissolve_field: ", "statistics_fields: ", "multi_part: SINGLE_PART", "unsplit_lines: "}, values)
+        Return values
+    End Function
+
+    <Fact>
+    Public Sub DissolveOpensTheToolWithSinglePartOutputPreset()
+        Assert.Equal({"in_features: ", "out_feature_class: ", "dissolve_field: ", "statistics_fields: ", "multi_part: SINGLE_PART", "unsplit_lines: "},
+                     ToolDialogValues("PatchAnalyst.DissolveCommand", "dissolve_management"))
+    End Sub
+
+    <Fact>
+    Public Sub IntersectOpensTheToolForTheUserToFill()
+        Assert.Equal({"in_features: ", "out_feature_class: ", "join_attributes: ", "cluster_tolerance: ", "output_type: "},
+                     ToolDialogValues("PatchAnalyst.IntersectCommand", "intersect_analysis"))
     End Sub
 
     Private Shared Function TwoClasses() As String

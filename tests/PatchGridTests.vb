@@ -18,6 +18,16 @@ Public Class PatchGridTests
         Return File.ReadAllLines(Path.Combine(folder, "grid.asc")).Skip(6).ToArray()
     End Function
 
+    ''' <summary>Runs the command from its menu item, answering the dialogs it opens in order, and closes the table windows it left.</summary>
+    Private Shared Sub RunAnswered(ByVal host As HostApplication, ByVal progId As String, ParamArray answers As Func(Of Form, Boolean)())
+        Using dialogs As New Dialogs(answers)
+            host.CreateCommand(progId).OnClick()
+            dialogs.WaitForAnswers()
+            Assert.Equal(0, dialogs.Unanswered)
+        End Using
+        CloseTableWindows()
+    End Sub
+
     <Fact>
     Public Sub ClipKeepsTheCellsInsideThePolygons()
         Dim folder As String = TempFolder()
@@ -83,25 +93,21 @@ Public Class PatchGridTests
         Dim host As HostApplication = HostWith(WriteGrid(Path.Combine(folder, "land.asc"), "1 1 2 2", "1 1 2 2", "1 1 2 2", "1 1 2 2"))
         Dim table As String = Path.Combine(folder, "frag.dbf")
 
-        Using answers As New Dialogs(Dialogs.Fill(Of PatchGrid.GridSpatialStatsForm)(Sub(f)
-                                                                                         f.lstLayers.SelectedItem = "land"
-                                                                                         f.cboClass.SelectedItem = "Value"
-                                                                                         f.chkLandscape.Checked = True
-                                                                                         f.chkClass.Checked = True
-                                                                                         f.cmdSelectNone.PerformClick()
-                                                                                         For Each box In {f.chkClassArea, f.chkNumOfPatches, f.chkTotalEdge, f.chkMeanShapeIndex, f.chkShannonsDiversity, f.chkAdditionalClass}
-                                                                                             box.Checked = True
-                                                                                         Next
-                                                                                         f.txtOutputTableName.Text = table
-                                                                                         f.cmdOK.PerformClick()
-                                                                                         f.cmdCancel.PerformClick()
-                                                                                     End Sub),
-                                     Dialogs.Click("OK"))
-            host.CreateCommand("PatchGrid.GridSpatialStatisticsCommand").OnClick()
-            answers.WaitForAnswers()
-            Assert.Equal(0, answers.Unanswered)
-        End Using
-        CloseTableWindows()
+        RunAnswered(host, "PatchGrid.GridSpatialStatisticsCommand",
+                    Dialogs.Fill(Of PatchGrid.GridSpatialStatsForm)(Sub(f)
+                                                                        f.lstLayers.SelectedItem = "land"
+                                                                        f.cboClass.SelectedItem = "Value"
+                                                                        f.chkLandscape.Checked = True
+                                                                        f.chkClass.Checked = True
+                                                                        f.cmdSelectNone.PerformClick()
+                                                                        For Each box In {f.chkClassArea, f.chkNumOfPatches, f.chkTotalEdge, f.chkMeanShapeIndex, f.chkShannonsDiversity, f.chkAdditionalClass}
+                                                                            box.Checked = True
+                                                                        Next
+                                                                        f.txtOutputTableName.Text = table
+                                                                        f.cmdOK.PerformClick()
+                                                                        f.cmdCancel.PerformClick()
+                                                                    End Sub),
+                    Dialogs.Click("OK"))
 
         ' Two 2 x 4 blocks of 10 m cells: 0.08 ha each; the edge between them is 40 m and the
         ' landscape's border 160 m, all counted; a block's shape index is 0.25 * 120 / sqrt(800).
@@ -115,6 +121,35 @@ Public Class PatchGridTests
         Assert.Equal(Math.Log(2), CDbl(ReadColumn(table, "SDI")(0)), 2)
         Assert.Equal(0.0, CDbl(ReadColumn(table, "ZLAND")(0)))
         Assert.All(ReadColumn(table, "ZLAND").Skip(1), Sub(v) Assert.Equal(50.0, CDbl(v), 4))
+    End Sub
+
+    <Fact>
+    Public Sub FragstatsRunUsesTheAnalysisParametersSet()
+        Dim folder As String = TempFolder()
+        Dim host As HostApplication = HostWith(WriteGrid(Path.Combine(folder, "land.asc"), "1 1 1 1 1 1", "1 1 1 1 1 1", "1 1 1 1 1 1", "1 1 1 1 1 1", "1 1 1 1 1 1", "1 1 1 1 1 1"))
+        Dim table As String = Path.Combine(folder, "frag.dbf")
+
+        RunAnswered(host, "PatchGrid.GridSpatialStatisticsCommand",
+                    Dialogs.Fill(Of PatchGrid.GridSpatialStatsForm)(Sub(f)
+                                                                        f.lstLayers.SelectedItem = "land"
+                                                                        f.cboClass.SelectedItem = "Value"
+                                                                        f.chkLandscape.Checked = True
+                                                                        f.cmdParams.PerformClick()
+                                                                        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(p) TypeOf p Is PatchGrid.AnalysisParametersForm)
+                                                                        f.txtOutputTableName.Text = table
+                                                                        f.cmdOK.PerformClick()
+                                                                        f.cmdCancel.PerformClick()
+                                                                    End Sub),
+                    Dialogs.Fill(Of PatchGrid.AnalysisParametersForm)(Sub(p)
+                                                                          p.txtBoundaryInfl.Text = "0"
+                                                                          p.txtBufferDistance.Text = "20"
+                                                                      End Sub, "OK"),
+                    Dialogs.Click("OK"))
+
+        ' One 6 x 6 patch of 10 m cells: with boundary influence 0 its border is no edge, and an
+        ' edge depth of 20 m leaves the inner 2 x 2 cells as core.
+        Assert.Equal(0.0, CDbl(ReadColumn(table, "TE")(0)))
+        Assert.Equal(0.04, CDbl(ReadColumn(table, "TCA")(0)), 4)
     End Sub
 
     <Fact>

@@ -92,7 +92,7 @@ Public NotInheritable Class OpenSampleDataCommand
         ' Checks that the folder exists first, so a missing install gives a message instead of
         ' the file manager receiving a path that does not exist.
         If System.IO.Directory.Exists(CommonProcesses.sampleDataLocation) Then
-            System.Diagnostics.Process.Start("xdg-open", CommonProcesses.sampleDataLocation)
+            System.Diagnostics.Process.Start("xdg-open", """" & CommonProcesses.sampleDataLocation & """")
         Else
             MsgBox("The Sample Data does not appear to be installed on this computer")
         End If

@@ -105,7 +105,7 @@ Public NotInheritable Class PatchHelpCommand
             ' The help file must sit beside the assembly. For example, a DirectoryPath of
             ' "C:\Tools\PA" gives "C:\Tools\PA\pa_help.chm", which xdg-open opens in the viewer
             ' associated with .chm files.
-            Dim psi As New ProcessStartInfo("xdg-open", IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm"))
+            Dim psi As New ProcessStartInfo("xdg-open", """" & IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm") & """")
             m_helpProcess.StartInfo = psi
             ' If the start fails, no Windows error dialog is shown. Start throws instead.
             m_helpProcess.StartInfo.ErrorDialog = False

@@ -2,13 +2,13 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Parameter dialog. OK and Cancel only hide it, so the caller reads the text boxes after it is
-''' hidden.
+''' Parameter dialog. OK and Cancel close it, so the caller reads the text boxes after it is
+''' closed.
 ''' </summary>
 Public Class AnalysisParametersForm
 	
 	''' <summary>
-	''' Snapshot of the text boxes taken in Load, which runs only on the first show. Cancel puts
+	''' Snapshot of the text boxes taken in Load. Cancel puts
 	''' these values back.
 	''' </summary>
 	Dim m_MPI As String
@@ -33,11 +33,13 @@ Public Class AnalysisParametersForm
 		txtBoundaryInfl.Text = m_boundary
 		txtCWEDFilename.Text = m_cwed
 		'Cancel Button:
-		Me.Hide()
+		CanUnload = True
+		Me.Close()
 	End Sub
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) handles cmdOK.Click
-		Me.Hide()
+		CanUnload = True
+		Me.Close()
 	End Sub
 	
 	''' <summary>

@@ -25,6 +25,7 @@ Module CustomInputModule
         Dim SaveFileDia As New SaveFileDialog
         SaveFileDia.Filter = "Grids |*."
         SaveFileDia.OverwritePrompt = True
+        SaveFileDia.AddExtension = False
         If SaveFileDia.ShowDialog = Windows.Forms.DialogResult.OK Then
             Return SaveFileDia.FileName
         Else

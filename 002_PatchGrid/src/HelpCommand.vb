@@ -112,7 +112,7 @@ Public NotInheritable Class HelpCommand
         End If
 
         ' xdg-open opens the .chm path in the viewer associated with .chm files.
-        Dim psi As ProcessStartInfo = New ProcessStartInfo("xdg-open", IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm"))
+        Dim psi As ProcessStartInfo = New ProcessStartInfo("xdg-open", """" & IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm") & """")
         m_helpProcess.StartInfo = psi
         ' With ErrorDialog False, a missing file or missing association makes Start throw instead
         ' of showing the Windows error dialog.

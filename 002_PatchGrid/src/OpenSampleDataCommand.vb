@@ -105,7 +105,7 @@ Public NotInheritable Class OpenSampleDataCommand
         ' cannot read, so both cases get the message below.
         If IO.Directory.Exists(CommonGridProcesses.sampleDataLocation) Then
             ' The file manager opens its own window on the folder. The call does not wait for it to close.
-            System.Diagnostics.Process.Start("xdg-open", CommonGridProcesses.sampleDataLocation)
+            System.Diagnostics.Process.Start("xdg-open", """" & CommonGridProcesses.sampleDataLocation & """")
         Else
             MsgBox("The Sample Data does not appear to be installed on this computer", MsgBoxStyle.OkOnly)
         End If

@@ -106,6 +106,7 @@ Public Module Program
     <STAThread()>
     Public Sub Main(ByVal args As String())
         Application.EnableVisualStyles()
+        AddHandler Application.ThreadException, Sub(sender, e) MessageBox.Show(e.Exception.Message, "ArcMap", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Application.Run(New MainForm(args))
     End Sub
 End Module
