@@ -107,27 +107,35 @@ Public Class PatchAnalystTests
     <Fact>
     Public Sub AttributeModellingKeepsToTheSelectionAndAddsATextField()
         Dim file As String = ClassesShapefile()
+        Dim exported As String = Path.Combine(TempFolder(), "deer.txt")
         Dim host As HostApplication = HostWith(file)
         Dim layer As ESRI.ArcGIS.Carto.IFeatureSelection = DirectCast(host.Document, MxDocument).SelectedLayer
         layer.SelectFeatures(New ESRI.ArcGIS.Geodatabase.QueryFilter With {.WhereClause = "CLASS <> 'water'"}, ESRI.ArcGIS.Carto.esriSelectionResultEnum.esriSelectionResultNew, False)
 
+        ' The set built by hand is saved and exported with nothing imported before.
         Using answers As New Dialogs(Dialogs.Click("OK"),
                                      Dialogs.Fill(Of AttributeModellingForm)(Sub(f)
                                                                                 f.txtAttributeValue.Text = "high"
                                                                                 f.txtQuery.Text = "[CLASS] <> 'rock'"
                                                                                 f.cmdAdd.PerformClick()
                                                                                 f.cmdRun.PerformClick()
+                                                                                f.cmdSave.PerformClick()
+                                                                                f.cmdExport.PerformClick()
                                                                                 f.cmdCancel.PerformClick()
                                                                             End Sub),
                                      Dialogs.Fill(Of AddFieldForm)(Sub(f)
                                                                       f.txtFieldName.Text = "HAB"
                                                                       f.cboFieldType.Text = "Text"
-                                                                  End Sub, "OK"))
+                                                                  End Sub, "OK"),
+                                     Dialogs.Type("Deer"),
+                                     Dialogs.Fill(Of MultiSelectForm)(Sub(f) f.lstDataSet.SelectedItem = "Deer", "OK"),
+                                     Dialogs.Type(exported, "Save"))
             host.CreateCommand("PatchAnalyst.AttributeModellingCommand").OnClick()
             Assert.Equal(0, answers.Unanswered)
         End Using
 
         Assert.Equal(New Object() {"high", Nothing, Nothing}, ReadColumn(Path.ChangeExtension(file, ".dbf"), "HAB").ToArray())
+        Assert.Equal({"'Deer", "$high|  [CLASS] <> 'rock'"}, IO.File.ReadAllLines(exported))
     End Sub
 
     <Fact>
@@ -221,23 +229,25 @@ Public Class PatchAnalystTests
 
     <Fact>
     Public Sub HexagonsOfTheGivenAreaCoverTheLayersExtent()
-        Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")}, {Square(0, 0, 1000), 1})
+        Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")},
+                                              {Polygon({0, 0, 0, 300, 400, 300, 400, 0, 0, 0}), 1}, {Polygon({500, 100, 500, 600, 1000, 600, 1000, 100, 500, 100}), 2})
         Dim host As HostApplication = HostWith(input)
 
-        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("10"), Dialogs.Type("0.5"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"))
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("5"), Dialogs.Type("0.5"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"))
             host.CreateCommand("PatchAnalyst.CreateHexCommand").OnClick()
             Assert.Equal(0, answers.Unanswered)
         End Using
 
         Dim hexes = NetTopologySuite.IO.Esri.Shapefile.ReadAllGeometries(Path.Combine(Path.GetDirectoryName(input), "hexes.shp"))
-        Dim extent As NetTopologySuite.Geometries.Geometry = Square(0, 0, 1000)
+        Dim extent As NetTopologySuite.Geometries.Geometry = Polygon({0, 0, 0, 600, 1000, 600, 1000, 0, 0, 0})
+        ' 23 hexagons of the lattice overlap the 1000 x 600 m extent; a 24th only touches it.
+        Assert.Equal(23, hexes.Length)
         Assert.All(hexes, Sub(h)
-                              Assert.Equal(100000.0, h.Area, 3)
-                              Assert.True(h.Intersection(extent).Area > 0)
+                              Assert.Equal(50000.0, h.Area, 3)
+                              Assert.True(h.Intersection(extent).Area > 1)
                           End Sub)
         ' The hexagons tile the plane without overlap, so they cover the extent when their parts inside it add up to it.
         Assert.Equal(extent.Area, hexes.Sum(Function(h) h.Intersection(extent).Area), 3)
-        Assert.InRange(hexes.Length, 10, 30)
         Assert.Equal("hexes", DirectCast(host.Document, MxDocument).FocusMap.Layer(0).Name)
     End Sub
 
@@ -282,17 +292,16 @@ Public Class PatchAnalystTests
         Return ReadColumn(dbf, field).Select(Function(v) CDbl(v)).ToArray()
     End Function
 
-    <Fact>
-    Public Sub SpatialStatisticsWritesOneRowPerClass()
-        Dim host As HostApplication = HostWith(TwoClasses())
+    ''' <summary>Runs Spatial Statistics from its menu item on the host's layer by CLASS, with the statistics checked and the level chosen; returns the table.</summary>
+    Private Shared Function RunSpatialStatistics(ByVal host As HostApplication, ByVal landscape As Boolean, ByVal statistics As Func(Of SpatialStatisticsForm, CheckBox())) As String
         Dim table As String = Path.Combine(TempFolder(), "stats.dbf")
-
         Using answers As New Dialogs(Dialogs.Click("OK"),
                                      Dialogs.Fill(Of SpatialStatisticsForm)(Sub(f)
                                                                                f.lstLayers.SelectedIndex = 0
                                                                                f.cboClass.SelectedItem = "CLASS"
+                                                                               f.optLandscape.Checked = landscape
                                                                                f.txtTableName.Text = table
-                                                                               For Each box In {f.chkCA, f.chkTLA, f.chkNumP, f.chkMPS, f.chkTE, f.chkED, f.chkMSI}
+                                                                               For Each box In statistics(f)
                                                                                    box.Checked = True
                                                                                Next
                                                                            End Sub, "OK"))
@@ -300,6 +309,13 @@ Public Class PatchAnalystTests
             Assert.Equal(0, answers.Unanswered)
         End Using
         CloseTableWindows()
+        Return table
+    End Function
+
+    <Fact>
+    Public Sub SpatialStatisticsWritesOneRowPerClass()
+        Dim host As HostApplication = HostWith(TwoClasses())
+        Dim table As String = RunSpatialStatistics(host, False, Function(f) {f.chkCA, f.chkTLA, f.chkNumP, f.chkMPS, f.chkTE, f.chkED, f.chkMSI})
 
         Assert.Equal(New Object() {"A", "B"}, ReadColumn(table, "Class").ToArray())
         Assert.Equal({20000.0, 40000.0}, Column(table, "CA"))
@@ -311,6 +327,21 @@ Public Class PatchAnalystTests
         ' A square's shape index is its perimeter over that of a circle of its area: 2 / sqrt(pi).
         Assert.All(Column(table, "MSI"), Sub(v) Assert.Equal(2 / Math.Sqrt(Math.PI), v, 5))
         Assert.Equal("stats", DirectCast(DirectCast(host.Document, MxDocument).FocusMap, ESRI.ArcGIS.Carto.Map).StandaloneTable(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub SpatialStatisticsAtLandscapeLevelWriteOneRowAndEdgeDensityOnItsOwn()
+        Dim layer As String = WriteShapefile(Path.Combine(TempFolder(), "cover.shp"), {New DbfCharacterField("CLASS", 10)},
+            {Square(0, 0, 100), "A"}, {Square(200, 0, 200), "A"}, {Polygon({500, 0, 500, 300, 600, 300, 600, 0, 500, 0}), "B"},
+            {Square(700, 0, 50), "C"}, {Square(800, 0, 100), "C"}, {Square(1000, 0, 150), "C"})
+        Dim table As String = RunSpatialStatistics(HostWith(layer), True, Function(f) {f.chkCA, f.chkNumP, f.chkMPS, f.chkED})
+
+        ' Six patches of three classes, 115,000 m2 in all, with 3,200 m of perimeter.
+        Assert.Equal(New Object() {"All"}, ReadColumn(table, "Class").ToArray())
+        Assert.Equal({6.0}, Column(table, "NumP"))
+        Assert.Equal({115000.0}, Column(table, "CA"))
+        Assert.Equal(115000 / 6, Column(table, "MPS")(0), 2)
+        Assert.Equal(3200 / 115000, Column(table, "ED")(0), 6)
     End Sub
 
     <Fact>
@@ -344,7 +375,8 @@ Public Class PatchAnalystTests
         Dim patches As String = TwoClasses()
         Dim batch As String = Path.Combine(folder, "batch.txt")
         File.WriteAllLines(batch, {"CreateCores " & folder & ", cores, cover, CLASS, 10, False, False",
-                                   "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", False, [CA,NumP], False, False"})
+                                   "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", True, [CA,NumP], False, False",
+                                   "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", True, [CA,NumP], False, False"})
 
         InConfigHome(folder, Sub()
                                  Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of BatchForm)(Sub(f)
@@ -359,8 +391,9 @@ Public Class PatchAnalystTests
 
         Assert.Equal(New Object() {"A", "A", "B"}, ReadColumn(Path.Combine(folder, "cores.dbf"), "CLASS").ToArray())
         Assert.Equal({6400.0, 6400.0, 32400.0}, Column(Path.Combine(folder, "cores.dbf"), "Area"))
-        Assert.Equal({20000.0, 40000.0}, Column(Path.Combine(folder, "stats.dbf"), "CA"))
-        Assert.Equal({2.0, 1.0}, Column(Path.Combine(folder, "stats.dbf"), "NumP"))
+        ' Both lines append: the first creates the table, as there is none yet.
+        Assert.Equal({20000.0, 40000.0, 20000.0, 40000.0}, Column(Path.Combine(folder, "stats.dbf"), "CA"))
+        Assert.Equal({2.0, 1.0, 2.0, 1.0}, Column(Path.Combine(folder, "stats.dbf"), "NumP"))
     End Sub
 
 End Class

@@ -653,6 +653,8 @@ Public Class AttributeModellingForm
         If strAnimal = "" Then
             Exit Sub
         End If
+        ' Before any import there are no file contents: the new set starts them.
+        If m_strFileContents Is Nothing Then ReDim m_strFileContents(0)
 
         ' Scale new array size.
         lngEnd = UBound(m_strFileContents)

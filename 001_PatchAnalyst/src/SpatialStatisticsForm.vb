@@ -4,11 +4,13 @@ Imports System.Windows.Forms
 Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.Geodatabase
 
 ''' <summary>
-''' Spatial statistics of a polygon layer by a class field, written to a dBASE table: one row per
-''' class, with the landscape-wide statistics (TLA, SDI, SEI, TCA) alongside. The numbers come from
-''' the same engine as Analysis by Regions, run without regions.
+''' Spatial statistics of a polygon layer by a class field, written to a dBASE table: at Class level
+''' one row per class, with the landscape-wide statistics (TLA, SDI, SEI, TCA) alongside; at
+''' Landscape level one row, Class "All", for the whole layer. The numbers come from the same engine
+''' as Analysis by Regions, run without regions.
 ''' </summary>
 Public Class SpatialStatisticsForm
 
@@ -89,7 +91,7 @@ Public Class SpatialStatisticsForm
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         If Not ReadyToRun() Then Exit Sub
         Cursor.Current = Cursors.WaitCursor
-        RunSpatialStats(lstLayers.Text, cboClass.Text, False, False, txtTableName.Text, optAppend.Checked And File.Exists(txtTableName.Text), _
+        RunSpatialStats(lstLayers.Text, cboClass.Text, False, False, txtTableName.Text, optAppend.Checked, _
                         CheckedStatistics(), optLandscape.Checked, chkHectares.Checked)
         Cursor.Current = Cursors.Default
         Call Add_Table_TOC(m_pArcMapHook, txtTableName.Text)
@@ -120,15 +122,37 @@ Public Class SpatialStatisticsForm
 
     ''' <summary>
     ''' Runs the statistics without the form shown, as the batch runner does. Area and Perimeter are
-    ''' refreshed on the layer first, as Analysis by Regions does.
+    ''' refreshed on the layer first, as Analysis by Regions does. Append adds to the table only
+    ''' when it exists. ED is worked out from the row's TE and TLA, so those are written with it.
+    ''' Landscape level runs the engine as Analysis by Regions does at its own landscape level, with
+    ''' a field as the class: here a field holding "All" for every feature, so the whole layer makes
+    ''' one row. That field is removed from the layer again after the run.
     ''' </summary>
     Public Sub RunSpatialStats(ByVal ThemeName As String, ByVal ClassField As String, ByVal blnRaster As Boolean, _
                 ByVal blnAddNewLayerToMap As Boolean, ByVal NewTableFileName As String, ByVal blnAppend As Boolean, _
                 ByVal CheckedBoxes() As String, ByVal blnLandscape As Boolean, ByVal blnAsHectares As Boolean)
+        Dim pFeatureClass As IFeatureClass = CType(FindLayerByName(Map, ThemeName), IFeatureLayer).FeatureClass
         Call AddAreaAndPerimFields(FindLayerByName(Map, ThemeName), True)
+        If Array.IndexOf(CheckedBoxes, "ED") >= 0 Then CheckedBoxes = New String() {"TLA", "TE"}.Except(CheckedBoxes).Concat(CheckedBoxes).ToArray()
+        If blnLandscape Then
+            ClassField = "Landscape"
+            Dim pFieldEdit As IFieldEdit = New Field
+            pFieldEdit.Name = ClassField
+            pFieldEdit.Type = esriFieldType.esriFieldTypeString
+            pFieldEdit.Length = 3
+            pFeatureClass.AddField(pFieldEdit)
+            Dim pCursor As IFeatureCursor = pFeatureClass.Update(Nothing, False)
+            Dim pFeature As IFeature = pCursor.NextFeature
+            Do While Not pFeature Is Nothing
+                pFeature.Value(pFeatureClass.FindField(ClassField)) = "All"
+                pCursor.UpdateFeature(pFeature)
+                pFeature = pCursor.NextFeature
+            Loop
+        End If
         Dim regional As New RegionalAnalysisForm(m_pArcMapHook)
         regional.RunRegionalSpatialStats(m_pArcMapHook, ThemeName, ClassField, blnRaster, blnAddNewLayerToMap, NewTableFileName, _
-                                         blnAppend, CheckedBoxes, True, blnAsHectares, "", Nothing)
+                                         blnAppend And File.Exists(NewTableFileName), CheckedBoxes, True, blnAsHectares, "", Nothing)
+        If blnLandscape Then pFeatureClass.DeleteField(pFeatureClass.Fields.Field(pFeatureClass.FindField(ClassField)))
     End Sub
 
 End Class

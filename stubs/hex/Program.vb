@@ -51,7 +51,9 @@ Module Program
                 Dim cy As Double = y0 + row * rowHeight
                 Dim corners = Enumerable.Range(0, 7).Select(Function(k) New Coordinate(cx + side * Math.Cos(Math.PI * (90 - 60 * (k Mod 6)) / 180), cy + side * Math.Sin(Math.PI * (90 - 60 * (k Mod 6)) / 180))).ToArray()
                 Dim hexagon As Polygon = factory.CreatePolygon(corners)
-                If hexagon.Intersection(bounds).Area > 0 Then hexagons.Add(hexagon)
+                ' A hexagon that only touches the extent can overlap it by rounding error: a real
+                ' overlap is more than a billionth of a hexagon.
+                If hexagon.Intersection(bounds).Area > area * 0.000000001 Then hexagons.Add(hexagon)
             Next
         Next
 
