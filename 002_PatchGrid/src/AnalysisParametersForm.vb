@@ -8,8 +8,7 @@ Option Explicit On
 Public Class AnalysisParametersForm
 	
 	''' <summary>
-	''' Snapshot of the text boxes taken in Load. Cancel puts
-	''' these values back.
+	''' Snapshot of the text boxes taken in Load. Cancel puts these values back.
 	''' </summary>
 	Dim m_MPI As String
 	Dim m_buffer As String
