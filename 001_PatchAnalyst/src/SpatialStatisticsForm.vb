@@ -131,8 +131,9 @@ Public Class SpatialStatisticsForm
     Public Sub RunSpatialStats(ByVal ThemeName As String, ByVal ClassField As String, ByVal blnRaster As Boolean, _
                 ByVal blnAddNewLayerToMap As Boolean, ByVal NewTableFileName As String, ByVal blnAppend As Boolean, _
                 ByVal CheckedBoxes() As String, ByVal blnLandscape As Boolean, ByVal blnAsHectares As Boolean)
-        Dim pFeatureClass As IFeatureClass = CType(FindLayerByName(Map, ThemeName), IFeatureLayer).FeatureClass
-        Call AddAreaAndPerimFields(FindLayerByName(Map, ThemeName), True)
+        Dim pLayer As ILayer = FindLayerByName(Map, ThemeName)
+        Dim pFeatureClass As IFeatureClass = CType(pLayer, IFeatureLayer).FeatureClass
+        Call AddAreaAndPerimFields(pLayer, True)
         If Array.IndexOf(CheckedBoxes, "ED") >= 0 Then CheckedBoxes = New String() {"TLA", "TE"}.Except(CheckedBoxes).Concat(CheckedBoxes).ToArray()
         If blnLandscape Then
             ClassField = "Landscape"
