@@ -376,6 +376,7 @@ Public Class PatchAnalystTests
         Dim batch As String = Path.Combine(folder, "batch.txt")
         File.WriteAllLines(batch, {"CreateCores " & folder & ", cores, cover, CLASS, 10, False, False",
                                    "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", True, [CA,NumP], False, False",
+                                   "RunSpatialStats ArcMap, nosuch, CLASS, False, False, " & Path.Combine(folder, "nosuch.dbf") & ", False, [CA], True, False",
                                    "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", True, [CA,NumP], False, False"})
 
         InConfigHome(folder, Sub()
@@ -383,9 +384,11 @@ Public Class PatchAnalystTests
                                                                                              f.txtBatchFileName.Text = batch
                                                                                              f.cmdRun.PerformClick()
                                                                                              f.Close()
-                                                                                         End Sub))
+                                                                                         End Sub), Dialogs.Click("OK"), Dialogs.Click("OK"))
                                      HostWith(patches).CreateCommand("PatchAnalyst.BatchParameterCommand").OnClick()
                                      Assert.Equal(0, answers.Unanswered)
+                                     ' The line naming a layer not on the map (at Landscape level) is reported and skipped.
+                                     Assert.Equal({"Invalid Layer Selection", "Missing Data"}, answers.Seen.Skip(2).Select(Function(s) s.Split(":"c)(0)))
                                  End Using
                              End Sub)
 
@@ -394,6 +397,7 @@ Public Class PatchAnalystTests
         ' Both lines append: the first creates the table, as there is none yet.
         Assert.Equal({20000.0, 40000.0, 20000.0, 40000.0}, Column(Path.Combine(folder, "stats.dbf"), "CA"))
         Assert.Equal({2.0, 1.0, 2.0, 1.0}, Column(Path.Combine(folder, "stats.dbf"), "NumP"))
+        Assert.False(File.Exists(Path.Combine(folder, "nosuch.dbf")))
     End Sub
 
 End Class

@@ -126,14 +126,16 @@ Public Class SpatialStatisticsForm
     ''' when it exists. ED is worked out from the row's TE and TLA, so those are written with it.
     ''' Landscape level runs the engine as Analysis by Regions does at its own landscape level, with
     ''' a field as the class: here a field holding "All" for every feature, so the whole layer makes
-    ''' one row. That field is removed from the layer again after the run.
+    ''' one row. That field is removed from the layer again after the run. A layer not on the map
+    ''' gets no field: the two calls report it, and the batch goes on with its next line.
     ''' </summary>
     Public Sub RunSpatialStats(ByVal ThemeName As String, ByVal ClassField As String, ByVal blnRaster As Boolean, _
                 ByVal blnAddNewLayerToMap As Boolean, ByVal NewTableFileName As String, ByVal blnAppend As Boolean, _
                 ByVal CheckedBoxes() As String, ByVal blnLandscape As Boolean, ByVal blnAsHectares As Boolean)
         Dim pLayer As ILayer = FindLayerByName(Map, ThemeName)
-        Dim pFeatureClass As IFeatureClass = CType(pLayer, IFeatureLayer).FeatureClass
         Call AddAreaAndPerimFields(pLayer, True)
+        If pLayer Is Nothing Then blnLandscape = False
+        Dim pFeatureClass As IFeatureClass = If(blnLandscape, CType(pLayer, IFeatureLayer).FeatureClass, Nothing)
         If Array.IndexOf(CheckedBoxes, "ED") >= 0 Then CheckedBoxes = New String() {"TLA", "TE"}.Except(CheckedBoxes).Concat(CheckedBoxes).ToArray()
         If blnLandscape Then
             ClassField = "Landscape"
