@@ -25,20 +25,22 @@ Public Class PatchAnalystTests
 
     <Fact>
     Public Sub SpeciesCompositionStringsBecomeOneFieldPerSpecies()
+        ' A stand with no string is passed over; one whose string lacks the space stops the run with a message.
         Dim file As String = WriteShapefile(Path.Combine(TempFolder(), "stands.shp"), {New DbfCharacterField("FRI", 30)},
-            {Square(0, 0, 10), "SB 8BW 1PO 1"}, {Square(20, 0, 10), "BW 0"}, {Square(40, 0, 10), "PO 5SB 5"})
+            {Square(0, 0, 10), "SB 8BW 1PO 1"}, {Square(20, 0, 10), "BW 0"}, {Square(40, 0, 10), Nothing}, {Square(60, 0, 10), "PO 5SB 5"}, {Square(80, 0, 10), "SB8"})
         Dim command = HostWith(file).CreateCommand("PatchAnalyst.FRIConversionCommand")
 
-        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Click("Yes"), Dialogs.Type("FRI"))
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Click("Yes"), Dialogs.Type("FRI"), Dialogs.Click("OK"))
             command.OnClick()
             Assert.Equal(0, answers.Unanswered)
+            Assert.Contains("Error interpreting the FRI string", answers.Seen.Last())
         End Using
 
         Dim dbf As String = Path.ChangeExtension(file, ".dbf")
         ' A species a string lacks reads 0: a dBASE number holds no null.
-        Assert.Equal(New Object() {8, 0, 5}, ReadColumn(dbf, "SB").ToArray())
-        Assert.Equal(New Object() {1, 10, 0}, ReadColumn(dbf, "BW").ToArray())
-        Assert.Equal(New Object() {1, 0, 5}, ReadColumn(dbf, "PO").ToArray())
+        Assert.Equal(New Object() {8, 0, 0, 5, 0}, ReadColumn(dbf, "SB").ToArray())
+        Assert.Equal(New Object() {1, 10, 0, 0, 0}, ReadColumn(dbf, "BW").ToArray())
+        Assert.Equal(New Object() {1, 0, 0, 5, 0}, ReadColumn(dbf, "PO").ToArray())
     End Sub
 
     <Fact>
@@ -112,11 +114,11 @@ Public Class PatchAnalystTests
         Dim layer As ESRI.ArcGIS.Carto.IFeatureSelection = DirectCast(host.Document, MxDocument).SelectedLayer
         layer.SelectFeatures(New ESRI.ArcGIS.Geodatabase.QueryFilter With {.WhereClause = "CLASS <> 'water'"}, ESRI.ArcGIS.Carto.esriSelectionResultEnum.esriSelectionResultNew, False)
 
-        ' The set built by hand is saved and exported with nothing imported before.
+        ' The set built by hand is saved and exported with nothing imported before; a blank width is refused.
         Using answers As New Dialogs(Dialogs.Click("OK"),
                                      Dialogs.Fill(Of AttributeModellingForm)(Sub(f)
                                                                                 f.txtAttributeValue.Text = "high"
-                                                                                f.txtQuery.Text = "[CLASS] <> 'rock'"
+                                                                                f.txtQuery.Text = "[SCORE] = 0 AND ([CLASS] <> 'rock')"
                                                                                 f.cmdAdd.PerformClick()
                                                                                 f.cmdRun.PerformClick()
                                                                                 f.cmdSave.PerformClick()
@@ -126,16 +128,24 @@ Public Class PatchAnalystTests
                                      Dialogs.Fill(Of AddFieldForm)(Sub(f)
                                                                       f.txtFieldName.Text = "HAB"
                                                                       f.cboFieldType.Text = "Text"
+                                                                      f.txtWidth.Text = ""
                                                                   End Sub, "OK"),
+                                     Dialogs.Click("OK"),
+                                     Dialogs.Fill(Of AddFieldForm)(Sub(f) f.txtWidth.Text = "20", "OK"),
                                      Dialogs.Type("Deer"),
                                      Dialogs.Fill(Of MultiSelectForm)(Sub(f) f.lstDataSet.SelectedItem = "Deer", "OK"),
                                      Dialogs.Type(exported, "Save"))
             host.CreateCommand("PatchAnalyst.AttributeModellingCommand").OnClick()
             Assert.Equal(0, answers.Unanswered)
+            Assert.Contains("Numbers are the only valid input for width and decimal places", answers.Seen(3))
         End Using
 
         Assert.Equal(New Object() {"high", Nothing, Nothing}, ReadColumn(Path.ChangeExtension(file, ".dbf"), "HAB").ToArray())
-        Assert.Equal({"'Deer", "$high|  [CLASS] <> 'rock'"}, IO.File.ReadAllLines(exported))
+        Using reader As New NetTopologySuite.IO.Esri.Dbf.DbfReader(Path.ChangeExtension(file, ".dbf"))
+            Assert.Equal(20, reader.Fields("HAB").Length)
+        End Using
+        ' Only the spaces right before the parenthesis are dropped.
+        Assert.Equal({"'Deer", "$high|  [SCORE] = 0 AND([CLASS] <> 'rock')"}, IO.File.ReadAllLines(exported))
     End Sub
 
     <Fact>
@@ -214,12 +224,22 @@ Public Class PatchAnalystTests
         Dim batch As String = Path.Combine(folder, "batch.txt")
         InConfigHome(folder, Sub()
                                  Directory.CreateDirectory(Path.Combine(folder, "PatchAnalyst"))
-                                 File.WriteAllLines(Path.Combine(folder, "PatchAnalyst", "PatchAnalyst.ini"), {"[PatchBatch]", "Location=" & batch})
+                                 Dim ini As String = Path.Combine(folder, "PatchAnalyst", "PatchAnalyst.ini")
+                                 File.WriteAllLines(ini, {"[Other]", "Location=" & batch})
                                  Dim output As String = Path.Combine(folder, "cores.shp")
 
-                                 Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f) FillCores(f, output), "Batch"))
+                                 ' Batch, like OK, waits for a buffer size that is a number, and says so when the ini names no batch file.
+                                 Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f)
+                                                                                                                        FillCores(f, output)
+                                                                                                                        f.txtBufferSize.Text = "1.0.0"
+                                                                                                                        Assert.False(f.cnmdBatch.Enabled Or f.cmdOK.Enabled)
+                                                                                                                        f.txtBufferSize.Text = "10"
+                                                                                                                        f.cnmdBatch.PerformClick()
+                                                                                                                        File.WriteAllLines(ini, {"[PatchBatch]", "Location=" & batch})
+                                                                                                                    End Sub, "Batch"), Dialogs.Click("OK"))
                                      HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()
                                      Assert.Equal(0, answers.Unanswered)
+                                     Assert.Contains("No batch file is set", answers.Seen(2))
                                  End Using
 
                                  Assert.Equal({"CreateCores " & folder & ", cores, patches, ID, 10, True, True"}, File.ReadAllLines(batch))
@@ -232,13 +252,16 @@ Public Class PatchAnalystTests
         Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")},
                                               {Polygon({0, 0, 0, 300, 400, 300, 400, 0, 0, 0}), 1}, {Polygon({500, 100, 500, 600, 1000, 600, 1000, 100, 500, 100}), 2})
         Dim host As HostApplication = HostWith(input)
+        ' The layer is renamed in the table of contents, and the output goes to another folder.
+        DirectCast(host.Document, MxDocument).FocusMap.Layer(0).Name = "Stands"
+        Dim output As String = Path.Combine(TempFolder(), "hexes.shp")
 
-        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("5"), Dialogs.Type("0.5"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"))
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("5"), Dialogs.Type("0.5"), Dialogs.Type(output, "Save"))
             host.CreateCommand("PatchAnalyst.CreateHexCommand").OnClick()
             Assert.Equal(0, answers.Unanswered)
         End Using
 
-        Dim hexes = NetTopologySuite.IO.Esri.Shapefile.ReadAllGeometries(Path.Combine(Path.GetDirectoryName(input), "hexes.shp"))
+        Dim hexes = NetTopologySuite.IO.Esri.Shapefile.ReadAllGeometries(output)
         Dim extent As NetTopologySuite.Geometries.Geometry = Polygon({0, 0, 0, 600, 1000, 600, 1000, 0, 0, 0})
         ' 23 hexagons of the lattice overlap the 1000 x 600 m extent; a 24th only touches it.
         Assert.Equal(23, hexes.Length)
@@ -254,12 +277,13 @@ Public Class PatchAnalystTests
     <Fact>
     Public Sub HexagonsLargerThanTheExtentAreRefusedWithTheGeneratorsStatus()
         Dim input As String = WriteShapefile(Path.Combine(TempFolder(), "patches.shp"), {New DbfNumericInt32Field("ID")}, {Square(0, 0, 100), 1})
+        Dim output As String = Path.Combine(TempFolder(), "hexes.shp")
 
-        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("10"), Dialogs.Type("0"), Dialogs.Type(Path.Combine(TempFolder(), "hexes.shp"), "Save"), Dialogs.Click("OK"))
+        Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Type("10"), Dialogs.Type("0"), Dialogs.Type(output, "Save"), Dialogs.Click("OK"))
             HostWith(input).CreateCommand("PatchAnalyst.CreateHexCommand").OnClick()
             Assert.Contains("Hexagon area larger than coverage bounding box", answers.Seen.Last())
         End Using
-        Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(input), "hexes.shp")))
+        Assert.False(File.Exists(output))
     End Sub
 
     ''' <summary>Runs the command from its menu item and reads the parameter values its tool's dialog shows, then closes the dialog.</summary>
@@ -283,9 +307,9 @@ Public Class PatchAnalystTests
                      ToolDialogValues("PatchAnalyst.IntersectCommand", "intersect_analysis"))
     End Sub
 
-    Private Shared Function TwoClasses() As String
+    Private Shared Function TwoClasses(ParamArray more As Object()()) As String
         Return WriteShapefile(Path.Combine(TempFolder(), "cover.shp"), {New DbfCharacterField("CLASS", 10), New DbfNumericInt32Field("REGION")},
-            {Square(0, 0, 100), "A", 1}, {Square(300, 0, 100), "A", 2}, {Square(600, 0, 200), "B", 1})
+            {({Square(0, 0, 100), "A", 1}), ({Square(300, 0, 100), "A", 2}), ({Square(600, 0, 200), "B", 1})}.Concat(more).ToArray())
     End Function
 
     Private Shared Function Column(ByVal dbf As String, ByVal field As String) As Double()
@@ -314,16 +338,17 @@ Public Class PatchAnalystTests
 
     <Fact>
     Public Sub SpatialStatisticsWritesOneRowPerClass()
-        Dim host As HostApplication = HostWith(TwoClasses())
+        ' A patch with no class counts toward the landscape only.
+        Dim host As HostApplication = HostWith(TwoClasses({Square(900, 0, 100), Nothing, 1}))
         Dim table As String = RunSpatialStatistics(host, False, Function(f) {f.chkCA, f.chkTLA, f.chkNumP, f.chkMPS, f.chkTE, f.chkED, f.chkMSI})
 
         Assert.Equal(New Object() {"A", "B"}, ReadColumn(table, "Class").ToArray())
         Assert.Equal({20000.0, 40000.0}, Column(table, "CA"))
-        Assert.Equal({60000.0, 60000.0}, Column(table, "TLA"))
+        Assert.Equal({70000.0, 70000.0}, Column(table, "TLA"))
         Assert.Equal({2.0, 1.0}, Column(table, "NumP"))
         Assert.Equal({10000.0, 40000.0}, Column(table, "MPS"))
         Assert.Equal({800.0, 800.0}, Column(table, "TE"))
-        Assert.Equal(800 / 60000, Column(table, "ED")(0), 6)
+        Assert.Equal(800 / 70000, Column(table, "ED")(0), 6)
         ' A square's shape index is its perimeter over that of a circle of its area: 2 / sqrt(pi).
         Assert.All(Column(table, "MSI"), Sub(v) Assert.Equal(2 / Math.Sqrt(Math.PI), v, 5))
         Assert.Equal("stats", DirectCast(DirectCast(host.Document, MxDocument).FocusMap, ESRI.ArcGIS.Carto.Map).StandaloneTable(0).Name)
@@ -344,29 +369,45 @@ Public Class PatchAnalystTests
         Assert.Equal(3200 / 115000, Column(table, "ED")(0), 6)
     End Sub
 
+    ''' <summary>Runs Analysis by Regions from its menu item on the layer by CLASS and REGION into the table, answering the messages on the way; returns what they said.</summary>
+    Private Shared Function RunRegions(ByVal layer As String, ByVal table As String, ParamArray messages As Func(Of Form, Boolean)()) As List(Of String)
+        Using answers As New Dialogs({Dialogs.Click("OK"),
+                                      Dialogs.Fill(Of RegionalAnalysisForm)(Sub(f)
+                                                                               f.lstLayers.SelectedIndex = 0
+                                                                               f.cboClass.SelectedItem = "CLASS"
+                                                                               f.cboRegion.SelectedItem = "REGION"
+                                                                               f.txtTableName.Text = table
+                                                                               f.cmdOK.PerformClick()
+                                                                           End Sub, "Close")}.Concat(messages).ToArray())
+            HostWith(layer).CreateCommand("PatchAnalyst.RegionalAnalysisCommand").OnClick()
+            Assert.Equal(0, answers.Unanswered)
+            CloseTableWindows()
+            Return answers.Seen.Skip(2).ToList()
+        End Using
+    End Function
+
     <Fact>
     Public Sub AnalysisByRegionsWritesOneRowPerRegionAndClass()
-        Dim host As HostApplication = HostWith(TwoClasses())
         Dim table As String = Path.Combine(TempFolder(), "regions.dbf")
-
-        Using answers As New Dialogs(Dialogs.Click("OK"),
-                                     Dialogs.Fill(Of RegionalAnalysisForm)(Sub(f)
-                                                                              f.lstLayers.SelectedIndex = 0
-                                                                              f.cboClass.SelectedItem = "CLASS"
-                                                                              f.cboRegion.SelectedItem = "REGION"
-                                                                              f.txtTableName.Text = table
-                                                                              f.cmdOK.PerformClick()
-                                                                          End Sub, "Close"))
-            host.CreateCommand("PatchAnalyst.RegionalAnalysisCommand").OnClick()
-            Assert.Equal(0, answers.Unanswered)
-        End Using
-        CloseTableWindows()
+        Assert.Empty(RunRegions(TwoClasses(), table))
 
         Assert.Equal({1.0, 1.0, 2.0}, Column(table, "REGION"))
         Assert.Equal(New Object() {"A", "B", "A"}, ReadColumn(table, "Class").ToArray())
         Assert.Equal({10000.0, 40000.0, 10000.0}, Column(table, "CA"))
         Assert.Equal({50000.0, 50000.0, 10000.0}, Column(table, "TLA"))
         Assert.Equal({1.0, 1.0, 1.0}, Column(table, "NumP"))
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisByRegionsStopsWithNoRegionAndAtARegionItCannotRun()
+        ' A layer with no features leaves no region to run, even when the user goes on.
+        Dim empty As String = WriteShapefile(Path.Combine(TempFolder(), "cover.shp"), {New DbfCharacterField("CLASS", 10), New DbfNumericInt32Field("REGION")})
+        Dim table As String = Path.Combine(TempFolder(), "regions.dbf")
+        Assert.StartsWith("Regions Count", RunRegions(empty, table, Dialogs.Click("Yes")).Single())
+        Assert.False(File.Exists(table))
+
+        ' A table in a folder that does not exist stops the run at the first region, and says why.
+        Assert.Contains("Error encountered with REGION = 1", RunRegions(TwoClasses(), Path.Combine(TempFolder(), "gone", "regions.dbf"), Dialogs.Click("OK")).Single())
     End Sub
 
     <Fact>
@@ -380,15 +421,22 @@ Public Class PatchAnalystTests
                                    "RunSpatialStats ArcMap, cover, CLASS, False, False, " & Path.Combine(folder, "stats.dbf") & ", True, [CA,NumP], False, False"})
 
         InConfigHome(folder, Sub()
+                                 ' Then a line too short to run is reported, and the batch file can be run again.
+                                 Dim badBatch As String = Path.Combine(folder, "bad.txt")
+                                 File.WriteAllLines(badBatch, {"CreateCores " & folder})
                                  Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of BatchForm)(Sub(f)
                                                                                              f.txtBatchFileName.Text = batch
                                                                                              f.cmdRun.PerformClick()
+                                                                                             f.txtBatchFileName.Text = badBatch
+                                                                                             f.cmdRun.PerformClick()
+                                                                                             f.cmdRun.PerformClick()
                                                                                              f.Close()
-                                                                                         End Sub), Dialogs.Click("OK"), Dialogs.Click("OK"))
+                                                                                         End Sub), Dialogs.Click("OK"), Dialogs.Click("OK"), Dialogs.Click("OK"), Dialogs.Click("OK"))
                                      HostWith(patches).CreateCommand("PatchAnalyst.BatchParameterCommand").OnClick()
                                      Assert.Equal(0, answers.Unanswered)
                                      ' The line naming a layer not on the map (at Landscape level) is reported and skipped.
-                                     Assert.Equal({"Invalid Layer Selection", "Missing Data"}, answers.Seen.Skip(2).Select(Function(s) s.Split(":"c)(0)))
+                                     Assert.Equal({"Invalid Layer Selection", "Missing Data"}, answers.Seen.Skip(2).Take(2).Select(Function(s) s.Split(":"c)(0)))
+                                     Assert.Equal(2, answers.Seen.Skip(4).Count(Function(s) s.Contains("Index was outside the bounds of the array")))
                                  End Using
                              End Sub)
 

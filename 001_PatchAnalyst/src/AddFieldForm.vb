@@ -70,8 +70,12 @@ Public Class AddFieldForm
                 MsgBox("Invalid field type.  Cannot continue.", MsgBoxStyle.Critical, "Bad data type")
                 Exit Sub
         End Select
-        ' CShort throws if the width or decimal box holds non-numeric text or a value beyond the
-        ' Short range (-32768 to 32767).
+        ' A blank or non-numeric width or decimal box is refused here; CShort still throws for a
+        ' value beyond the Short range (-32768 to 32767).
+        If Not IsNumeric(txtWidth.Text) Or Not IsNumeric(txtDecimalPlaces.Text) Then
+            MsgBox("Numbers are the only valid input for width and decimal places", MsgBoxStyle.OkOnly, "Bad data type")
+            Exit Sub
+        End If
         If Me.AddField(mLayer, txtFieldName.Text, CShort(txtWidth.Text), pType, CShort(txtDecimalPlaces.Text)) Then
 
             Me.Close()
@@ -150,8 +154,10 @@ Public Class AddFieldForm
         pFieldEdit = pField
         With pFieldEdit
             .Name = pName
-            ' Width goes into Precision and decimal places into Scale.
+            ' Width goes into Precision, and into Length for a text field; decimal places go
+            ' into Scale.
             .Precision = pWidth
+            .Length = pWidth
             .Type = pType
             .Scale = pDecimals
         End With

@@ -108,6 +108,7 @@ Public NotInheritable Class AttributeModellingCommand
         ' The form receives the application through its constructor.
         lDAForm = New AttributeModellingForm(m_application)
         lDAForm.ShowDialog()
+        lDAForm.Dispose()
     End Sub
 
     ''' <summary>

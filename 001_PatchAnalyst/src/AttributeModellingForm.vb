@@ -274,6 +274,7 @@ Public Class AttributeModellingForm
         Next lngInd
 
         FileClose(2)
+        If Err.Number <> 0 Then MsgBox("Error in writing " & cmnDlgOpen.FileName & vbCrLf & Err.Description, MsgBoxStyle.Critical, "File Access Error")
 
     End Sub
 
@@ -309,6 +310,7 @@ Public Class AttributeModellingForm
             Loop
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             Exit Sub
         End Try
 
@@ -323,6 +325,7 @@ Public Class AttributeModellingForm
             Loop
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             Exit Sub
         End Try
 
@@ -525,7 +528,8 @@ Public Class AttributeModellingForm
             pProgressFrm.Value = pProgressFrm.Value + 1
         Loop
 
-        pProgressFrm.Hide()
+        CommonProcesses.Release(pFeatureCursor)
+        pProgressFrm.Close()
 
         ' The old field is deleted only after its values are copied, since the copy reads from it.
         If blnDeleteField Then
@@ -684,13 +688,13 @@ Public Class AttributeModellingForm
             ' spaces. For example, "5   [AREA] > 2" is stored as "5|  [AREA] > 2".
             strTarget = Replace(strTarget, " ", "|", , 1)
 
-            ' Check for functions with spaces in.
+            ' Check for functions with spaces in: the spaces right before the first parenthesis
+            ' go, so "ABS ([X])" is stored as "ABS([X])" and the other spaces stay.
             lngParPos = InStr(strTarget, "(")
             If lngParPos > 0 Then
-                While lngParPos > InStr(strTarget, " ")
-                    strTarget = Replace(strTarget, " ", "", , 1)
+                While lngParPos > 1 AndAlso Mid(strTarget, lngParPos - 1, 1) = " "
+                    strTarget = strTarget.Remove(lngParPos - 2, 1)
                     lngParPos = InStr(strTarget, "(")
-                    If InStr(strTarget, " ") = 0 Then Exit While
                 End While
             End If
 

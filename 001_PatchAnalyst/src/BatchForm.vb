@@ -146,84 +146,92 @@ Public Class BatchForm
 
         ' Number 11 keeps the batch file apart from number 1, which the ini and view routines here
         ' use.
-        FileOpen(11, txtBatchFileName.Text, OpenMode.Input)
-        Do While Not EOF(11)
-            teststr = LineInput(11)
-            'parse out the function call
-            functionToRun = Trim(teststr.Substring(0, InStr(teststr, " ")))
-            ArrayParamCount = 0 'count is 0-based
-            ptr = 0
-            If InStr(teststr, "[") > 0 Then
-                ' Only the first [...] on a line is read. ArrayParamCount ends as the number of
-                ' commas inside it, so "[a,b,c]" gives 2 and params(0 To 2).
-                arrayText = Mid(teststr, InStr(teststr, "[") + 1, InStr(teststr, "]") - InStr(teststr, "[") - 1)
-                While InStr(1 + ptr, arrayText, ",") > 0
-                    ptr = InStr(1 + ptr, arrayText, ",")
-                    ArrayParamCount = ArrayParamCount + 1
-                End While
-                params = New String(ArrayParamCount) {}
+        Try
+            FileOpen(11, txtBatchFileName.Text, OpenMode.Input)
+            Do While Not EOF(11)
+                teststr = LineInput(11)
+                ' A line without a list passes no list, whatever the lines before it held.
+                params = Nothing
+                'parse out the function call
+                functionToRun = Trim(teststr.Substring(0, InStr(teststr, " ")))
+                ArrayParamCount = 0 'count is 0-based
                 ptr = 0
-                For i = 0 To ArrayParamCount
-                    If InStr(1 + ptr, arrayText, ",") > 0 Then
-                        params(i) = Mid(arrayText, 1 + ptr, InStr(1 + ptr, arrayText, ",") - 1 - ptr)
+                If InStr(teststr, "[") > 0 Then
+                    ' Only the first [...] on a line is read. ArrayParamCount ends as the number of
+                    ' commas inside it, so "[a,b,c]" gives 2 and params(0 To 2).
+                    arrayText = Mid(teststr, InStr(teststr, "[") + 1, InStr(teststr, "]") - InStr(teststr, "[") - 1)
+                    While InStr(1 + ptr, arrayText, ",") > 0
                         ptr = InStr(1 + ptr, arrayText, ",")
-                    Else
-                        params(i) = Mid(arrayText, 1 + ptr)
-                    End If
-                Next i
-            End If
-            i = 0
-            ptr = 0
-            While InStr(1 + ptr, teststr, ",") > 0
-                ptr = InStr(1 + ptr, teststr, ",")
-                i = i + 1
-            End While
-            ' The list counts as one field, so its inner commas are taken off the line's total. "F
-            ' a, b, [x,y], c" has 4 commas and 1 inside the list, giving paramValue(0 To 3).
-            ArrayParamCount = i - ArrayParamCount
-            ReDim paramValue(ArrayParamCount)
-            ptr = InStr(teststr, " ")
-            For i = 0 To ArrayParamCount
-                If InStr(1 + ptr, teststr, ",") > 0 Then
-                    If InStr(1 + ptr, teststr, ",") - InStr(1 + ptr, teststr, "[") > 0 Then
-                        If InStr(1 + ptr, teststr, "[") <> 0 Then
-                            ' Jump to the first comma after "]" so the list's inner commas are not
-                            ' read as field separators.
-                            ptr = InStr(InStr(teststr, "]"), teststr, ",")
-                            paramValue(i) = "<<ARRAY>>"
+                        ArrayParamCount = ArrayParamCount + 1
+                    End While
+                    params = New String(ArrayParamCount) {}
+                    ptr = 0
+                    For i = 0 To ArrayParamCount
+                        If InStr(1 + ptr, arrayText, ",") > 0 Then
+                            params(i) = Mid(arrayText, 1 + ptr, InStr(1 + ptr, arrayText, ",") - 1 - ptr)
+                            ptr = InStr(1 + ptr, arrayText, ",")
+                        Else
+                            params(i) = Mid(arrayText, 1 + ptr)
+                        End If
+                    Next i
+                End If
+                i = 0
+                ptr = 0
+                While InStr(1 + ptr, teststr, ",") > 0
+                    ptr = InStr(1 + ptr, teststr, ",")
+                    i = i + 1
+                End While
+                ' The list counts as one field, so its inner commas are taken off the line's total. "F
+                ' a, b, [x,y], c" has 4 commas and 1 inside the list, giving paramValue(0 To 3).
+                ArrayParamCount = i - ArrayParamCount
+                ReDim paramValue(ArrayParamCount)
+                ptr = InStr(teststr, " ")
+                For i = 0 To ArrayParamCount
+                    If InStr(1 + ptr, teststr, ",") > 0 Then
+                        If InStr(1 + ptr, teststr, ",") - InStr(1 + ptr, teststr, "[") > 0 Then
+                            If InStr(1 + ptr, teststr, "[") <> 0 Then
+                                ' Jump to the first comma after "]" so the list's inner commas are not
+                                ' read as field separators.
+                                ptr = InStr(InStr(teststr, "]"), teststr, ",")
+                                paramValue(i) = "<<ARRAY>>"
+                            Else
+                                paramValue(i) = Trim(Mid(teststr, 1 + ptr, InStr(1 + ptr, teststr, ",") - 1 - ptr))
+                                ptr = InStr(1 + ptr, teststr, ",")
+                            End If
                         Else
                             paramValue(i) = Trim(Mid(teststr, 1 + ptr, InStr(1 + ptr, teststr, ",") - 1 - ptr))
                             ptr = InStr(1 + ptr, teststr, ",")
                         End If
+                    ElseIf InStr(1 + ptr, teststr, "[") > 0 Then
+                        paramValue(i) = "<<ARRAY>>"
                     Else
-                        paramValue(i) = Trim(Mid(teststr, 1 + ptr, InStr(1 + ptr, teststr, ",") - 1 - ptr))
-                        ptr = InStr(1 + ptr, teststr, ",")
+                        paramValue(i) = Trim(Mid(teststr, 1 + ptr))
                     End If
-                ElseIf InStr(1 + ptr, teststr, "[") > 0 Then
-                    paramValue(i) = "<<ARRAY>>"
-                Else
-                    paramValue(i) = Trim(Mid(teststr, 1 + ptr))
-                End If
-            Next i
+                Next i
 
-            ' Names are matched case-insensitively. A line naming any other function, or with no
-            ' space, is skipped without notice. RunSpatialStats reads fields 1 to 9 and never
-            ' field 0; field 7 must be the bracketed list, which goes in as params.
-            If UCase(functionToRun) = "RUNSPATIALSTATS" Then
-                Dim surveyFrm As New SpatialStatisticsForm(ArcMapHook)
-                surveyFrm.RunSpatialStats(CType(paramValue(1), String), CType(paramValue(2), String), CType(paramValue(3), Boolean), _
-                CType(paramValue(4), Boolean), CType(paramValue(5), String), CType(paramValue(6), Boolean), params, _
-                CType(paramValue(8), Boolean), CType(paramValue(9), Boolean))
-                surveyFrm = Nothing
-            ElseIf UCase(functionToRun) = "CREATECORES" Then
-                Dim coresfrm As New CreateCoresForm(m_pArcMapHook)
-                coresfrm.CreateCores(CType(paramValue(0), String), CType(paramValue(1), String), CType(paramValue(2), String), _
-                CType(paramValue(3), String), CType(paramValue(4), String), CType(paramValue(5), Boolean), _
-                CType(paramValue(6), Boolean))
-                coresfrm = Nothing
-            End If
-        Loop
-        FileClose(11)
+                ' Names are matched case-insensitively. A line naming any other function, or with no
+                ' space, is skipped without notice. RunSpatialStats reads fields 1 to 9 and never
+                ' field 0; field 7 must be the bracketed list, which goes in as params.
+                If UCase(functionToRun) = "RUNSPATIALSTATS" Then
+                    Dim surveyFrm As New SpatialStatisticsForm(ArcMapHook)
+                    surveyFrm.RunSpatialStats(CType(paramValue(1), String), CType(paramValue(2), String), CType(paramValue(3), Boolean), _
+                    CType(paramValue(4), Boolean), CType(paramValue(5), String), CType(paramValue(6), Boolean), params, _
+                    CType(paramValue(8), Boolean), CType(paramValue(9), Boolean))
+                    surveyFrm = Nothing
+                ElseIf UCase(functionToRun) = "CREATECORES" Then
+                    Dim coresfrm As New CreateCoresForm(m_pArcMapHook)
+                    coresfrm.CreateCores(CType(paramValue(0), String), CType(paramValue(1), String), CType(paramValue(2), String), _
+                    CType(paramValue(3), String), CType(paramValue(4), String), CType(paramValue(5), Boolean), _
+                    CType(paramValue(6), Boolean))
+                    coresfrm = Nothing
+                End If
+            Loop
+            FileClose(11)
+        Catch theEx As Exception
+            ' Release file number 11 so a later run can open the batch file again.
+            FileClose(11)
+            MsgBox(theEx.Message)
+        End Try
     End Sub
 
     Private Sub cmdView_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdView.Click

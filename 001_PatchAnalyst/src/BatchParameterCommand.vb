@@ -96,6 +96,7 @@ Public NotInheritable Class BatchParameterCommand
         ' and would otherwise see no application.
         lBatchForm.ArcMapHook = m_application
         lBatchForm.ShowDialog()
+        lBatchForm.Dispose()
     End Sub
 
 End Class

@@ -270,6 +270,9 @@ Module CommonProcesses
 
         If intPerimField = -1 Then
             'When the field does not exist, there is no verify overwrite alert...
+            ' A new field object: the one added as Area belongs to the class now.
+            fldArea = New Field
+            fldEdit = fldArea
             With fldEdit
                 .Name = "Perimeter"
                 .Type = esriFieldType.esriFieldTypeSingle
@@ -311,6 +314,7 @@ Module CommonProcesses
             pFCursor.UpdateFeature(lyrFeat)
             lyrFeat = pFCursor.NextFeature
         Loop
+        Release(pFCursor)
     End Sub
 
 

@@ -92,6 +92,7 @@ Public NotInheritable Class CreateCoresCommand
         ' The form receives the application through its constructor.
         createCoresForm = New CreateCoresForm(m_application)
         createCoresForm.ShowDialog()
+        createCoresForm.Dispose()
     End Sub
 
     ''' <summary>

@@ -43,14 +43,19 @@ Public Class CreateCoresForm
     Private Sub EnableOKButton(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBufferSize.TextChanged, cboIdField.SelectedIndexChanged, cboIdField.TextChanged
         ' The file name has no TextChanged handler here; it only changes through GetSaveLocation,
         ' whose caller repeats this check.
-        cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And txtBufferSize.Text <> ""
+        cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And IsNumeric(txtBufferSize.Text)
         
+    End Sub
+
+    ' Batch needs the same information as OK, so it is enabled with it.
+    Private Sub cmdOK_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.EnabledChanged
+        cnmdBatch.Enabled = cmdOK.Enabled
     End Sub
 
     Private Sub cboIdField_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles cboIdField.Validating
         ' Cancel is written back unchanged, so this validation never keeps focus in the combo box.
         Dim Cancel As Boolean = eventArgs.Cancel
-        cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And txtBufferSize.Text <> ""
+        cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And IsNumeric(txtBufferSize.Text)
         eventArgs.Cancel = Cancel
     End Sub
 
@@ -147,8 +152,9 @@ Public Class CreateCoresForm
 
             ' Only the single line right after the [PatchBatch] header is read, and the text after
             ' its first "=" is trimmed, e.g. "File = cores.txt" gives "cores.txt"; a later header
-            ' overrides an earlier one and with no header the name stays empty.
-            If strLine = "[PatchBatch]" Then
+            ' overrides an earlier one, and with no header, or one on the last line, the name stays
+            ' empty.
+            If strLine = "[PatchBatch]" And Not EOF(1) Then
                 strLine = LineInput(1)
                 strPatchBatchFileName = strLine
                 strPatchBatchFileName = Trim(Mid(strPatchBatchFileName, InStr(strPatchBatchFileName, "=") + 1))
@@ -156,6 +162,11 @@ Public Class CreateCoresForm
         Loop
 
         FileClose(1)
+        If strPatchBatchFileName = "" Then
+            Cursor.Current = Cursors.Default
+            MsgBox("No batch file is set.  Set one in Set and Run Batch Processes.", MsgBoxStyle.Exclamation, "Missing Information")
+            Exit Sub
+        End If
 
         'Add the command to the batch file
         FileOpen(1, strPatchBatchFileName, OpenMode.Append)
@@ -241,7 +252,7 @@ Public Class CreateCoresForm
         GetSaveLocation()
 
 
-        Me.cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And txtBufferSize.Text <> ""
+        Me.cmdOK.Enabled = cboIdField.SelectedIndex >= 0 And txtFilenameOut.Text <> "" And IsNumeric(txtBufferSize.Text)
 
     End Sub
 
@@ -301,7 +312,7 @@ Public Class CreateCoresForm
         With bufferLayer
             'Make sure the ID field exists
             srcIDX = CType(bufferLayer, ITableFields).FindField(strIDFieldName)
-            pIDField = CType(bufferLayer, ITableFields).Field(srcIDX)
+            If srcIDX >= 0 Then pIDField = CType(bufferLayer, ITableFields).Field(srcIDX)
             If pIDField Is Nothing Then
                 MsgBox("Cannot find ID field " & strIDFieldName & " in layer " & strLayerName, MsgBoxStyle.Exclamation, "Cannot Buffer Layer")
                 Return Nothing
@@ -381,16 +392,17 @@ Public Class CreateCoresForm
 
                 'Create the buffer geometry
                 geomPatch = patchFeat.Shape
-                Dim pbuffer1 As IGeometry = topoOp.Buffer(bufferDbl)
+                Dim pbuffer1 As IGeometry = Nothing
 
                 currentBufferDbl = bufferDbl
                 ' Each retry moves the distance another 0.00005 inward, e.g. -50 becomes
-                ' -50.00005, and clears Err first, so the loop stops once a buffer call leaves no
-                ' error with this code.
-                While Err.Number = &H80040239
-                    currentBufferDbl = currentBufferDbl - 0.00005
-                    Err.Clear()
-                    pbuffer1 = topoOp.Buffer(currentBufferDbl)
+                ' -50.00005, so the loop stops once a buffer call no longer fails with this code.
+                While pbuffer1 Is Nothing
+                    Try
+                        pbuffer1 = topoOp.Buffer(currentBufferDbl)
+                    Catch ex As COMException When ex.ErrorCode = &H80040239
+                        currentBufferDbl = currentBufferDbl - 0.00005
+                    End Try
                 End While
 
                 Dim pPolygon As IPolygon = pbuffer1
@@ -415,6 +427,8 @@ Public Class CreateCoresForm
                             geomCollection = geomBag
                         Catch ex As Exception
                             MsgBox("Error encountered trying to create buffers")
+                            insFeatCur.Flush()
+                            frmProgress.Close()
                             Return Nothing
                         End Try
 
@@ -488,10 +502,13 @@ Public Class CreateCoresForm
         Try
             insFeatCur.Flush()
         Catch ex As Exception
-            ' Failures here and in the add-to-map step are thrown to the caller instead of shown
-            ' in a message box.
-            Throw New Exception("Unable to apply final change")
+            ' Failures here and in the add-to-map step are shown, and the run ends.
+            frmProgress.Close()
+            MsgBox("Unable to apply final change" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Create Cores")
+            Return Nothing
         End Try
+        CommonProcesses.Release(insFeatCur)
+        CommonProcesses.Release(featCur)
 
         Try
             If blnAddToMap Then
@@ -504,7 +521,9 @@ Public Class CreateCoresForm
                 Map.AddLayer(lyrFLayer)
             End If
         Catch ex As Exception
-            Throw New Exception("Error encountered trying to add " & bufferFC.AliasName & " to the map")
+            frmProgress.Close()
+            MsgBox("Error encountered trying to add " & bufferFC.AliasName & " to the map" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Create Cores")
+            Return Nothing
         End Try
 
         frmProgress.Close()
@@ -531,8 +550,8 @@ Public Class CreateCoresForm
         pGeomDef = New GeometryDef
         pGeomDefEdit = pGeomDef
         pGeomDefEdit.GeometryType = esriGeometryType.esriGeometryPolygon
-        ' The output class gets an unknown coordinate system, not the map's or the source layer's.
-        pGeomDefEdit.SpatialReference = New UnknownCoordinateSystem
+        ' The output class gets the map's coordinate system, which CreateCores gives the cores.
+        pGeomDefEdit.SpatialReference = Map.SpatialReference
 
         With pFieldEdit
             .Name = "Shape"

@@ -164,9 +164,9 @@ Public Overrides Sub OnClick()
         Catch ex As Exception
         End Try
     End If
-    ' Only the base name of the chosen file is used. The output is written to the input layer's
-    ' directory.
-    Dim strHexOutput As String = CreateHex(Path.Combine(workspace.PathName, pInputLayer.Name & ".shp"), fd.FileName, strArea, strOffest)
+    ' The input is the layer's shapefile, whatever the layer is called in the table of contents.
+    ' The output goes to the chosen file's folder.
+    Dim strHexOutput As String = CreateHex(Path.Combine(workspace.PathName, dataset.Name & ".shp"), fd.FileName, strArea, strOffest)
     ' An empty result means failure, and the user has already been told why.
     If strHexOutput = "" Then Exit Sub
 
@@ -249,7 +249,7 @@ Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilenam
     strDirectory = Left(strShapeInFilename, InStrRev(strShapeInFilename, IO.Path.DirectorySeparatorChar) - 1)
     Dim fileOut As String
     Try
-        fileOut = CommonProcesses.MakeFileName(strDirectory, Path.GetFileNameWithoutExtension(strShapeOutFilename), "shp")
+        fileOut = CommonProcesses.MakeFileName(Path.GetDirectoryName(strShapeOutFilename), Path.GetFileNameWithoutExtension(strShapeOutFilename), "shp")
     Catch ex As Exception
         ' Exit Function returns Nothing, which compares equal to "" in the caller's check.
         Exit Function
@@ -278,6 +278,7 @@ Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilenam
     newProcess.Start()
     ' This blocks the ArcMap UI thread until the generator exits.
     newProcess.WaitForExit()
+    newProcess.Dispose()
 
     'Open error file
     strDirectory = Replace(strDirectory, """", "")

@@ -23,6 +23,7 @@ Module CustomInputModule
             ' The answer is the list's text once the dialog closes: the item chosen or typed, or ""
             ' after Cancel.
             ListInput = .lstDataSet.Text
+            .Dispose()
         End With
     End Function
 
@@ -55,6 +56,7 @@ Module CustomInputModule
 
             ' If nothing is selected the function returns Nothing, not an empty array.
             If .lstDataSet.SelectedItems.Count = 0 Then
+                .Dispose()
                 Exit Function
             Else
                 Dim count As Short = 0
@@ -70,6 +72,7 @@ Module CustomInputModule
                 MultiChoiceListInput = answers
 
             End If
+            .Dispose()
 
         End With
 

@@ -77,17 +77,15 @@ Public NotInheritable Class DissolveCommand
     End Sub
     Private m_application As ESRI.ArcGIS.Framework.IApplication
     ''' <summary>
-    ''' The map is cached on first use of Map and never refreshed in this class, so a later change
-    ''' of focus map is not picked up.
+    ''' The map is read from the current document on every use of Map, so it follows a change of
+    ''' focus map.
     ''' </summary>
     Private WithEvents m_map As ESRI.ArcGIS.Carto.Map
 
     Public ReadOnly Property Map() As IMap
         Get
-            If m_map Is Nothing Then
-                Dim pDoc As IMxDocument = m_application.Document
-                m_map = CType(pDoc.FocusMap, ESRI.ArcGIS.Carto.Map)
-            End If
+            Dim pDoc As IMxDocument = m_application.Document
+            m_map = CType(pDoc.FocusMap, ESRI.ArcGIS.Carto.Map)
             Return m_map
         End Get
     End Property

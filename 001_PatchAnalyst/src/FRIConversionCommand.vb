@@ -130,13 +130,14 @@ Public NotInheritable Class FRIConversionCommand
 
         fldIdx = fc.FindField(fldName)
         pBar.progBar.Maximum = fc.FeatureCount(Nothing)
-        Dim progAmt As Short = 0
-        ' An error anywhere stops the run: features already written keep their values, the rest
-        ' are skipped, and the progress form is still closed below.
+        Dim progAmt As Integer = 0
+        ' An error anywhere stops the run with a message: features already written keep their
+        ' values, the rest are skipped, and the progress form is still closed below.
         Try
             pBar.Show()
             Do Until test Is Nothing
-                myFRI = test.Value(fldIdx)
+                ' A null string reads as empty, so the feature gets no species values.
+                myFRI = test.Value(fldIdx) & ""
 
                 ' Each token is a species code, a space, then one digit. For example, "SB 8BW 1PO
                 ' 1" gives SB=8, BW=1 and PO=1. A token of any other shape raises an error that
@@ -218,9 +219,10 @@ Public NotInheritable Class FRIConversionCommand
             Loop
 
         Catch ex As Exception
-
+            MsgBox("Error interpreting the FRI string" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "FRI String Conversion")
         End Try
 
+        Call CommonProcesses.Release(cursUpdate)
         pBar.Close()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub

@@ -272,8 +272,9 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
                 'distance formula
                 threshDist = Math.Sqrt(((pCent.X - bunchCent.X) * (pCent.X - bunchCent.X)) + ((pCent.Y - bunchCent.Y) * (pCent.Y - bunchCent.Y)))
                 ' The distance is plain Euclidean on the stored X/Y, so it is in the layer's
-                ' coordinate units. With decimal degrees, the threshold is in degrees.
-                If threshDist <= maxThresholdDistance Then
+                ' coordinate units. With decimal degrees, the threshold is in degrees. A feature
+                ' with no value (null) is left out of the mean.
+                If threshDist <= maxThresholdDistance And Not IsDBNull(bunchFeat.Value(fldIndex1)) Then
                     ' numFeatures is a Short, so more than 32,767 features in range raises an
                     ' overflow.
                     numFeatures += 1
@@ -282,10 +283,11 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
 
                 bunchFeat = bunchFCur.NextFeature
             Loop
+            Call CommonProcesses.Release(bunchFCur)
 
-            ' numFeatures is 0 only when nothing, not even the feature itself, is within the
-            ' threshold, as with a negative one. In that case 0 is written instead of dividing by
-            ' zero.
+            ' numFeatures is 0 only when nothing with a value, not even the feature itself, is
+            ' within the threshold, as with a negative one. In that case 0 is written instead of
+            ' dividing by zero.
             If numFeatures <> 0 Then
                 bumFeat.Value(fldIndex2) = humungous / numFeatures 'add the mean
             Else

@@ -101,15 +101,23 @@ Public NotInheritable Class PatchHelpCommand
         ' A new viewer starts only before the first click or after the previous viewer has exited.
         ' Otherwise the click does nothing.
         If m_helpProcess Is Nothing OrElse m_helpProcess.HasExited Then
+            If m_helpProcess IsNot Nothing Then m_helpProcess.Dispose()
             m_helpProcess = New Process
             ' The help file must sit beside the assembly. For example, a DirectoryPath of
             ' "C:\Tools\PA" gives "C:\Tools\PA\pa_help.chm", which xdg-open opens in the viewer
             ' associated with .chm files.
             Dim psi As New ProcessStartInfo("xdg-open", """" & IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm") & """")
             m_helpProcess.StartInfo = psi
-            ' If the start fails, no Windows error dialog is shown. Start throws instead.
+            ' If the start fails, no Windows error dialog is shown. Start throws instead, which is
+            ' shown, and no process is kept, so the next click tries again.
             m_helpProcess.StartInfo.ErrorDialog = False
-            m_helpProcess.Start()
+            Try
+                m_helpProcess.Start()
+            Catch ex As Exception
+                m_helpProcess = Nothing
+                MsgBox("The help file could not be opened." & vbNewLine & ex.Message)
+                Exit Sub
+            End Try
             helpFileClosed = False
         End If
 

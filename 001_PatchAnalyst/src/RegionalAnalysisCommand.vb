@@ -104,6 +104,7 @@ Public NotInheritable Class RegionalAnalysisCommand
         Dim regionAnalysis As New RegionalAnalysisForm(m_application)
         If m_application Is Nothing Then
             MsgBox("Error with ArcMap hook", MsgBoxStyle.Exclamation, "Cannot Continue")
+            regionAnalysis.Dispose()
             Exit Sub
         End If
 
@@ -113,6 +114,7 @@ Public NotInheritable Class RegionalAnalysisCommand
 
         ' Modal, so OnClick returns only after the dialog closes.
         regionAnalysis.ShowDialog()
+        regionAnalysis.Dispose()
 
     End Sub
 

@@ -140,10 +140,11 @@ Public Class RegionalAnalysisForm
             result = MsgBox("Regions field has more than 50 unique records." + vbNewLine + "CONTINUE?", MsgBoxStyle.YesNo, "Regions Count")
             If result = MsgBoxResult.No Then Exit Sub
         End If
-        ' UBound below 1 means at most one value, and -1 for an empty list.
+        ' UBound below 1 means at most one value, and -1 for an empty list, which leaves no
+        ' region to run whatever the answer.
         If UBound(lRegionValues) < 1 Then
             result = MsgBox("Regions field has 1 or less unique records." + vbNewLine + "CONTINUE?", MsgBoxStyle.YesNo, "Regions Count")
-            If result = MsgBoxResult.No Then Exit Sub
+            If result = MsgBoxResult.No Or UBound(lRegionValues) < 0 Then Exit Sub
         End If
 
         If optClass.Checked = True Then
@@ -171,11 +172,13 @@ Public Class RegionalAnalysisForm
             Me.Refresh()
             For i = 0 To UBound(lRegionValues)
                 Try
-                    ' An exception in one region's run is caught with no message, and the loop
-                    ' moves on to the next region.
+                    ' An exception in one region's run is shown and ends the analysis; the rows of
+                    ' the regions before it stay in the table.
                     Call Me.RunRegionalSpatialStats(m_pArcMapHook, pFLayer.Name, ClassField, False, _
                         False, txtTableName.Text, blnFirstTime, strFunctList, Not optClass.Checked, False, RegionField, (lRegionValues(i)))
                 Catch ex As Exception
+                    MsgBox("Error encountered with " & RegionField & " = " & lRegionValues(i) & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Analysis by Regions")
+                    Exit Sub
                 End Try
                 blnFirstTime = True             'the remaining runs will append to existing table
                 ' For example, with four regions (UBound 3), after i = 2 this shows Int(3 / 4 *
@@ -582,7 +585,7 @@ NextClassValue:
                 strTempFileName = fcOriginal.AliasName
                 If Len(strTempFileName) > 25 Then strTempFileName = strTempFileName.Substring(0, 25)
                 For i = 1 To 9999
-                    If i = 10 Then strTempFileName = strTempFileName.Substring(0, 24)
+                    If i = 10 And Len(strTempFileName) > 24 Then strTempFileName = strTempFileName.Substring(0, 24)
                     If File.Exists(strDirName + IO.Path.DirectorySeparatorChar + strTempFileName + "_" + i.ToString + ".shp") = False Then Exit For
                 Next
                 pNewDataset = pOriginalDataset.Copy(strTempFileName + "_" + i.ToString, pFWorkspace)
@@ -646,7 +649,7 @@ NextClassValue:
         If UBound(pFieldList) > 0 Then ReDim Preserve pFieldList(UBound(pFieldList) - 1)
 
         If Not pFieldList(0) Is Nothing Then
-            For j = 0 To UBound(pFieldList) - 1
+            For j = 0 To UBound(pFieldList)
                 pTempTable2.DeleteField(pFieldList(j))
             Next
         End If

@@ -268,16 +268,16 @@ Module SpatialStatisticFunctions
         ' Each pass removes every feature carrying the current value, so the count falls to zero
         ' after the last distinct value and the loop ends.
         Do While pFSelect.SelectionSet.Count <> 0
-            If pDict.ContainsKey(pFeature.Value(lngFieldIndex)) = False Then
-                If IsDBNull(pFeature.Fields.Field(lngFieldIndex)) Then
-                    pDict.Add(pFeature.Value(lngFieldIndex), "Null")
-                End If
-
+            If IsDBNull(pFeature.Value(lngFieldIndex)) = False AndAlso pDict.ContainsKey(pFeature.Value(lngFieldIndex)) = False Then
                 pDict.Add(pFeature.Value(lngFieldIndex), pFeature.Value(lngFieldIndex))
             End If
 
             'Set the query
-            If blnStringField Then
+            ' A null value is no class in the list, as no where clause built from the list could
+            ' find its features; they are taken off the selection with IS NULL.
+            If IsDBNull(pFeature.Value(lngFieldIndex)) Then
+                pQueryFilter.WhereClause = ClassField & " IS NULL"
+            ElseIf blnStringField Then
                 ' String values are wrapped in single quotes, with embedded quotes doubled, so a
                 ' value such as O'Neil becomes 'O''Neil'.
                 pQueryFilter.WhereClause = ClassField & "='" & Replace(CStr(pFeature.Value(lngFieldIndex)), "'", "''") & "'"

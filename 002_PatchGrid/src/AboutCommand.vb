@@ -97,6 +97,7 @@ Public NotInheritable Class AboutCommand
 
         ' ShowDialog blocks until the about box is closed.
         aboutForm.ShowDialog()
+        aboutForm.Dispose()
     End Sub
 
 End Class

@@ -106,6 +106,7 @@ Public NotInheritable Class HelpCommand
         'the same help process is used between
         'button clicks unless the process hasexited.
         If m_helpProcess Is Nothing OrElse m_helpProcess.HasExited Then
+            If m_helpProcess IsNot Nothing Then m_helpProcess.Dispose()
             m_helpProcess = New Process()
         Else
             Exit Sub
@@ -115,9 +116,16 @@ Public NotInheritable Class HelpCommand
         Dim psi As ProcessStartInfo = New ProcessStartInfo("xdg-open", """" & IO.Path.Combine(My.Application.Info.DirectoryPath, "pa_help.chm") & """")
         m_helpProcess.StartInfo = psi
         ' With ErrorDialog False, a missing file or missing association makes Start throw instead
-        ' of showing the Windows error dialog.
+        ' of showing the Windows error dialog. That is shown, and no process is kept, so the next
+        ' click tries again.
         m_helpProcess.StartInfo.ErrorDialog = False
-        m_helpProcess.Start()
+        Try
+            m_helpProcess.Start()
+        Catch ex As Exception
+            m_helpProcess = Nothing
+            MsgBox("The help file could not be opened." & vbNewLine & ex.Message)
+            Exit Sub
+        End Try
         helpFileClosed = False
     End Sub
 

@@ -227,7 +227,8 @@ Namespace ArcObjectsStandIn
                 Case esriFieldType.esriFieldTypeDate
                     Return DbfField.Create(f.Name, GetType(DateTime))
                 Case Else
-                    width = If(f.Length > 0, f.Length, If(width > 0, width, 50))
+                    ' A text field's width is its Length alone: Precision is for numbers.
+                    width = If(f.Length > 0, f.Length, 50)
                     Return New DbfCharacterField(f.Name, Math.Min(width, 254))
             End Select
         End Function
