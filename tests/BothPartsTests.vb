@@ -11,6 +11,25 @@ Public Class BothPartsTests
     End Sub
 
     <Fact>
+    Public Sub HelpSaysSoWhenItCannotStartAndTriesAgainOnTheNextClick()
+        ' With no program on the path to open the help file with, each click reports it.
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", TempFolder())
+        Try
+            For Each progId As String In {"PatchAnalyst.PatchHelpCommand", "PatchGrid.HelpCommand"}
+                Dim command = HostWith().CreateCommand(progId)
+                Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Click("OK"))
+                    command.OnClick()
+                    command.OnClick()
+                    Assert.Equal(2, answers.Seen.Where(Function(s) s.Contains("The help file could not be opened.")).Count())
+                End Using
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OpenSampleDataSaysSoWhenTheDataIsMissing()
         InConfigHome(TempFolder(), Sub()
                                        For Each progId As String In {"PatchAnalyst.OpenSampleDataCommand", "PatchGrid.OpenSampleDataCommand"}

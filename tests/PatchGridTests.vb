@@ -76,6 +76,13 @@ Public Class PatchGridTests
         Assert.Equal(New Object() {1, 2, 1}, ReadColumn(vat, "OldValue").ToArray())
         Assert.Equal({400.0, 700.0, 400.0}, ReadColumn(vat, "Area").Select(Function(v) CDbl(v)))
         Assert.Equal({80.0, 160.0, 80.0}, ReadColumn(vat, "Perimeter").Select(Function(v) CDbl(v)))
+
+        ' A run that fails, here for a save folder that does not exist, says so.
+        Dim host As HostApplication = HostWith(WriteGrid(Path.Combine(TempFolder(), "land.asc"), "1 2"))
+        Using answers As New Dialogs(Dialogs.Click("OK"))
+            DirectCast(host.CreateCommand("PatchGrid.CreatePatchCommand"), PatchGrid.CreatePatchCommand).RunClumper(DirectCast(host.Document, MxDocument).FocusMap.Layer(0), "Value", False, Path.Combine(TempFolder(), "gone"))
+            Assert.Contains("Error encountered running clumper", answers.Seen.Single())
+        End Using
     End Sub
 
     <Fact>
@@ -99,6 +106,7 @@ Public Class PatchGridTests
                                                                         f.cboClass.SelectedItem = "Value"
                                                                         f.chkLandscape.Checked = True
                                                                         f.chkClass.Checked = True
+                                                                        f.cmdSelectBasic.PerformClick()
                                                                         f.cmdSelectNone.PerformClick()
                                                                         For Each box In {f.chkClassArea, f.chkNumOfPatches, f.chkTotalEdge, f.chkMeanShapeIndex, f.chkShannonsDiversity, f.chkAdditionalClass}
                                                                             box.Checked = True
@@ -135,6 +143,8 @@ Public Class PatchGridTests
                                                                         f.cboClass.SelectedItem = "Value"
                                                                         f.chkLandscape.Checked = True
                                                                         f.cmdParams.PerformClick()
+                                                                        f.cmdParams.PerformClick()
+                                                                        Assert.Equal("20", f.txtBufferDistance.Text)
                                                                         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(p) TypeOf p Is PatchGrid.AnalysisParametersForm)
                                                                         f.txtOutputTableName.Text = table
                                                                         f.cmdOK.PerformClick()
@@ -144,6 +154,7 @@ Public Class PatchGridTests
                                                                           p.txtBoundaryInfl.Text = "0"
                                                                           p.txtBufferDistance.Text = "20"
                                                                       End Sub, "OK"),
+                    Dialogs.Fill(Of PatchGrid.AnalysisParametersForm)(Sub(p) p.txtBufferDistance.Text = "30", "Cancel"),
                     Dialogs.Click("OK"))
 
         ' One 6 x 6 patch of 10 m cells: with boundary influence 0 its border is no edge, and an
@@ -184,7 +195,9 @@ Public Class PatchGridTests
         Assert.Equal({0.0, 0.04, 0.04, 0.0, 0.04, 0.04}, ReadColumn(table, "CA").Select(Function(v) Math.Round(CDbl(v), 4)))
         Assert.Equal({0.0, 45.0, 45.0, 0.0, 45.0, 45.0}, ReadColumn(table, "ClassHist").Select(Function(v) CDbl(v)))
         Assert.Equal(New Object() {0, 2}, ReadColumn(Path.Combine(folder, "SStatsByRgns--HistogramTable.dbf"), "Class-3").ToArray())
-        Assert.Equal(New Object() {80, 0}, ReadColumn(Path.Combine(folder, "SStatsByRgns--TotalEdgeCrosstab.dbf"), "Class-1").ToArray())
+        Assert.Equal(New Object() {80.0, 0.0}, ReadColumn(Path.Combine(folder, "SStatsByRgns--TotalEdgeCrosstab.dbf"), "Class-1").ToArray())
+        ' Class areas under a hectare keep their fractions.
+        Assert.Equal(New Object() {0.04, 0.0}, ReadColumn(Path.Combine(folder, "SStatsByRgns--ClassAreaCrosstab.dbf"), "Class-1").ToArray())
         Dim join As String = Path.Combine(folder, "Join.dbf")
         Assert.Equal(New Object() {1, 2}, ReadColumn(join, "REGION").ToArray())
         Assert.Equal({2.0, 2.5}, ReadColumn(join, "MEAN").Select(Function(v) CDbl(v)))

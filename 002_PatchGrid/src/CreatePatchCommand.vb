@@ -190,6 +190,7 @@ Public NotInheritable Class CreatePatchCommand
         ' Based on GeoAnalyst's Explore->Clump method.  Extracts basic properties of region groups from a grid file
         Dim ClumpedOnce As Boolean
         ClumpedOnce = False
+        Dim pfrm As frmProgress
         Try
             ' This is to let us xfer info from original clumped file
             Dim pMap As esriOutput.IMap
@@ -304,6 +305,7 @@ Public NotInheritable Class CreatePatchCommand
             Try
                 pOut = CommonGridProcesses.GetRasterDSfromGeoDS(pRegionGroupGeoDS)
 
+                CommonGridProcesses.Release(pTabCursor)
                 pGridTableOp = New GridTableOp
                 pTabCursor = pGridTableOp.Update(pOut, Nothing, True)
 
@@ -404,7 +406,6 @@ Public NotInheritable Class CreatePatchCommand
             LinkIndex = CShort(pTabCursor.FindField("Link"))
             Dim thingy As Short = 0
             Dim propertyRow As esriGeodatabase.IRow
-            Dim pfrm As frmProgress
             pfrm = New frmProgress(CType(m_application.hWnd, IntPtr))
             pfrm.lblProgress.Text = "Calculating Area and Perimeter"
             ' The bar maximum is the number of patch rows. It advances once for each grid table
@@ -511,13 +512,13 @@ Public NotInheritable Class CreatePatchCommand
                 ' MakePermanentRaster takes the workspace and the name separately, so only the
                 ' folder name is kept here.
                 Foldername = Replace(Foldername, sworkspace & IO.Path.DirectorySeparatorChar, "")
-                ' DblTest is True only when MakePermanentRaster returns False, and then the
-                ' unsaved pOut is shown. If the call throws, DblTest stays False and the layer is
-                ' opened from disk.
+                ' DblTest is True when MakePermanentRaster returns False or throws, and then the
+                ' unsaved pOut is shown instead of a layer opened from disk.
                 DblTest = Not CommonGridProcesses.MakePermanentRaster(pOut.CreateDefaultRaster, sworkspace, Foldername)
 
             Catch ex As Exception
                 MsgBox("error here")
+                DblTest = True
             End Try
 
 
@@ -534,6 +535,7 @@ Public NotInheritable Class CreatePatchCommand
                 aout.CreateFromDataset(worko)
             Catch ex As Exception
                 MsgBox("Error encountered running clumper" & vbCrLf & ex.Message)
+                Exit Sub
             End Try
             ChangeRenderToUVRenderer(aout, PropIDFieldName, DictVal)
             pLay = aout
@@ -579,6 +581,8 @@ Public NotInheritable Class CreatePatchCommand
                 Dim sf As StackFrame = st.GetFrame(i)
                 SB += "  "
             Next
+            If pfrm IsNot Nothing Then pfrm.Close()
+            MsgBox("Error encountered running clumper" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Create Patch")
         End Try
 
     End Sub
@@ -593,9 +597,9 @@ Public NotInheritable Class CreatePatchCommand
         Dim pRasterlayer As esriOutput.IRasterLayer = InputRasterLayer
         Dim pRaster As esriGeodatabase.IRaster = pRasterlayer.Raster
         Dim pColorRamp As esriSymb.IRandomColorRamp = New esriSymb.RandomColorRamp
-        ' The ramp size is one colour per table row, which matches the number of entries added
-        ' below.
-        pColorRamp.Size = DictValues.Count
+        ' The ramp size is one colour per class, which matches the number of entries added
+        ' below; grid values sharing a class share its entry.
+        pColorRamp.Size = DictValues.Values.Distinct().Count()
 
         ' A fixed seed gives the same colours for the same class count on every run.
         pColorRamp.Seed = 100
@@ -615,18 +619,20 @@ Public NotInheritable Class CreatePatchCommand
                 Dim h As Integer = CInt(CommonGridProcesses.GetCode(xn))
                 System.Enum.IsDefined(GetType(ESRI.ArcGIS.DataSourcesRaster.esriRasterError), h)
             End If
+            ' Without its raster the renderer is of no use, so the layer keeps its own.
+            MsgBox("Error encountered running clumper" & vbCrLf & ex.Message)
+            Exit Sub
         End Try
 
-        ' There is a single heading, and it holds one class for each DictValues entry.
+        ' There is a single heading, and it holds one class for each distinct DictValues entry.
         pRasUVRend.HeadingCount = 1
-        pRasUVRend.ClassCount(0) = DictValues.Count
+        pRasUVRend.ClassCount(0) = DictValues.Values.Distinct().Count()
         pRasUVRend.Field = FieldName
 
         ' The values are sorted so the legend runs in class order. Array.Sort on Object needs the
         ' class values to be comparable with each other. The colour for each class is picked by
         ' its sorted position.
-        Dim aArray(DictValues.Values.Count - 1) As Object
-        DictValues.Values.CopyTo(aArray, 0)
+        Dim aArray() As Object = DictValues.Values.Distinct().ToArray()
         Array.Sort(aArray)
 
         Dim pFillSym As ISimpleFillSymbol

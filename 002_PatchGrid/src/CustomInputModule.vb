@@ -47,6 +47,7 @@ Module CustomInputModule
         dsform.lstDataSet.Text = ""
         dsform.ShowDialog()
         selection = dsform.lstDataSet.Text
+        dsform.Dispose()
         dsform = Nothing
         Return selection
     End Function

@@ -152,6 +152,7 @@ Public NotInheritable Class GridClipCommand
         Dim pFeatureLayer As IFeatureLayer
         Dim polyName As String
         nPolyShps = 0
+        ReDim Grids(-1)
         pLayer = pEnumLayer.Next
         While Not pLayer Is Nothing
 
@@ -164,8 +165,8 @@ Public NotInheritable Class GridClipCommand
                 If pPolyFeatureClass.ShapeType <> esriGeometryType.esriGeometryPolygon Then
 
                 Else
-                    ' Refilling from index 0 with ReDim Preserve trims away the raster names left
-                    ' over from the first list.
+                    ' Grids was emptied above, so no raster name from the first list is offered
+                    ' here, even with no polygon layer at all.
                     ReDim Preserve Grids(nPolyShps)
                     Grids(nPolyShps) = pLayer.Name
                     nPolyShps = nPolyShps + 1
@@ -219,8 +220,8 @@ Public NotInheritable Class GridClipCommand
             pFCName.FeatureType = pFeatClass.FeatureType
             pFCName.ShapeType = pFeatClass.ShapeType
             pFCName.ShapeFieldName = pFeatClass.ShapeFieldName
-            ' Only the generated name is wanted, so the .tmp suffix is stripped.
-            TempShapefileName = Replace(System.IO.Path.GetTempFileName(), ".tmp", "")
+            ' Only the generated name is wanted, without its folder and .tmp suffix.
+            TempShapefileName = IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetTempFileName())
             Dim pWSFact As IWorkspaceFactory
             pWSFact = New ShapefileWorkspaceFactory
             Dim srcWS As IFeatureWorkspace
@@ -329,11 +330,12 @@ Public NotInheritable Class GridClipCommand
 
 
     ''' <summary>
-    ''' Any feature layer counts here, not only polygon layers; at least one feature layer and one
-    ''' raster layer are needed.
+    ''' Outside ArcMap the command stays disabled. Any feature layer counts here, not only polygon
+    ''' layers; at least one feature layer and one raster layer are needed.
     ''' </summary>
     Public Overrides ReadOnly Property Enabled() As Boolean
         Get
+            If Not m_enabled Then Return False
             Dim pEnumLayer As IEnumLayer
             pEnumLayer = Map.Layers(Nothing, True)
 

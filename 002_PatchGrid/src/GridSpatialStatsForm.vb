@@ -232,13 +232,13 @@ Public Class GridSpatialStatsForm
             If TypeOf ctl Is CheckBox Then
                 If m_BasicChecks.ContainsKey(CType(ctl, CheckBox)) Then
                     ' Basic boxes are checked only while enabled. Any other enabled box is
-                    ' cleared.
+                    ' cleared, but for the level boxes and Add to Map.
                     If ctl.Enabled Then
                         chkBox = CType(ctl, CheckBox)
                         chkBox.CheckState = CheckState.Checked
                     End If
                 Else
-                    If ctl.Enabled And Not ctl.Name = "chkAddToMap" Then
+                    If ctl.Enabled And Not ctl.Name = "chkAddToMap" And Not ctl.Name = "chkLandscape" And Not ctl.Name = "chkClass" Then
                         chkBox = CType(ctl, CheckBox)
                         chkBox.CheckState = CheckState.Unchecked
                     End If
@@ -565,7 +565,7 @@ Public Class GridSpatialStatsForm
             ' This assumes 4 bytes per cell for the float export. For 5000 rows by 4000 columns,
             ' that is 80,000,000 bytes, reported as 80 MB, with coefficient 0.08 for the GB
             ' message.
-            spaceRequired = ((rowsmat * colsmat * 4) / 1000) / 1000
+            spaceRequired = ((CDbl(rowsmat) * colsmat * 4) / 1000) / 1000
             coefficient = spaceRequired / 1000
 
             sNumClass = UBound(GetClassValues(pRasLayerIn, "value")) + 1
@@ -855,132 +855,133 @@ Public Class GridSpatialStatsForm
 
                 End If
 
-                Dim txtReader As New StreamReader(txtLCAList(j))
-                Do While Not txtReader.EndOfStream
-                    txtLine = txtReader.ReadLine
-                    i = 0
-                    txtLine = Trim(txtLine)
-                    ' Only a line starting with "LID " is a header. Data lines are matched by
-                    ' position against the latest header, so a file must begin with its header
-                    ' line.
-                    bProcessed = txtLine.StartsWith("LID ")
+                Using txtReader As New StreamReader(txtLCAList(j))
+                    Do While Not txtReader.EndOfStream
+                        txtLine = txtReader.ReadLine
+                        i = 0
+                        txtLine = Trim(txtLine)
+                        ' Only a line starting with "LID " is a header. Data lines are matched by
+                        ' position against the latest header, so a file must begin with its header
+                        ' line.
+                        bProcessed = txtLine.StartsWith("LID ")
 
-                    If bProcessed Then
-                        nDict = New Dictionary(Of String, Integer) 'So catch the field errors with a dictionary
-                    End If
-
-                    Do While txtLine <> ""
                         If bProcessed Then
-                            If (InStr(txtLine, " ")) = 0 Then
-                                nDict.Add(txtLine, i)
-                            Else
-                                ' Tokens are split at spaces and trimmed, so runs of spaces
-                                ' collapse. "LID   TYPE  CA" records LID at 0, TYPE at 1 and CA at
-                                ' 2. A repeated header name makes Add throw.
-                                nDict.Add(Trim(txtLine.Substring(0, InStr(txtLine, " "))), i)
-
-                            End If
-                        Else
-                            If InStr(txtLine, " ") = 0 Then
-                                sList(i) = txtLine
-                            Else
-                                sList(i) = Trim(txtLine.Substring(0, InStr(txtLine, " ")))
-                            End If
+                            nDict = New Dictionary(Of String, Integer) 'So catch the field errors with a dictionary
                         End If
-                        If InStr(txtLine, " ") = 0 Then
-                            txtLine = ""
-                        Else
-                            txtLine = Trim(txtLine.Substring(InStr(txtLine, " ")))
-                        End If
-                        i = i + 1
-                    Loop
-                    If bProcessed Then
-                        'This is a way to get those values without a dictionary
-                        ReDim sList(i - 1)
 
-                        ' A Double field is added once for each chosen statistic found in this
-                        ' header, under its renamed name if it has one. A chosen statistic missing
-                        ' from the header gets no column. Class-only columns appear when the class
-                        ' file's header is read.
-                        For i = 0 To UBound(ChosenStats)
-                            If nDict.ContainsKey(CStr((ChosenStats(i)))) Then
-                                If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then fieldIndex = pTable.FindField(Me.m_dictFldRenames(CStr(ChosenStats(i)))) Else fieldIndex = pTable.FindField(CStr(ChosenStats(i)))
-                                If fieldIndex = -1 Then
-                                    pNewField = New Field
-                                    newField = pNewField
-                                    With newField
-                                        If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then .Name = Me.m_dictFldRenames(CStr(ChosenStats(i))) Else .Name = CStr(ChosenStats(i))
-                                        .Type = esriFieldType.esriFieldTypeDouble
-                                        .Precision = 30
-                                        .Scale = 2
-                                    End With
-
-                                    If pTable.FindField(pNewField.Name) = -1 Then pTable.AddField(pNewField)
+                        Do While txtLine <> ""
+                            If bProcessed Then
+                                If (InStr(txtLine, " ")) = 0 Then
+                                    nDict.Add(txtLine, i)
+                                Else
+                                    ' Tokens are split at spaces and trimmed, so runs of spaces
+                                    ' collapse. "LID   TYPE  CA" records LID at 0, TYPE at 1 and CA at
+                                    ' 2. A repeated header name makes Add throw.
+                                    nDict.Add(Trim(txtLine.Substring(0, InStr(txtLine, " "))), i)
 
                                 End If
+                            Else
+                                If InStr(txtLine, " ") = 0 Then
+                                    sList(i) = txtLine
+                                Else
+                                    sList(i) = Trim(txtLine.Substring(0, InStr(txtLine, " ")))
+                                End If
                             End If
+                            If InStr(txtLine, " ") = 0 Then
+                                txtLine = ""
+                            Else
+                                txtLine = Trim(txtLine.Substring(InStr(txtLine, " ")))
+                            End If
+                            i = i + 1
+                        Loop
+                        If bProcessed Then
+                            'This is a way to get those values without a dictionary
+                            ReDim sList(i - 1)
 
-                        Next
-                    End If
-                    If Not bProcessed Then
-                        pRowOut = pTable.CreateRow
+                            ' A Double field is added once for each chosen statistic found in this
+                            ' header, under its renamed name if it has one. A chosen statistic missing
+                            ' from the header gets no column. Class-only columns appear when the class
+                            ' file's header is read.
+                            For i = 0 To UBound(ChosenStats)
+                                If nDict.ContainsKey(CStr((ChosenStats(i)))) Then
+                                    If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then fieldIndex = pTable.FindField(Me.m_dictFldRenames(CStr(ChosenStats(i)))) Else fieldIndex = pTable.FindField(CStr(ChosenStats(i)))
+                                    If fieldIndex = -1 Then
+                                        pNewField = New Field
+                                        newField = pNewField
+                                        With newField
+                                            If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then .Name = Me.m_dictFldRenames(CStr(ChosenStats(i))) Else .Name = CStr(ChosenStats(i))
+                                            .Type = esriFieldType.esriFieldTypeDouble
+                                            .Precision = 30
+                                            .Scale = 2
+                                        End With
 
-                        'Populate new spatial statistics table
-                        pRowOut.Value(pRowOut.Fields.FindField("Name")) = strRasterLayerIn
-                        pRowOut.Value(pRowOut.Fields.FindField("Rundate")) = Now
-                        pRowOut.Value(pRowOut.Fields.FindField("Run")) = runNumber + 1
-                        If bLand Then
-                            pRowOut.Value(pRowOut.Fields.FindField("Class")) = "All"
-                        Else
-                            Dim lIndex As Short = pRowOut.Fields.FindField("Class")
-                            ' TYPE holds the raster value of the class. When the class field is
-                            ' not VALUE, that value is swapped for the class field's value.
-                            rowValue = sList(nDict("TYPE"))
-                            Try
+                                        If pTable.FindField(pNewField.Name) = -1 Then pTable.AddField(pNewField)
 
-                                If LCase(strClassField) <> "value" Then
-                                    ' The mapClasses keys keep whatever type the raster table
-                                    ' returned, so the lookup tries Integer, then Short, then the
-                                    ' raw token before giving up. For example, "3" matches a key
-                                    ' of 3 stored as Integer.
-                                    If mapClasses.ContainsKey(CType(rowValue, Integer)) Then
-                                        rowValue = mapClasses(CType(rowValue, Integer))
-                                    ElseIf mapClasses.ContainsKey(CType(rowValue, Short)) Then
-                                        rowValue = mapClasses(CType(rowValue, Short))
-                                    ElseIf mapClasses.ContainsKey(rowValue) Then
-                                        rowValue = mapClasses(rowValue)
-                                    Else
-                                        Throw New Exception("Unable to find key (properly typed) in valueClass dictionary")
                                     End If
                                 End If
-                            Catch Me_Excep As Exception
-                                Throw Me_Excep
-                            End Try
 
-                            pRowOut.Value(lIndex) = rowValue
+                            Next
                         End If
-                        For i = 0 To UBound(ChosenStats)
-                            If nDict.ContainsKey(CStr((ChosenStats(i)))) Then
+                        If Not bProcessed Then
+                            pRowOut = pTable.CreateRow
 
-                                If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then
-                                    fieldIndex = pRowOut.Fields.FindField(Me.m_dictFldRenames(CStr(ChosenStats(i))))
-                                Else
-                                    fieldIndex = pRowOut.Fields.FindField(CStr(ChosenStats(i)))
-                                End If
-                                rowValue = sList(nDict(CStr(ChosenStats(i))))
-                                ' A "." in the output means no value and is stored as null. Every
-                                ' other token must parse as a Double.
-                                If rowValue = "." Then
-                                    pRowOut.Value(fieldIndex) = System.DBNull.Value
-                                Else
-                                    pRowOut.Value(fieldIndex) = CDbl(rowValue)
-                                End If
+                            'Populate new spatial statistics table
+                            pRowOut.Value(pRowOut.Fields.FindField("Name")) = strRasterLayerIn
+                            pRowOut.Value(pRowOut.Fields.FindField("Rundate")) = Now
+                            pRowOut.Value(pRowOut.Fields.FindField("Run")) = runNumber + 1
+                            If bLand Then
+                                pRowOut.Value(pRowOut.Fields.FindField("Class")) = "All"
+                            Else
+                                Dim lIndex As Short = pRowOut.Fields.FindField("Class")
+                                ' TYPE holds the raster value of the class. When the class field is
+                                ' not VALUE, that value is swapped for the class field's value.
+                                rowValue = sList(nDict("TYPE"))
+                                Try
 
+                                    If LCase(strClassField) <> "value" Then
+                                        ' The mapClasses keys keep whatever type the raster table
+                                        ' returned, so the lookup tries Integer, then Short, then the
+                                        ' raw token before giving up. For example, "3" matches a key
+                                        ' of 3 stored as Integer.
+                                        If mapClasses.ContainsKey(CType(rowValue, Integer)) Then
+                                            rowValue = mapClasses(CType(rowValue, Integer))
+                                        ElseIf mapClasses.ContainsKey(CType(rowValue, Short)) Then
+                                            rowValue = mapClasses(CType(rowValue, Short))
+                                        ElseIf mapClasses.ContainsKey(rowValue) Then
+                                            rowValue = mapClasses(rowValue)
+                                        Else
+                                            Throw New Exception("Unable to find key (properly typed) in valueClass dictionary")
+                                        End If
+                                    End If
+                                Catch Me_Excep As Exception
+                                    Throw Me_Excep
+                                End Try
+
+                                pRowOut.Value(lIndex) = rowValue
                             End If
-                        Next
-                        pRowOut.Store()
-                    End If
-                Loop
+                            For i = 0 To UBound(ChosenStats)
+                                If nDict.ContainsKey(CStr((ChosenStats(i)))) Then
+
+                                    If Me.m_dictFldRenames.ContainsKey(CStr(ChosenStats(i))) Then
+                                        fieldIndex = pRowOut.Fields.FindField(Me.m_dictFldRenames(CStr(ChosenStats(i))))
+                                    Else
+                                        fieldIndex = pRowOut.Fields.FindField(CStr(ChosenStats(i)))
+                                    End If
+                                    rowValue = sList(nDict(CStr(ChosenStats(i))))
+                                    ' A "." in the output means no value and is stored as null. Every
+                                    ' other token must parse as a Double.
+                                    If rowValue = "." Then
+                                        pRowOut.Value(fieldIndex) = System.DBNull.Value
+                                    Else
+                                        pRowOut.Value(fieldIndex) = CDbl(rowValue)
+                                    End If
+
+                                End If
+                            Next
+                            pRowOut.Store()
+                        End If
+                    Loop
+                End Using
                 ' Each output file gets its own Run number. With a previous maximum of 2 and "LC",
                 ' the landscape rows get Run 3 and the class rows get Run 4.
                 runNumber = runNumber + 1

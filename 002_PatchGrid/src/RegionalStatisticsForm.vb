@@ -283,7 +283,7 @@ Public Class RegionalStatisticsForm
         FRAGStats.Add("resolution", CStr(dblCellSize))
 
         ' 4 bytes/pixel; 1000*1000 bytes/mb
-        FreeSpace = (4 * myRow * myCol) / 1000 / 1000
+        FreeSpace = (4.0 * myRow * myCol) / 1000 / 1000
         ImageSize = FreeSpace / 1000
 
         If bufferDistance = "" Then
@@ -822,7 +822,9 @@ Public Class RegionalStatisticsForm
                     Dim pRD As IRasterDataset
                     ' The region grid is written as a GRID in the temp folder, named after a fresh
                     ' temp file name so successive regions do not collide.
-                    pRD = RasterConversionToolbox.ToRasterDataset(pFCDescriptor, "GRID", pRasterWorkspace, System.IO.Path.GetFileNameWithoutExtension(System.IO.Path.GetTempFileName))
+                    Dim strTempFile As String = System.IO.Path.GetTempFileName
+                    pRD = RasterConversionToolbox.ToRasterDataset(pFCDescriptor, "GRID", pRasterWorkspace, System.IO.Path.GetFileNameWithoutExtension(strTempFile))
+                    File.Delete(strTempFile)
 
                     Dim pRNew As IRaster
                     pRNew = pRD.CreateDefaultRaster
@@ -936,176 +938,176 @@ Public Class RegionalStatisticsForm
                                 End If
 
 
-                                Dim aReader As New StreamReader(strMetricFiles(k))
-                                Do Until aReader.EndOfStream
-                                    StuffFromMetrics = aReader.ReadLine
-                                    intCol = 0
-                                    StuffFromMetrics = Trim(StuffFromMetrics)
-                                    ' A line is a header when its first space-delimited token is
-                                    ' "LID". Each header rebuilds the column-name-to-position map,
-                                    ' and data lines are read with the most recent header's
-                                    ' positions. A data line that comes before any header has no
-                                    ' array to fill.
-                                    IsHeader = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))) = "LID"
-                                    If IsHeader Then
-                                        protoMetricColl = New Dictionary(Of String, Integer)
-                                    End If
-                                    ' This splits the trimmed line on spaces, and runs of spaces
-                                    ' collapse because the remainder is trimmed each pass. For
-                                    ' example, "LID TYPE CA NP" maps LID=0, TYPE=1, CA=2, NP=3.
-                                    Do Until StuffFromMetrics = ""
+                                Using aReader As New StreamReader(strMetricFiles(k))
+                                    Do Until aReader.EndOfStream
+                                        StuffFromMetrics = aReader.ReadLine
+                                        intCol = 0
+                                        StuffFromMetrics = Trim(StuffFromMetrics)
+                                        ' A line is a header when its first space-delimited token is
+                                        ' "LID". Each header rebuilds the column-name-to-position map,
+                                        ' and data lines are read with the most recent header's
+                                        ' positions. A data line that comes before any header has no
+                                        ' array to fill.
+                                        IsHeader = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))) = "LID"
                                         If IsHeader Then
-                                            If InStr(StuffFromMetrics, " ") = 0 Then
-                                                protoMetricColl.Add(StuffFromMetrics, intCol)
-                                            Else
-                                                protoMetricColl.Add(Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))), intCol)
-                                            End If
-                                        Else
-                                            If InStr(StuffFromMetrics, " ") = 0 Then
-                                                protoMetricArray(intCol) = StuffFromMetrics
-                                            Else
-                                                protoMetricArray(intCol) = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " ")))
-                                            End If
+                                            protoMetricColl = New Dictionary(Of String, Integer)
                                         End If
-                                        If InStr(StuffFromMetrics, " ") = 0 Then
-                                            StuffFromMetrics = ""
-                                        Else
-                                            StuffFromMetrics = Trim(Mid(StuffFromMetrics, InStr(StuffFromMetrics, " ")))
-                                        End If
-                                        intCol = intCol + 1
-                                    Loop
-
-                                    If IsHeader Then
-                                        ' The value array is sized from the header's column count.
-                                        ' A data line with more tokens than its header would index
-                                        ' past the end.
-                                        ReDim protoMetricArray(intCol - 1)
-                                        For intCol = 0 To UBound(j)
-                                            If varMetricNameTranslation.ContainsKey(j(intCol)) Then
-                                                CurrentCol = varMetricNameTranslation.Item(j(intCol))
-                                            Else
-                                                CurrentCol = j(intCol)
-                                            End If
-                                            If protoMetricColl.ContainsKey(CurrentCol) Then
-                                                ' The output column uses the name as picked in the
-                                                ' form, while the file column is looked up under the
-                                                ' translated name. For example, table column "NumP"
-                                                ' is filled from file column "NP".
-                                                RunNameLoc = pTableDevice.FindField(j(intCol))
-                                                If RunNameLoc = -1 Then
-                                                    ' A failure adding a column is swallowed. The column
-                                                    ' then stays missing, and FindField returns -1 when
-                                                    ' values are written to it.
-                                                    Try
-                                                        pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriExclusiveSchemaLock)
-                                                        pField = New Field
-                                                        pFieldEdit = pField
-                                                        With pFieldEdit
-                                                            .Name = j(intCol)
-                                                            .Type = esriFieldType.esriFieldTypeDouble
-                                                            .Precision = 30
-                                                            .Scale = 2
-                                                        End With
-                                                        pTableDevice.AddField(pFieldEdit)
-                                                        Release(pField)
-                                                        Release(pFieldEdit)
-                                                        pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriSharedSchemaLock)
-                                                    Catch ex As Exception
-                                                    End Try
-                                                End If
-                                            End If
-                                        Next
-                                    Else
-                                        Dim pRow2 As IRow
-                                        pRow2 = pTableDevice.CreateRow
-                                        pRow2.Value(pRow2.Fields.FindField("Name")) = strRasterLayer
-                                        pRow2.Value(pRow2.Fields.FindField("Rundate")) = Now()
-                                        ' All rows written for this region share one run number.
-                                        ' RunNo is bumped after each region, so with an existing
-                                        ' maximum Run of 4 the first region gets 5 and the next
-                                        ' gets 6.
-                                        pRow2.Value(pRow2.Fields.FindField("Run")) = RunNo + 1
-                                        pRow2.Value(pRow2.Fields.FindField(strRegionField)) = strRegions(i)
-
-                                        Dim currentClass As Object
-                                        If IsLand Then
-                                            pRow2.Value(pRow2.Fields.FindField("Class")) = "All"
-                                        Else
-                                            RunNameLoc = pRow2.Fields.FindField("Class")
-                                            ' The class name for a class-level row comes from the
-                                            ' file's TYPE column.
-                                            currentClass = protoMetricArray(protoMetricColl("TYPE"))
-                                            pRow2.Value(RunNameLoc) = currentClass
-
-                                        End If
-
-                                        For intCol = 0 To UBound(j)
-                                            If varMetricNameTranslation.ContainsKey(j(intCol)) Then
-                                                CurrentCol = varMetricNameTranslation.Item(j(intCol))
-                                            Else
-                                                CurrentCol = j(intCol)
-                                            End If
-                                            If protoMetricColl.ContainsKey(CurrentCol) Then
-                                                RunNameLoc = pRow2.Fields.FindField(j(intCol))
-                                                currentClass = protoMetricArray(protoMetricColl(CurrentCol))
-                                                lblStatus2.Text = CurrentCol & " :: " & currentClass
-                                                Me.Refresh()
-                                                ' A "." entry marks a metric with no value and is
-                                                ' not passed to CDbl, which cannot parse it.
-                                                If currentClass = "." Then
-                                                    pRow2.Value(RunNameLoc) = System.DBNull.Value
+                                        ' This splits the trimmed line on spaces, and runs of spaces
+                                        ' collapse because the remainder is trimmed each pass. For
+                                        ' example, "LID TYPE CA NP" maps LID=0, TYPE=1, CA=2, NP=3.
+                                        Do Until StuffFromMetrics = ""
+                                            If IsHeader Then
+                                                If InStr(StuffFromMetrics, " ") = 0 Then
+                                                    protoMetricColl.Add(StuffFromMetrics, intCol)
                                                 Else
-                                                    pRow2.Value(RunNameLoc) = CDbl(currentClass)
+                                                    protoMetricColl.Add(Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))), intCol)
+                                                End If
+                                            Else
+                                                If InStr(StuffFromMetrics, " ") = 0 Then
+                                                    protoMetricArray(intCol) = StuffFromMetrics
+                                                Else
+                                                    protoMetricArray(intCol) = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " ")))
+                                                End If
+                                            End If
+                                            If InStr(StuffFromMetrics, " ") = 0 Then
+                                                StuffFromMetrics = ""
+                                            Else
+                                                StuffFromMetrics = Trim(Mid(StuffFromMetrics, InStr(StuffFromMetrics, " ")))
+                                            End If
+                                            intCol = intCol + 1
+                                        Loop
+
+                                        If IsHeader Then
+                                            ' The value array is sized from the header's column count.
+                                            ' A data line with more tokens than its header would index
+                                            ' past the end.
+                                            ReDim protoMetricArray(intCol - 1)
+                                            For intCol = 0 To UBound(j)
+                                                If varMetricNameTranslation.ContainsKey(j(intCol)) Then
+                                                    CurrentCol = varMetricNameTranslation.Item(j(intCol))
+                                                Else
+                                                    CurrentCol = j(intCol)
+                                                End If
+                                                If protoMetricColl.ContainsKey(CurrentCol) Then
+                                                    ' The output column uses the name as picked in the
+                                                    ' form, while the file column is looked up under the
+                                                    ' translated name. For example, table column "NumP"
+                                                    ' is filled from file column "NP".
+                                                    RunNameLoc = pTableDevice.FindField(j(intCol))
+                                                    If RunNameLoc = -1 Then
+                                                        ' A failure adding a column gives the shared lock back
+                                                        ' and ends the region loop with its message.
+                                                        Try
+                                                            pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriExclusiveSchemaLock)
+                                                            pField = New Field
+                                                            pFieldEdit = pField
+                                                            With pFieldEdit
+                                                                .Name = j(intCol)
+                                                                .Type = esriFieldType.esriFieldTypeDouble
+                                                                .Precision = 30
+                                                                .Scale = 2
+                                                            End With
+                                                            pTableDevice.AddField(pFieldEdit)
+                                                            Release(pField)
+                                                            Release(pFieldEdit)
+                                                            pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriSharedSchemaLock)
+                                                        Catch ex As Exception
+                                                            pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriSharedSchemaLock)
+                                                            Throw
+                                                        End Try
+                                                    End If
+                                                End If
+                                            Next
+                                        Else
+                                            Dim pRow2 As IRow
+                                            pRow2 = pTableDevice.CreateRow
+                                            pRow2.Value(pRow2.Fields.FindField("Name")) = strRasterLayer
+                                            pRow2.Value(pRow2.Fields.FindField("Rundate")) = Now()
+                                            ' All rows written for this region share one run number.
+                                            ' RunNo is bumped after each region, so with an existing
+                                            ' maximum Run of 4 the first region gets 5 and the next
+                                            ' gets 6.
+                                            pRow2.Value(pRow2.Fields.FindField("Run")) = RunNo + 1
+                                            pRow2.Value(pRow2.Fields.FindField(strRegionField)) = strRegions(i)
+
+                                            Dim currentClass As Object
+                                            If IsLand Then
+                                                pRow2.Value(pRow2.Fields.FindField("Class")) = "All"
+                                            Else
+                                                RunNameLoc = pRow2.Fields.FindField("Class")
+                                                ' The class name for a class-level row comes from the
+                                                ' file's TYPE column.
+                                                currentClass = protoMetricArray(protoMetricColl("TYPE"))
+                                                pRow2.Value(RunNameLoc) = currentClass
+
+                                            End If
+
+                                            For intCol = 0 To UBound(j)
+                                                If varMetricNameTranslation.ContainsKey(j(intCol)) Then
+                                                    CurrentCol = varMetricNameTranslation.Item(j(intCol))
+                                                Else
+                                                    CurrentCol = j(intCol)
+                                                End If
+                                                If protoMetricColl.ContainsKey(CurrentCol) Then
+                                                    RunNameLoc = pRow2.Fields.FindField(j(intCol))
+                                                    currentClass = protoMetricArray(protoMetricColl(CurrentCol))
+                                                    lblStatus2.Text = CurrentCol & " :: " & currentClass
+                                                    Me.Refresh()
+                                                    ' A "." entry marks a metric with no value and is
+                                                    ' not passed to CDbl, which cannot parse it.
+                                                    If currentClass = "." Then
+                                                        pRow2.Value(RunNameLoc) = System.DBNull.Value
+                                                    Else
+                                                        pRow2.Value(RunNameLoc) = CDbl(currentClass)
+
+                                                    End If
 
                                                 End If
+                                            Next
+                                            If Not IsLand Then
+                                                ' ClassProp is %LAND as a fraction, so the table must
+                                                ' have a %LAND column; both fixed metric lists include
+                                                ' it. ClassHist is the midpoint, in percent, of the
+                                                ' tenth it falls in, with upper bounds inclusive. For
+                                                ' example, 0.37 gives 35, exactly 0.3 gives 25, and 0
+                                                ' or anything above 1 gives 0.
+                                                Dim ClassProp As Double = pRow2.Value(pRow2.Fields.FindField("%LAND")) / 100
+                                                Dim ClassHist As Double
+                                                If ClassProp > 0 And ClassProp <= 0.1 Then
+                                                    ClassHist = 5
+                                                ElseIf ClassProp > 0.1 And ClassProp <= 0.2 Then
+                                                    ClassHist = 15
+                                                ElseIf ClassProp > 0.2 And ClassProp <= 0.3 Then
+                                                    ClassHist = 25
+                                                ElseIf ClassProp > 0.3 And ClassProp <= 0.4 Then
+                                                    ClassHist = 35
+                                                ElseIf ClassProp > 0.4 And ClassProp <= 0.5 Then
+                                                    ClassHist = 45
+                                                ElseIf ClassProp > 0.5 And ClassProp <= 0.6 Then
+                                                    ClassHist = 55
+                                                ElseIf ClassProp > 0.6 And ClassProp <= 0.7 Then
+                                                    ClassHist = 65
+                                                ElseIf ClassProp > 0.7 And ClassProp <= 0.8 Then
+                                                    ClassHist = 75
+                                                ElseIf ClassProp > 0.8 And ClassProp <= 0.9 Then
+                                                    ClassHist = 85
+                                                ElseIf ClassProp > 0.9 And ClassProp <= 1 Then
+                                                    ClassHist = 95
+                                                Else
+                                                    ClassHist = 0
+                                                End If
+
+                                                pRow2.Value(ClassPropLoc) = ClassProp
+                                                pRow2.Value(ClassHistLoc) = ClassHist
 
                                             End If
-                                        Next
-                                        If Not IsLand Then
-                                            ' ClassProp is %LAND as a fraction, so the table must
-                                            ' have a %LAND column; both fixed metric lists include
-                                            ' it. ClassHist is the midpoint, in percent, of the
-                                            ' tenth it falls in, with upper bounds inclusive. For
-                                            ' example, 0.37 gives 35, exactly 0.3 gives 25, and 0
-                                            ' or anything above 1 gives 0.
-                                            Dim ClassProp As Double = pRow2.Value(pRow2.Fields.FindField("%LAND")) / 100
-                                            Dim ClassHist As Double
-                                            If ClassProp > 0 And ClassProp <= 0.1 Then
-                                                ClassHist = 5
-                                            ElseIf ClassProp > 0.1 And ClassProp <= 0.2 Then
-                                                ClassHist = 15
-                                            ElseIf ClassProp > 0.2 And ClassProp <= 0.3 Then
-                                                ClassHist = 25
-                                            ElseIf ClassProp > 0.3 And ClassProp <= 0.4 Then
-                                                ClassHist = 35
-                                            ElseIf ClassProp > 0.4 And ClassProp <= 0.5 Then
-                                                ClassHist = 45
-                                            ElseIf ClassProp > 0.5 And ClassProp <= 0.6 Then
-                                                ClassHist = 55
-                                            ElseIf ClassProp > 0.6 And ClassProp <= 0.7 Then
-                                                ClassHist = 65
-                                            ElseIf ClassProp > 0.7 And ClassProp <= 0.8 Then
-                                                ClassHist = 75
-                                            ElseIf ClassProp > 0.8 And ClassProp <= 0.9 Then
-                                                ClassHist = 85
-                                            ElseIf ClassProp > 0.9 And ClassProp <= 1 Then
-                                                ClassHist = 95
-                                            Else
-                                                ClassHist = 0
-                                            End If
 
-                                            pRow2.Value(ClassPropLoc) = ClassProp
-                                            pRow2.Value(ClassHistLoc) = ClassHist
-
+                                            pRow2.Store()
+                                            If System.Runtime.InteropServices.Marshal.IsComObject(pRow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow2)
+                                            pRow2 = Nothing
                                         End If
-
-                                        pRow2.Store()
-                                        If System.Runtime.InteropServices.Marshal.IsComObject(pRow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pRow2)
-                                        pRow2 = Nothing
-                                    End If
-                                Loop
-
-                                aReader.Close()
+                                    Loop
+                                End Using
                             Next k
                             RunNo = RunNo + 1
 
@@ -1120,7 +1122,9 @@ Public Class RegionalStatisticsForm
                 pFeatureSelection.SelectionSet = pSelectionSet
             Next i
         Catch ex As Exception
-            MsgBox("Error encountered looping")
+            ' The regions after the failed one are not run, so the run ends here.
+            MsgBox("Error encountered looping" & vbCrLf & ex.Message)
+            Exit Sub
         End Try
 
         ' All done
@@ -1150,24 +1154,22 @@ Public Class RegionalStatisticsForm
             Me.Refresh()
             Dim pResponseLayer As IRasterLayer
             pResponseLayer = FindLayerByName(Map, cboResponseLayer.Text)
-
-
-            Dim pZonalOp As IZonalOp = New RasterZonalOp
-            pRstAnalys = pZonalOp
-            pRstAnalys.SetCellSize(esriRasterEnvSettingEnum.esriRasterEnvValue, pResponseLayer.Raster)
-            ' The zonal run uses the response raster's cell size and its extent on the map.
-            pRstAnalys.SetExtent(esriRasterEnvSettingEnum.esriRasterEnvValue, pResponseLayer.DataFrameExtent)
-            Dim pTempFC As IFeatureClass
-            pTempFC = pFeatureLayer.FeatureClass
-            Dim pTempDescriptor As IFeatureClassDescriptor
-            pTempDescriptor = New FeatureClassDescriptor
-            ' Zones come from every feature in the region layer, not just the selection.
-            pTempDescriptor.Create(pTempFC, Nothing, strRegionField)
-            Dim Zones As IGeoDataset
-            Zones = pTempDescriptor
             If pResponseLayer Is Nothing Then
                 MsgBox("Could not find Response theme " & cboResponseLayer.Text, MsgBoxStyle.OkOnly, "Missing Layer")
             Else
+                Dim pZonalOp As IZonalOp = New RasterZonalOp
+                pRstAnalys = pZonalOp
+                pRstAnalys.SetCellSize(esriRasterEnvSettingEnum.esriRasterEnvValue, pResponseLayer.Raster)
+                ' The zonal run uses the response raster's cell size and its extent on the map.
+                pRstAnalys.SetExtent(esriRasterEnvSettingEnum.esriRasterEnvValue, pResponseLayer.DataFrameExtent)
+                Dim pTempFC As IFeatureClass
+                pTempFC = pFeatureLayer.FeatureClass
+                Dim pTempDescriptor As IFeatureClassDescriptor
+                pTempDescriptor = New FeatureClassDescriptor
+                ' Zones come from every feature in the region layer, not just the selection.
+                pTempDescriptor.Create(pTempFC, Nothing, strRegionField)
+                Dim Zones As IGeoDataset
+                Zones = pTempDescriptor
                 MyTable = pZonalOp.ZonalStatisticsAsTable(Zones, pResponseLayer.Raster, False)
 
 
@@ -1286,7 +1288,7 @@ Public Class RegionalStatisticsForm
                 inumber = inumber + 1
             Loop
 
-            pWorkspaceName.WorkspaceFactoryProgID = "esriCore.shapefileworkspacefactory.1"
+            pWorkspaceName.WorkspaceFactoryProgID = "esriDataSourcesFile.ShapefileWorkspaceFactory.1"
             pDatasetName.WorkspaceName = pWorkspaceName
 
             pFeatureClassName.FeatureType = pFeatureClass.FeatureType
@@ -1382,9 +1384,9 @@ Public Class RegionalStatisticsForm
             pFeatureLayer2.FeatureClass = pfeatureclass2
             pFeatureLayer2.Name = "Regions analysis of " & strRasterLayer & " (" & strClassField & ") by " & strRegionLayer
             Map.AddLayer(pFeatureLayer2)
+            ' With a response layer, the one entry is hidden.
             If chkCaptureResponseLayer.CheckState = CheckState.Checked Then
                 pFeatureLayer2.Visible = False
-                Map.AddLayer(pFeatureLayer2)
 
             End If
             lblStatus1.Text = "Finished"
@@ -1744,7 +1746,7 @@ Public Class RegionalStatisticsForm
             fe = Field
             With fe
                 .Name = ClassName2 & "-" & ClassesArray2(i)
-                .Type = esriFieldType.esriFieldTypeInteger
+                .Type = esriFieldType.esriFieldTypeDouble
                 .Precision = 10
             End With
             fs.AddField(Field)

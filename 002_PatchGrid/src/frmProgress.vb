@@ -44,8 +44,8 @@ Friend Class frmProgress
 
         Try
             Me.CenterToParent()
-            ' Runs on the first show and replaces any Style set before then.
-            Me.progBar.Style = ProgressBarStyle.Continuous
+            ' Runs on the first show and makes the bar continuous, unless Marquee was set before.
+            If Me.Style <> ProgressBarStyle.Marquee Then Me.progBar.Style = ProgressBarStyle.Continuous
 
         Catch ex As Exception
             MsgBox("broke")
