@@ -596,10 +596,15 @@ Public NotInheritable Class CreatePatchCommand
         Dim pMap As esriOutput.IMap = Map
         Dim pRasterlayer As esriOutput.IRasterLayer = InputRasterLayer
         Dim pRaster As esriGeodatabase.IRaster = pRasterlayer.Raster
+        ' The distinct class values, sorted so the legend runs in class order: grid values sharing
+        ' a class share its entry. Array.Sort on Object needs the class values to be comparable
+        ' with each other.
+        Dim aArray() As Object = DictValues.Values.Distinct().ToArray()
+        Array.Sort(aArray)
         Dim pColorRamp As esriSymb.IRandomColorRamp = New esriSymb.RandomColorRamp
         ' The ramp size is one colour per class, which matches the number of entries added
-        ' below; grid values sharing a class share its entry.
-        pColorRamp.Size = DictValues.Values.Distinct().Count()
+        ' below.
+        pColorRamp.Size = aArray.Length
 
         ' A fixed seed gives the same colours for the same class count on every run.
         pColorRamp.Seed = 100
@@ -626,14 +631,10 @@ Public NotInheritable Class CreatePatchCommand
 
         ' There is a single heading, and it holds one class for each distinct DictValues entry.
         pRasUVRend.HeadingCount = 1
-        pRasUVRend.ClassCount(0) = DictValues.Values.Distinct().Count()
+        pRasUVRend.ClassCount(0) = aArray.Length
         pRasUVRend.Field = FieldName
 
-        ' The values are sorted so the legend runs in class order. Array.Sort on Object needs the
-        ' class values to be comparable with each other. The colour for each class is picked by
-        ' its sorted position.
-        Dim aArray() As Object = DictValues.Values.Distinct().ToArray()
-        Array.Sort(aArray)
+        ' The colour for each class is picked by its sorted position.
 
         Dim pFillSym As ISimpleFillSymbol
         For i As Integer = 0 To UBound(aArray)
