@@ -86,7 +86,7 @@ Module CommonProcesses
         mapDoc = TargetApplication.Document
         map = mapDoc.FocusMap
         'Set the map's display units to metres if they are unknown
-        If map.MapUnits = 0 Then 'unknown
+        If map.MapUnits = esriUnits.esriUnknownUnits Then
             MessageBox.Show("Map Units are unknown." & vbCrLf & "Setting map units to metres." & vbCrLf & _
                     "Setting distance units to kilometres.", "Setting Map Units", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             map.MapUnits = esriUnits.esriMeters
@@ -518,7 +518,7 @@ Module CommonProcesses
         With pTableWindow
             .StandaloneTable = pStanAloneT
             .ShowSelected = False
-            .TableSelectionAction = CType(2, ESRI.ArcGIS.GeoDatabaseUI.esriTableSelectionActions)
+            .TableSelectionAction = ESRI.ArcGIS.GeoDatabaseUI.esriTableSelectionActions.esriTableSelectionActionHighlight
             .ShowAliasNamesInColumnHeadings = True
             .Application = arcMapHook
             .Show(displayTheTable) ' Display the Table and add to the TOC.
