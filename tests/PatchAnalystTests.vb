@@ -232,9 +232,9 @@ Public Class PatchAnalystTests
                                  Using answers As New Dialogs(Dialogs.Click("OK"), Dialogs.Fill(Of CreateCoresForm)(Sub(f)
                                                                                                                         FillCores(f, output)
                                                                                                                         f.txtBufferSize.Text = "1.0.0"
-                                                                                                                        Assert.False(f.cnmdBatch.Enabled Or f.cmdOK.Enabled)
+                                                                                                                        Assert.False(f.cmdBatch.Enabled Or f.cmdOK.Enabled)
                                                                                                                         f.txtBufferSize.Text = "10"
-                                                                                                                        f.cnmdBatch.PerformClick()
+                                                                                                                        f.cmdBatch.PerformClick()
                                                                                                                         File.WriteAllLines(ini, {"[PatchBatch]", "Location=" & batch})
                                                                                                                     End Sub, "Batch"), Dialogs.Click("OK"))
                                      HostWith(PatchesForCores()).CreateCommand("PatchAnalyst.CreateCoresCommand").OnClick()

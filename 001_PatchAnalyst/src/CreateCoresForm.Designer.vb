@@ -18,7 +18,7 @@ Partial Class CreateCoresForm
     Public WithEvents chkAddLayer As System.Windows.Forms.CheckBox
     Public WithEvents progBar As System.Windows.Forms.ProgressBar
     Public WithEvents cmdOK As System.Windows.Forms.Button
-    Public WithEvents cnmdBatch As System.Windows.Forms.Button
+    Public WithEvents cmdBatch As System.Windows.Forms.Button
     Public WithEvents cmdCancel As System.Windows.Forms.Button
     Public WithEvents txtBufferSize As System.Windows.Forms.TextBox
     Public WithEvents txtFilenameOut As System.Windows.Forms.TextBox
@@ -36,7 +36,7 @@ Partial Class CreateCoresForm
         Me.chkAddLayer = New System.Windows.Forms.CheckBox()
         Me.progBar = New System.Windows.Forms.ProgressBar()
         Me.cmdOK = New System.Windows.Forms.Button()
-        Me.cnmdBatch = New System.Windows.Forms.Button()
+        Me.cmdBatch = New System.Windows.Forms.Button()
         Me.cmdCancel = New System.Windows.Forms.Button()
         Me.txtBufferSize = New System.Windows.Forms.TextBox()
         Me.txtFilenameOut = New System.Windows.Forms.TextBox()
@@ -85,18 +85,18 @@ Partial Class CreateCoresForm
         Me.cmdOK.Text = "OK"
         Me.cmdOK.UseVisualStyleBackColor = False
         '
-        'cnmdBatch
+        'cmdBatch
         '
-        Me.cnmdBatch.BackColor = System.Drawing.SystemColors.Control
-        Me.cnmdBatch.Cursor = System.Windows.Forms.Cursors.Default
-        Me.cnmdBatch.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.cnmdBatch.Location = New System.Drawing.Point(84, 303)
-        Me.cnmdBatch.Name = "cnmdBatch"
-        Me.cnmdBatch.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.cnmdBatch.Size = New System.Drawing.Size(65, 22)
-        Me.cnmdBatch.TabIndex = 20
-        Me.cnmdBatch.Text = "Batch"
-        Me.cnmdBatch.UseVisualStyleBackColor = False
+        Me.cmdBatch.BackColor = System.Drawing.SystemColors.Control
+        Me.cmdBatch.Cursor = System.Windows.Forms.Cursors.Default
+        Me.cmdBatch.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.cmdBatch.Location = New System.Drawing.Point(84, 303)
+        Me.cmdBatch.Name = "cmdBatch"
+        Me.cmdBatch.RightToLeft = System.Windows.Forms.RightToLeft.No
+        Me.cmdBatch.Size = New System.Drawing.Size(65, 22)
+        Me.cmdBatch.TabIndex = 20
+        Me.cmdBatch.Text = "Batch"
+        Me.cmdBatch.UseVisualStyleBackColor = False
         '
         'cmdCancel
         '
@@ -237,7 +237,7 @@ Partial Class CreateCoresForm
         Me.Controls.Add(Me.chkAddLayer)
         Me.Controls.Add(Me.progBar)
         Me.Controls.Add(Me.cmdOK)
-        Me.Controls.Add(Me.cnmdBatch)
+        Me.Controls.Add(Me.cmdBatch)
         Me.Controls.Add(Me.cmdCancel)
         Me.Controls.Add(Me.txtBufferSize)
         Me.Controls.Add(Me.txtFilenameOut)

@@ -49,7 +49,7 @@ Public Class CreateCoresForm
 
     ' Batch needs the same information as OK, so it is enabled with it.
     Private Sub cmdOK_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.EnabledChanged
-        cnmdBatch.Enabled = cmdOK.Enabled
+        cmdBatch.Enabled = cmdOK.Enabled
     End Sub
 
     Private Sub cboIdField_Validating(ByVal eventSender As System.Object, ByVal eventArgs As System.ComponentModel.CancelEventArgs) Handles cboIdField.Validating
@@ -72,7 +72,7 @@ Public Class CreateCoresForm
         Dim strIDFieldName As String
         Dim folderName As String
         Dim shapefileName As String
-        Dim sngBufferSize As Double
+        Dim dblBufferSize As Double
 
         'Change the cursor to indicate user wait
         Cursor.Current = Cursors.WaitCursor
@@ -93,10 +93,10 @@ Public Class CreateCoresForm
         strIDFieldName = cboIdField.Text
 
         'Get the size of the buffer
-        sngBufferSize = CDbl(txtBufferSize.Text)
+        dblBufferSize = CDbl(txtBufferSize.Text)
 
         'Create the core area layer
-        CreateCores(folderName, shapefileName, strLayerName, strIDFieldName, sngBufferSize, blnExplode, blnAddToMap)
+        CreateCores(folderName, shapefileName, strLayerName, strIDFieldName, dblBufferSize, blnExplode, blnAddToMap)
 
         'Change the cursor back to normal
         Cursor.Current = Cursors.Default
@@ -107,14 +107,14 @@ Public Class CreateCoresForm
 
     End Sub
 
-    Private Sub cnmdBatch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cnmdBatch.Click
+    Private Sub cmdBatch_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBatch.Click
         Dim blnAddToMap As Boolean
         Dim blnExplode As Boolean
         Dim strLayerName As String
         Dim strIDFieldName As String
         Dim folderName As String
         Dim shapefileName As String
-        Dim sngBufferSize As Double
+        Dim dblBufferSize As Double
         Dim strPatchBatchFileName As String = ""
         Dim strLine As String
 
@@ -142,7 +142,7 @@ Public Class CreateCoresForm
         strIDFieldName = cboIdField.Text
 
         'Get the size of the buffer
-        sngBufferSize = CDbl(txtBufferSize.Text)
+        dblBufferSize = CDbl(txtBufferSize.Text)
 
         'Open the ini file for reading so the user-defined batch file can be extracted
         FileOpen(1, CommonProcesses.iniFileName, OpenMode.Input)
@@ -172,7 +172,7 @@ Public Class CreateCoresForm
         FileOpen(1, strPatchBatchFileName, OpenMode.Append)
         ' Values are joined by ", " unquoted, in the same order as CreateCores' parameters; the
         ' booleans are written as True or False.
-        strLine = "CreateCores " & folderName & ", " & shapefileName & ", " & strLayerName & ", " & strIDFieldName & ", " & sngBufferSize & ", " & blnExplode & ", " & blnAddToMap
+        strLine = "CreateCores " & folderName & ", " & shapefileName & ", " & strLayerName & ", " & strIDFieldName & ", " & dblBufferSize & ", " & blnExplode & ", " & blnAddToMap
         PrintLine(1, strLine)
         FileClose(1)
 
@@ -270,9 +270,8 @@ Public Class CreateCoresForm
 
     '**********************************************************************************************************************
     'This function creates units around each patch.
-    Public Function CreateCores(ByRef folderName As String, ByRef shapefileName As String, ByRef strLayerName As String, ByRef strIDFieldName As String, ByRef strBufferSize As Double, ByRef blnExplode As Boolean, ByRef blnAddToMap As Boolean)
+    Public Function CreateCores(ByRef folderName As String, ByRef shapefileName As String, ByRef strLayerName As String, ByRef strIDFieldName As String, ByRef dblBufferSize As Double, ByRef blnExplode As Boolean, ByRef blnAddToMap As Boolean)
         Dim featCur As IFeatureCursor
-        Dim blnLEFlag As Boolean
         Dim geomBag As IGeometryBag
         Dim geomCollection As IEnumGeometry
         Dim geomPatch As IPolygon
@@ -282,9 +281,9 @@ Public Class CreateCoresForm
         Dim currentBufferDbl As Double
         Dim pIDField As IField
 
-        Dim shpIdx As Short
-        Dim CoreShpIdx As Short
-        Dim AreaIdx As Short
+        Dim coreAreaIdx As Short
+        Dim areaIdx As Short
+        Dim idIdx As Short
         Dim srcIDX As Short
         Dim patchAreaIdx As Short
         Dim intR As Integer
@@ -297,10 +296,6 @@ Public Class CreateCoresForm
         Dim coreArea As IArea
 
         Dim frmProgress As New frmProgress(Me)
-
-        'Keep track of whether a leading edge is encountered
-        blnLEFlag = False
-
 
         'Add the buffer attributes to the input layer attributes
         bufferLayer = CommonProcesses.FindLayerByName(Map, strLayerName)
@@ -347,12 +342,11 @@ Public Class CreateCoresForm
         End With
 
 
-        ' Shapefile aliases match the names given in CreateCoreShapefile: shpIdx is Core_Area,
-        ' CoreShpIdx is Area and AreaIdx is the copied ID field.
-        shpIdx = bufferFC.Fields.FindFieldByAliasName("Core_Area")
+        ' Shapefile aliases match the names given in CreateCoreShapefile.
+        coreAreaIdx = bufferFC.Fields.FindFieldByAliasName("Core_Area")
         patchAreaIdx = bufferFC.Fields.FindFieldByAliasName("Patch_Area")
-        CoreShpIdx = bufferFC.Fields.FindFieldByAliasName("Area")
-        AreaIdx = bufferFC.Fields.FindFieldByAliasName(strIDFieldName)
+        areaIdx = bufferFC.Fields.FindFieldByAliasName("Area")
+        idIdx = bufferFC.Fields.FindFieldByAliasName(strIDFieldName)
 
         Dim patchFeat As IFeature = featCur.NextFeature
         Dim featbuf As IFeatureBuffer
@@ -361,7 +355,7 @@ Public Class CreateCoresForm
         ' flush and the final one below are both needed.
         insFeatCur = bufferFC.Insert(True)
 
-        Dim doEvntsVar As Boolean
+        Dim doEventsThisFlush As Boolean
         frmProgress.Show()
         frmProgress.Value = 0
         Dim cnt As Short = 0
@@ -371,7 +365,7 @@ Public Class CreateCoresForm
 
         ' The entered size is forced negative, so the buffer always shrinks each patch inward
         ' whatever sign was typed; e.g. 50 or -50 both give -50, trimming 50 units off every edge.
-        bufferDbl = Math.Abs(strBufferSize) * -1
+        bufferDbl = Math.Abs(dblBufferSize) * -1
 
         'While there is an available feature in the dataset perform some actions on it.
         Try
@@ -392,20 +386,20 @@ Public Class CreateCoresForm
 
                 'Create the buffer geometry
                 geomPatch = patchFeat.Shape
-                Dim pbuffer1 As IGeometry = Nothing
+                Dim pBuffer As IGeometry = Nothing
 
                 currentBufferDbl = bufferDbl
                 ' Each retry moves the distance another 0.00005 inward, e.g. -50 becomes
                 ' -50.00005, so the loop stops once a buffer call no longer fails with this code.
-                While pbuffer1 Is Nothing
+                While pBuffer Is Nothing
                     Try
-                        pbuffer1 = topoOp.Buffer(currentBufferDbl)
+                        pBuffer = topoOp.Buffer(currentBufferDbl)
                     Catch ex As COMException When ex.ErrorCode = &H80040239
                         currentBufferDbl = currentBufferDbl - 0.00005
                     End Try
                 End While
 
-                Dim pPolygon As IPolygon = pbuffer1
+                Dim pPolygon As IPolygon = pBuffer
 
                 'update the area field
                 patchArea = patchFeat.Shape
@@ -445,9 +439,9 @@ Public Class CreateCoresForm
                                 ' split 20 + 10 gives two rows, Area 20 and Area 10, both with
                                 ' Core_Area 30.
                                 featbuf.Value(patchAreaIdx) = shpArea
-                                featbuf.Value(shpIdx) = CoreShpArea
-                                featbuf.Value(CoreShpIdx) = shpArea2
-                                featbuf.Value(AreaIdx) = patchFeat.Value(srcIDX)
+                                featbuf.Value(coreAreaIdx) = CoreShpArea
+                                featbuf.Value(areaIdx) = shpArea2
+                                featbuf.Value(idIdx) = patchFeat.Value(srcIDX)
                                 intR += 1
                                 insFeatCur.InsertFeature(featbuf)
                             End If
@@ -458,9 +452,9 @@ Public Class CreateCoresForm
                         featbuf = bufferFC.CreateFeatureBuffer
                         featbuf.Shape = pPolygon
                         featbuf.Value(patchAreaIdx) = shpArea
-                        featbuf.Value(shpIdx) = CoreShpArea
-                        featbuf.Value(CoreShpIdx) = CoreShpArea
-                        featbuf.Value(AreaIdx) = patchFeat.Value(srcIDX)
+                        featbuf.Value(coreAreaIdx) = CoreShpArea
+                        featbuf.Value(areaIdx) = CoreShpArea
+                        featbuf.Value(idIdx) = patchFeat.Value(srcIDX)
                         intR += 1
                         insFeatCur.InsertFeature(featbuf)
                     End If
@@ -472,11 +466,11 @@ Public Class CreateCoresForm
                 If cnt > 100 Then
                     insFeatCur.Flush()
                     cnt = 0
-                    If doEvntsVar Then
+                    If doEventsThisFlush Then
                         System.Windows.Forms.Application.DoEvents()
-                        doEvntsVar = False
+                        doEventsThisFlush = False
                     Else
-                        doEvntsVar = True
+                        doEventsThisFlush = True
                     End If
                 Else
                     cnt += 1
