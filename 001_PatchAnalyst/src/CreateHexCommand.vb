@@ -145,9 +145,9 @@ Public Overrides Sub OnClick()
         Return
     End If
 
-    Dim strOffest As String
-    strOffest = InputBox("Offset for making hexagon?  In range 0.0 - 1.0", "Assigning Offset...", 0.5)
-    If Not IsNumeric(strOffest) Then
+    Dim strOffset As String
+    strOffset = InputBox("Offset for making hexagon?  In range 0.0 - 1.0", "Assigning Offset...", 0.5)
+    If Not IsNumeric(strOffset) Then
         MsgBox("Numbers are the only valid input", , "Bad data type")
         Return
     End If
@@ -166,27 +166,27 @@ Public Overrides Sub OnClick()
     End If
     ' The input is the layer's shapefile, whatever the layer is called in the table of contents.
     ' The output goes to the chosen file's folder.
-    Dim strHexOutput As String = CreateHex(Path.Combine(workspace.PathName, dataset.Name & ".shp"), fd.FileName, strArea, strOffest)
+    Dim strHexOutput As String = CreateHex(Path.Combine(workspace.PathName, dataset.Name & ".shp"), fd.FileName, strArea, strOffset)
     ' An empty result means failure, and the user has already been told why.
     If strHexOutput = "" Then Exit Sub
 
     Dim pFeatureLayer As IFeatureLayer
     Dim pFeatureClass As IFeatureClass
 
-    Dim SName As String
-    Dim SFileName As String
+    Dim strFolderName As String
+    Dim strFileName As String
     ' Splits at the last backslash, so "C:\data\hex.shp" gives workspace "C:\data" and class
     ' "hex.shp".
-    SName = Left(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) - 1)
-    SFileName = Mid(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) + 1)
+    strFolderName = Left(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) - 1)
+    strFileName = Mid(strHexOutput, InStrRev(strHexOutput, IO.Path.DirectorySeparatorChar) + 1)
 
     Dim pWorkspaceFact As IWorkspaceFactory = New ShapefileWorkspaceFactory
 
 
     Dim pFeatureWorkspace As IFeatureWorkspace
-    pFeatureWorkspace = pWorkspaceFact.OpenFromFile(SName, 0)
+    pFeatureWorkspace = pWorkspaceFact.OpenFromFile(strFolderName, 0)
     pFeatureLayer = New FeatureLayer
-    pFeatureClass = pFeatureWorkspace.OpenFeatureClass(SFileName)
+    pFeatureClass = pFeatureWorkspace.OpenFeatureClass(strFileName)
 
     pFeatureLayer.FeatureClass = pFeatureClass
     pFeatureLayer.Name = pFeatureClass.AliasName()
@@ -201,7 +201,7 @@ Public Overrides ReadOnly Property Enabled() As Boolean
     End Get
 End Property
 
-Public Function CreateHex(ByRef strShapeInFilename As String, ByRef strArea As String, ByRef strOffest As String) As String
+Public Function CreateHex(ByRef strShapeInFilename As String, ByRef strArea As String, ByRef strOffset As String) As String
 
     Dim strDirectory As String
     ' The path must contain a directory separator. Otherwise InStrRev returns 0 and Left is given -1, which
@@ -214,7 +214,7 @@ Public Function CreateHex(ByRef strShapeInFilename As String, ByRef strArea As S
         Return ""
     End Try
 
-    Return CreateHex(strShapeInFilename, hexOutFilename, strArea, strOffest)
+    Return CreateHex(strShapeInFilename, hexOutFilename, strArea, strOffset)
 
 End Function
 
@@ -223,8 +223,8 @@ End Function
 ''' </summary>
 ''' <param name="strShapeInFilename">The input coverage</param>
 ''' <param name="strArea">The hexagon area</param>
-''' <param name="strOffest">The offset of the cell center.</param>
-Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilename As String, ByRef strArea As String, ByRef strOffest As String) As String
+''' <param name="strOffset">The offset of the cell center.</param>
+Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilename As String, ByRef strArea As String, ByRef strOffset As String) As String
 
     Dim strProcessPath As String
 
@@ -268,7 +268,7 @@ Public Function CreateHex(ByRef strShapeInFilename As String, strShapeOutFilenam
     Dim strArguments As String
     ' Five arguments go to hex.exe in this order: input, output base, log, area, offset.
     strArguments = strShapeOutFinalFilename & " " & strFileOutFinal & " " & strDirectory
-    strArguments = strArguments & " " & strArea & " " & strOffest
+    strArguments = strArguments & " " & strArea & " " & strOffset
 
     Dim newProcess As New Process()
     Dim startInfo As New ProcessStartInfo(strProcessPath, strArguments)

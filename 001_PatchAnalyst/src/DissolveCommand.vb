@@ -124,13 +124,13 @@ Public NotInheritable Class DissolveCommand
 
         ' The tool is looked up by its toolbox name, and its parameter array is edited in place
         ' before the tool is invoked.
-        Dim paramDissolve As IGPTool = tlbx.GetToolbyNameString("dissolve_management")
-        Dim paramDissolveArray As IArray = paramDissolve.ParameterInfo
+        Dim dissolveTool As IGPTool = tlbx.GetToolbyNameString("dissolve_management")
+        Dim dissolveParameters As IArray = dissolveTool.ParameterInfo
 
         Dim DissolveOption As IGPParameter
         ' Index 4 is the fifth parameter, the dissolve option. The preset depends on the tool
         ' keeping this parameter order.
-        DissolveOption = paramDissolveArray.Element(4)
+        DissolveOption = dissolveParameters.Element(4)
         Dim DissolveOptionEdit As IGPParameterEdit
         DissolveOptionEdit = DissolveOption
         Dim DissolveOptionType As IGPDataType = DissolveOption.DataType
@@ -139,7 +139,7 @@ Public NotInheritable Class DissolveCommand
         DissolveOptionEdit.Value = DissolveOptionType.CreateValue("SINGLE_PART")
         ' This opens the tool with the edited array, and the user supplies the remaining
         ' parameters.
-        tbxExt.ArcToolbox.InvokeTool(0, paramDissolve, paramDissolveArray, False)
+        tbxExt.ArcToolbox.InvokeTool(0, dissolveTool, dissolveParameters, False)
 
 
     End Sub

@@ -114,17 +114,17 @@ Public NotInheritable Class FRIConversionCommand
         Dim myWord As String = ""
         Dim i As Short = 0
         Dim dictFields As New Dictionary(Of String, Short)
-        Dim fldCount As Short = 0
+        Dim speciesFldIdx As Short = 0
         Dim fldIdx As Short = 0
         Dim targetFRI As String = ""
         Dim targetValue As Short
         Dim row As Integer
         Dim pBar As frmProgress = New frmProgress(m_application.hWnd)
         Dim fc As IFeatureClass = currLayer.FeatureClass
-        ' With a recycling cursor, each NextFeature reuses the same feature object, so test is
+        ' With a recycling cursor, each NextFeature reuses the same feature object, so pFeature is
         ' valid only until the next call.
         Dim cursUpdate As IFeatureCursor = fc.Update(Nothing, True)
-        Dim test As IFeature = cursUpdate.NextFeature
+        Dim pFeature As IFeature = cursUpdate.NextFeature
         Dim newField As ESRI.ArcGIS.Geodatabase.IField
         Dim newFieldEdit As IFieldEdit
 
@@ -135,9 +135,9 @@ Public NotInheritable Class FRIConversionCommand
         ' values, the rest are skipped, and the progress form is still closed below.
         Try
             pBar.Show()
-            Do Until test Is Nothing
+            Do Until pFeature Is Nothing
                 ' A null string reads as empty, so the feature gets no species values.
-                myFRI = test.Value(fldIdx) & ""
+                myFRI = pFeature.Value(fldIdx) & ""
 
                 ' Each token is a species code, a space, then one digit. For example, "SB 8BW 1PO
                 ' 1" gives SB=8, BW=1 and PO=1. A token of any other shape raises an error that
@@ -149,7 +149,7 @@ Public NotInheritable Class FRIConversionCommand
                     ' The stored value is the digit as written. A 0 stands for all ten tenths and
                     ' is stored as 10.
                     If targetValue = 0 Then
-                        targetValue = CShort("10")
+                        targetValue = 10
                     End If
 
                     If Len(myFRI) > 1 Then
@@ -163,7 +163,7 @@ Public NotInheritable Class FRIConversionCommand
                     ' however many features list it. A code repeated within one string keeps its
                     ' last value.
                     If dictFields.ContainsKey(myWord) Then
-                        fldCount = dictFields.Item(myWord)
+                        speciesFldIdx = dictFields.Item(myWord)
                     Else
                         targetFRI = myWord
                         ' Existing names, including fields left by an earlier run, are never
@@ -185,7 +185,7 @@ Public NotInheritable Class FRIConversionCommand
                             Throw ex
                         End Try
                         Try
-                            fldCount = fc.FindField(newField.Name)
+                            speciesFldIdx = fc.FindField(newField.Name)
                         Catch ex As Exception
                             Throw ex
                         End Try
@@ -196,26 +196,26 @@ Public NotInheritable Class FRIConversionCommand
                             Throw ex
                         End Try
 
-                        dictFields.Add(myWord, fldCount)
+                        dictFields.Add(myWord, speciesFldIdx)
                         ' Adding a field changes the schema under the open cursor. The cursor is
                         ' therefore released, reopened and advanced to the same OID before the
                         ' value is written, which depends on the new cursor reaching that OID
                         ' again.
-                        row = test.OID
+                        row = pFeature.OID
                         Call CommonProcesses.Release(cursUpdate)
                         cursUpdate = fc.Update(Nothing, True)
-                        test = cursUpdate.NextFeature
+                        pFeature = cursUpdate.NextFeature
 
-                        Do Until test.OID = row
-                            test = cursUpdate.NextFeature
+                        Do Until pFeature.OID = row
+                            pFeature = cursUpdate.NextFeature
                         Loop
                     End If
-                    test.Value(fldCount) = targetValue
-                    cursUpdate.UpdateFeature(test)
+                    pFeature.Value(speciesFldIdx) = targetValue
+                    cursUpdate.UpdateFeature(pFeature)
                 Loop
                 progAmt += 1
                 pBar.progBar.Value = progAmt
-                test = cursUpdate.NextFeature
+                pFeature = cursUpdate.NextFeature
             Loop
 
         Catch ex As Exception

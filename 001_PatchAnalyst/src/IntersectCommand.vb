@@ -75,12 +75,12 @@ Public NotInheritable Class IntersectCommand
     End Sub
 
     Public Overrides Sub OnClick()
-        Dim gpUtil As UID = New UIDClass
+        Dim extUID As UID = New UIDClass
         Dim theTool As IGPTool
         ' The ArcToolbox extension is located by its ProgID, and the tool is then looked up by its
         ' scripting name, "intersect_analysis".
-        gpUtil.Value = "esriGeoprocessingUI.ArcToolboxExtension"
-        Dim extension As IArcToolboxExtension = m_application.FindExtensionByCLSID(gpUtil)
+        extUID.Value = "esriGeoprocessingUI.ArcToolboxExtension"
+        Dim extension As IArcToolboxExtension = m_application.FindExtensionByCLSID(extUID)
         Dim toolbox As IArcToolbox = extension.ArcToolbox
         theTool = toolbox.GetToolbyNameString("intersect_analysis")
         ' No parameter values are passed, so the user chooses the inputs in the tool's own dialog.
@@ -93,8 +93,8 @@ Public NotInheritable Class IntersectCommand
     ''' </summary>
     Public Overrides ReadOnly Property Enabled() As Boolean
         Get
-            Dim bumMap As IMap = TryCast(m_application.Document, IMxDocument).FocusMap
-            Return (bumMap.LayerCount > 1)
+            Dim focusMap As IMap = TryCast(m_application.Document, IMxDocument).FocusMap
+            Return (focusMap.LayerCount > 1)
         End Get
     End Property
 End Class

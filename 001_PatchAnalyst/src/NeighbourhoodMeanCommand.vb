@@ -89,7 +89,7 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
 
     Public Overrides Sub OnClick()
         Dim maxThresholdDistance As Double
-        Dim threshDist As Double
+        Dim centroidDist As Double
         Dim fldIndex1 As Short 'the field index for the field to do the derivation
         Dim fldIndex2 As Short 'the field index for the derived field
         Dim numFeatures As Short 'number of features included in the mean
@@ -121,10 +121,10 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
         End If
 
         Dim currLayer As IFeatureLayer = CType(mxdoc.SelectedLayer, IFeatureLayer)
-        Dim bumFC As IFeatureClass = currLayer.FeatureClass
-        Dim selectThings As IFeatureSelection
+        Dim pFC As IFeatureClass = currLayer.FeatureClass
+        Dim pFeatSelection As IFeatureSelection
         Dim selSet2 As ISelectionSet2
-        Dim derVal As IField
+        Dim pField As IField
         Dim mapUnits As String
 
         ' The unit name is used only in the distance prompt. Units not listed here leave the label
@@ -165,9 +165,9 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
 
         If fieldName1 = "" Then Exit Sub
 
-        derVal = bumFC.Fields.Field(bumFC.FindField(fieldName1))
+        pField = pFC.Fields.Field(pFC.FindField(fieldName1))
 
-        If Not derVal.Type = esriFieldType.esriFieldTypeDouble And Not derVal.Type = esriFieldType.esriFieldTypeInteger And Not derVal.Type = esriFieldType.esriFieldTypeSingle And Not derVal.Type = esriFieldType.esriFieldTypeSmallInteger Then
+        If Not pField.Type = esriFieldType.esriFieldTypeDouble And Not pField.Type = esriFieldType.esriFieldTypeInteger And Not pField.Type = esriFieldType.esriFieldTypeSingle And Not pField.Type = esriFieldType.esriFieldTypeSmallInteger Then
             MsgBox("Derivation field must be of numeric type." & vbCrLf & "Field " & Chr(34) & fieldName1 & Chr(34) & " is not numeric.", MsgBoxStyle.Information, "Field Type Error")
             Exit Sub
         End If
@@ -195,7 +195,7 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
         'The field she doesn't exist, so continue on....
         If fieldName2 = "<New Field>" Then
             'get the field index name...
-            fieldName2 = bumFC.Fields.Field(bumFC.Fields.FieldCount - 1).Name
+            fieldName2 = pFC.Fields.Field(pFC.Fields.FieldCount - 1).Name
             'Make the new field
             addDerivationField.Layer = currLayer
             ' fieldName2 holds the name of the last field from before the dialog. If that field is
@@ -203,99 +203,99 @@ Public NotInheritable Class NeighbourhoodMeanCommand : Inherits BaseCommand
             ' AddFieldForm appending the new field at the end.
             addDerivationField.ShowDialog()
 
-            If fieldName2 = bumFC.Fields.Field(bumFC.Fields.FieldCount - 1).Name Then Exit Sub
-            fieldName2 = bumFC.Fields.Field(bumFC.Fields.FieldCount - 1).Name
+            If fieldName2 = pFC.Fields.Field(pFC.Fields.FieldCount - 1).Name Then Exit Sub
+            fieldName2 = pFC.Fields.Field(pFC.Fields.FieldCount - 1).Name
 
         ElseIf fieldName2 = "" Then
             Exit Sub
         End If
-        derVal = bumFC.Fields.Field(bumFC.FindField(fieldName2))
+        pField = pFC.Fields.Field(pFC.FindField(fieldName2))
 
         ' A newly created field goes through the same numeric check as a chosen one.
-        If Not derVal.Type = esriFieldType.esriFieldTypeDouble And Not derVal.Type = esriFieldType.esriFieldTypeInteger And Not derVal.Type = esriFieldType.esriFieldTypeSingle And Not derVal.Type = esriFieldType.esriFieldTypeSmallInteger Then
+        If Not pField.Type = esriFieldType.esriFieldTypeDouble And Not pField.Type = esriFieldType.esriFieldTypeInteger And Not pField.Type = esriFieldType.esriFieldTypeSingle And Not pField.Type = esriFieldType.esriFieldTypeSmallInteger Then
             MsgBox("Destination field must be of numeric type." & vbCrLf & "Field " & Chr(34) & fieldName2 & Chr(34) & " is not numeric.", MsgBoxStyle.Information, "Field Type Error")
             Exit Sub
         End If
 
         '*** Perform derivation  ***'
         Dim pFCur As IFeatureCursor
-        Dim bunchFCur As IFeatureCursor
-        Dim bumFeat As IFeature
-        Dim bunchFeat As IFeature
+        Dim neighbourFCur As IFeatureCursor
+        Dim pFeat As IFeature
+        Dim neighbourFeat As IFeature
         Dim pCent As IPoint
-        Dim bunchCent As IPoint
-        Dim bumArea As IArea
-        Dim bunchArea As IArea
-        Dim humungous As Double
+        Dim neighbourCent As IPoint
+        Dim pArea As IArea
+        Dim neighbourArea As IArea
+        Dim neighbourSum As Double
         Dim pBar As frmProgress = New frmProgress(m_application.hWnd)
-        fldIndex1 = bumFC.FindField(fieldName1)
-        fldIndex2 = bumFC.FindField(fieldName2)
+        fldIndex1 = pFC.FindField(fieldName1)
+        fldIndex2 = pFC.FindField(fieldName2)
 
-        selectThings = currLayer
-        selSet2 = selectThings.SelectionSet
+        pFeatSelection = currLayer
+        selSet2 = pFeatSelection.SelectionSet
 
         ' With a selection, only the selected features are updated. Every feature in the class
-        ' still counts as a neighbour, because bunchFCur searches the whole class.
+        ' still counts as a neighbour, because neighbourFCur searches the whole class.
         If selSet2.Count > 0 Then
             selSet2.Update(Nothing, False, pFCur)
             pBar.Max = selSet2.Count
         Else
-            pFCur = bumFC.Update(Nothing, False)
-            pBar.Max = bumFC.FeatureCount(Nothing)
+            pFCur = pFC.Update(Nothing, False)
+            pBar.Max = pFC.FeatureCount(Nothing)
         End If
 
 
-        bumFeat = pFCur.NextFeature
+        pFeat = pFCur.NextFeature
         pBar.Value = 0
 
         pBar.Show()
-        Do Until bumFeat Is Nothing
-            bumArea = bumFeat.Shape
-            pCent = bumArea.Centroid
+        Do Until pFeat Is Nothing
+            pArea = pFeat.Shape
+            pCent = pArea.Centroid
 
             ' This is a full scan for each updated feature: n updated features in a class of N
             ' means n×N centroid computations.
-            bunchFCur = bumFC.Search(Nothing, False)
-            bunchFeat = bunchFCur.NextFeature
+            neighbourFCur = pFC.Search(Nothing, False)
+            neighbourFeat = neighbourFCur.NextFeature
 
             numFeatures = 0
-            humungous = 0
+            neighbourSum = 0
 
             ' A feature's own centroid is at distance 0, so it is always in its own mean unless
             ' the threshold is negative. Example: with a threshold of 2000, an own value of 10, a
             ' neighbour at 1500 with value 20 and one at 2500 with value 50, the mean is (10+20)/2
             ' = 15.
-            Do Until bunchFeat Is Nothing
-                bunchArea = bunchFeat.Shape
-                bunchCent = bunchArea.Centroid
+            Do Until neighbourFeat Is Nothing
+                neighbourArea = neighbourFeat.Shape
+                neighbourCent = neighbourArea.Centroid
 
                 'distance formula
-                threshDist = Math.Sqrt(((pCent.X - bunchCent.X) * (pCent.X - bunchCent.X)) + ((pCent.Y - bunchCent.Y) * (pCent.Y - bunchCent.Y)))
+                centroidDist = Math.Sqrt(((pCent.X - neighbourCent.X) * (pCent.X - neighbourCent.X)) + ((pCent.Y - neighbourCent.Y) * (pCent.Y - neighbourCent.Y)))
                 ' The distance is plain Euclidean on the stored X/Y, so it is in the layer's
                 ' coordinate units. With decimal degrees, the threshold is in degrees. A feature
                 ' with no value (null) is left out of the mean.
-                If threshDist <= maxThresholdDistance And Not IsDBNull(bunchFeat.Value(fldIndex1)) Then
+                If centroidDist <= maxThresholdDistance And Not IsDBNull(neighbourFeat.Value(fldIndex1)) Then
                     ' numFeatures is a Short, so more than 32,767 features in range raises an
                     ' overflow.
                     numFeatures += 1
-                    humungous += bunchFeat.Value(fldIndex1)
+                    neighbourSum += neighbourFeat.Value(fldIndex1)
                 End If
 
-                bunchFeat = bunchFCur.NextFeature
+                neighbourFeat = neighbourFCur.NextFeature
             Loop
-            Call CommonProcesses.Release(bunchFCur)
+            Call CommonProcesses.Release(neighbourFCur)
 
             ' numFeatures is 0 only when nothing with a value, not even the feature itself, is
             ' within the threshold, as with a negative one. In that case 0 is written instead of
             ' dividing by zero.
             If numFeatures <> 0 Then
-                bumFeat.Value(fldIndex2) = humungous / numFeatures 'add the mean
+                pFeat.Value(fldIndex2) = neighbourSum / numFeatures 'add the mean
             Else
-                bumFeat.Value(fldIndex2) = 0 'add the mean
+                pFeat.Value(fldIndex2) = 0 'add the mean
             End If
-            pFCur.UpdateFeature(bumFeat)
+            pFCur.UpdateFeature(pFeat)
 
-            bumFeat = pFCur.NextFeature
+            pFeat = pFCur.NextFeature
             pBar.Value += 1
         Loop
         pBar.Close()
