@@ -77,12 +77,9 @@ Public NotInheritable Class AttributeModellingCommand
     Public ReadOnly Property Map() As IMap
         Get
             Dim mxdoc As IMxDocument
-            Dim map2 As IMap
 
             mxdoc = m_application.Document
-            map2 = mxdoc.FocusMap
-
-            Return map2
+            Return mxdoc.FocusMap
         End Get
     End Property
 

@@ -128,7 +128,7 @@ Public Class AttributeModellingForm
     Private Sub cmdDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDelete.Click
 
         Dim lngInd As Short
-        Dim blnRemoveSector, blnFound As Boolean
+        Dim blnRemoveSector As Boolean
         Dim lngInsertInd, lngInd2 As Short
         Dim strAnimal As String
 
@@ -281,7 +281,6 @@ Public Class AttributeModellingForm
     Private Sub cmdImport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdImport.Click
 
         Dim lngUbound As Short
-        Dim lngInd As Short
         Dim strInAnimal As String
         Dim strHeaders() As String
 
@@ -446,9 +445,9 @@ Public Class AttributeModellingForm
         Dim strField, strNewName As String
         Dim lngInd As Short
         Dim strFields() As String
-        Dim blnContinue, blnExists, blnDeleteField As Boolean
+        Dim blnContinue, blnDeleteField As Boolean
         Dim pTable As ITable
-        Dim pNewField, pStuff As IField
+        Dim pNewField, pOldField As IField
         Dim pNewEditField As IFieldEdit
         Dim pFeaturecls As IFeatureClass
         Dim pFeatureCursor As IFeatureCursor
@@ -493,16 +492,16 @@ Public Class AttributeModellingForm
         ' Add new field.
         pTable = pLayer
         ' The new field copies type, length, precision, scale and Required from the old field.
-        pStuff = pTable.Fields.Field(pTable.FindField(strField))
+        pOldField = pTable.Fields.Field(pTable.FindField(strField))
         pNewField = New Field
         pNewEditField = pNewField
         With pNewEditField
             .Name = strNewName
-            .Length = pStuff.Length
-            .Precision = pStuff.Precision
-            .Required = pStuff.Required
-            .Type = pStuff.Type
-            .Scale = pStuff.Scale
+            .Length = pOldField.Length
+            .Precision = pOldField.Precision
+            .Required = pOldField.Required
+            .Type = pOldField.Type
+            .Scale = pOldField.Scale
         End With
         pTable.AddField(pNewEditField)
 
@@ -545,7 +544,7 @@ Public Class AttributeModellingForm
         Dim pLayer As IFeatureLayer
         Dim pFeatCls As IFeatureClass
         Dim pTable As ITable
-        Dim lngInd, lngFCount, lngFieldCount As Short
+        Dim lngInd, lngFieldCount As Short
         Dim pFeatSelect As IFeatureSelection
         Dim pQueryFilt As IQueryFilter
         Dim pCursor As ICursor
@@ -583,7 +582,7 @@ Public Class AttributeModellingForm
         End If
 
         ' Check if field exists in current layer.
-        If CheckFieldExistance() Then
+        If CheckFieldExistence() Then
 
             ' Get layer to work on.
             For lngInd = 0 To lstQueryList.Items.Count - 1
@@ -603,7 +602,7 @@ Public Class AttributeModellingForm
                 pTable = pFeatCls
                 pCalc = New Calculator
                 strQuery = Trim(Mid(strString, InStr(strString, " ")))
-                ' Brackets mark field names for CheckFieldExistance. The where clause gets the
+                ' Brackets mark field names for CheckFieldExistence. The where clause gets the
                 ' bare names.
                 strQuery = Replace(strQuery, "[", "")
                 strQuery = Replace(strQuery, "]", "")
@@ -776,13 +775,12 @@ Public Class AttributeModellingForm
 
     End Sub
 
-    Private Function CheckFieldExistance() As Boolean
+    Private Function CheckFieldExistence() As Boolean
 
         Dim pDoc As IBasicDocument
         Dim pLayer As IFeatureLayer
         Dim pFeatCls As IFeatureClass
-        Dim lngFCount, lngInd As Short
-        Dim lngPercent, lngLastPer As Short
+        Dim lngInd As Short
         Dim strQuery, strField As String
         Dim lngStartPos, lngEndPos As Short
 

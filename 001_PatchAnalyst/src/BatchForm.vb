@@ -137,7 +137,7 @@ Public Class BatchForm
             Exit Sub
         End If
 
-        Dim teststr As String
+        Dim strLine As String
         Dim functionToRun As String
         Dim arrayText As String
         Dim ArrayParamCount As Short
@@ -149,17 +149,17 @@ Public Class BatchForm
         Try
             FileOpen(11, txtBatchFileName.Text, OpenMode.Input)
             Do While Not EOF(11)
-                teststr = LineInput(11)
+                strLine = LineInput(11)
                 ' A line without a list passes no list, whatever the lines before it held.
                 params = Nothing
                 'parse out the function call
-                functionToRun = Trim(teststr.Substring(0, InStr(teststr, " ")))
+                functionToRun = Trim(strLine.Substring(0, InStr(strLine, " ")))
                 ArrayParamCount = 0 'count is 0-based
                 ptr = 0
-                If InStr(teststr, "[") > 0 Then
+                If InStr(strLine, "[") > 0 Then
                     ' Only the first [...] on a line is read. ArrayParamCount ends as the number of
                     ' commas inside it, so "[a,b,c]" gives 2 and params(0 To 2).
-                    arrayText = Mid(teststr, InStr(teststr, "[") + 1, InStr(teststr, "]") - InStr(teststr, "[") - 1)
+                    arrayText = Mid(strLine, InStr(strLine, "[") + 1, InStr(strLine, "]") - InStr(strLine, "[") - 1)
                     While InStr(1 + ptr, arrayText, ",") > 0
                         ptr = InStr(1 + ptr, arrayText, ",")
                         ArrayParamCount = ArrayParamCount + 1
@@ -177,35 +177,35 @@ Public Class BatchForm
                 End If
                 i = 0
                 ptr = 0
-                While InStr(1 + ptr, teststr, ",") > 0
-                    ptr = InStr(1 + ptr, teststr, ",")
+                While InStr(1 + ptr, strLine, ",") > 0
+                    ptr = InStr(1 + ptr, strLine, ",")
                     i = i + 1
                 End While
                 ' The list counts as one field, so its inner commas are taken off the line's total. "F
                 ' a, b, [x,y], c" has 4 commas and 1 inside the list, giving paramValue(0 To 3).
                 ArrayParamCount = i - ArrayParamCount
                 ReDim paramValue(ArrayParamCount)
-                ptr = InStr(teststr, " ")
+                ptr = InStr(strLine, " ")
                 For i = 0 To ArrayParamCount
-                    If InStr(1 + ptr, teststr, ",") > 0 Then
-                        If InStr(1 + ptr, teststr, ",") - InStr(1 + ptr, teststr, "[") > 0 Then
-                            If InStr(1 + ptr, teststr, "[") <> 0 Then
+                    If InStr(1 + ptr, strLine, ",") > 0 Then
+                        If InStr(1 + ptr, strLine, ",") - InStr(1 + ptr, strLine, "[") > 0 Then
+                            If InStr(1 + ptr, strLine, "[") <> 0 Then
                                 ' Jump to the first comma after "]" so the list's inner commas are not
                                 ' read as field separators.
-                                ptr = InStr(InStr(teststr, "]"), teststr, ",")
+                                ptr = InStr(InStr(strLine, "]"), strLine, ",")
                                 paramValue(i) = "<<ARRAY>>"
                             Else
-                                paramValue(i) = Trim(Mid(teststr, 1 + ptr, InStr(1 + ptr, teststr, ",") - 1 - ptr))
-                                ptr = InStr(1 + ptr, teststr, ",")
+                                paramValue(i) = Trim(Mid(strLine, 1 + ptr, InStr(1 + ptr, strLine, ",") - 1 - ptr))
+                                ptr = InStr(1 + ptr, strLine, ",")
                             End If
                         Else
-                            paramValue(i) = Trim(Mid(teststr, 1 + ptr, InStr(1 + ptr, teststr, ",") - 1 - ptr))
-                            ptr = InStr(1 + ptr, teststr, ",")
+                            paramValue(i) = Trim(Mid(strLine, 1 + ptr, InStr(1 + ptr, strLine, ",") - 1 - ptr))
+                            ptr = InStr(1 + ptr, strLine, ",")
                         End If
-                    ElseIf InStr(1 + ptr, teststr, "[") > 0 Then
+                    ElseIf InStr(1 + ptr, strLine, "[") > 0 Then
                         paramValue(i) = "<<ARRAY>>"
                     Else
-                        paramValue(i) = Trim(Mid(teststr, 1 + ptr))
+                        paramValue(i) = Trim(Mid(strLine, 1 + ptr))
                     End If
                 Next i
 
@@ -213,11 +213,11 @@ Public Class BatchForm
                 ' space, is skipped without notice. RunSpatialStats reads fields 1 to 9 and never
                 ' field 0; field 7 must be the bracketed list, which goes in as params.
                 If UCase(functionToRun) = "RUNSPATIALSTATS" Then
-                    Dim surveyFrm As New SpatialStatisticsForm(ArcMapHook)
-                    surveyFrm.RunSpatialStats(CType(paramValue(1), String), CType(paramValue(2), String), CType(paramValue(3), Boolean), _
+                    Dim spatialStatsFrm As New SpatialStatisticsForm(ArcMapHook)
+                    spatialStatsFrm.RunSpatialStats(CType(paramValue(1), String), CType(paramValue(2), String), CType(paramValue(3), Boolean), _
                     CType(paramValue(4), Boolean), CType(paramValue(5), String), CType(paramValue(6), Boolean), params, _
                     CType(paramValue(8), Boolean), CType(paramValue(9), Boolean))
-                    surveyFrm = Nothing
+                    spatialStatsFrm = Nothing
                 ElseIf UCase(functionToRun) = "CREATECORES" Then
                     Dim coresfrm As New CreateCoresForm(m_pArcMapHook)
                     coresfrm.CreateCores(CType(paramValue(0), String), CType(paramValue(1), String), CType(paramValue(2), String), _
@@ -270,7 +270,7 @@ Public Class BatchForm
         EnableButtons()
     End Sub
 
-    Private Sub SetBatchFileButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles createBatchFileButton.Click
+    Private Sub createBatchFileButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles createBatchFileButton.Click
         Dim saveDialog As New SaveFileDialog
         saveDialog.Filter = "Patch Batch(*.pa)|*.pa"
         ' Any existing file at the chosen path is replaced by an empty one. The ini default is

@@ -242,31 +242,23 @@ Public Class RegionalAnalysisForm
                 ByRef blnAppend As Boolean, ByRef CheckedBoxes() As String, ByRef blnLandscape As Boolean, _
                 ByRef blnAsHectares As Boolean, ByRef RegionField As String, ByRef RegionValue As Object)
 
-        Dim pTable As ITable
         Dim pInputFeatureClass As IFeatureClass
         Dim pLayer As ILayer
-        Dim pCurrentDataset As IDataset, pNewDataset As IDataset
+        Dim pCurrentDataset As IDataset
         Dim bDesiredStatistic As Double
         Dim currentFunctName As String
-        Dim result As MsgBoxResult
-        Dim strLayerName As String
-        Dim strTempFileName As String
+        Dim strWhereClause As String
+        Dim strStatField As String
         Dim pMxDoc As IMxDocument
         Dim pMap As IMap
-        Dim bIsMetric As Boolean
-        Dim blnMergedPatch As Boolean
         Dim AreaDivisor As Integer
         Dim pFClassCursor As ICursor
         Dim pFClassCursor2 As ICursor
         Dim i As Short
         Dim j As Short
-        Dim pFeature As IRow, pFeature2 As IRow
-        Dim pOutputTableCursor As ICursor
+        Dim pFeature2 As IRow
         Dim pOutputRow As IRow
-        Dim pOutputFeatureClass As IFeatureClass
-        Dim blnTemp As Boolean
         Dim pOutputTable As ITable
-        Dim strFields() As String
         Dim strSQL As String
         Dim strSQLLandscape As String
         Dim strRegionalSQL As String
@@ -375,10 +367,10 @@ Public Class RegionalAnalysisForm
             If pRegionFld.Type = esriFieldType.esriFieldTypeString Then
                 ' Single quotes are doubled for the SQL literal, so Pine's becomes 'Pine''s'.
                 ' Appending "" turns Nothing into an empty string.
-                strLayerName = RegionField & " = '" & Replace(RegionValue & "", "'", "''") & "'"
+                strWhereClause = RegionField & " = '" & Replace(RegionValue & "", "'", "''") & "'"
                 ' This cursor only proves the region query can run. The class loop replaces it
                 ' before it is read.
-                pFClassCursor = getCursor(pLayer, strLayerName)
+                pFClassCursor = getCursor(pLayer, strWhereClause)
                 If pFClassCursor Is Nothing Then
                     MsgBox("Unable to search the layer.", MsgBoxStyle.Critical, "frmRegionalAnalysis.RunRegionalSpatialStats")
                     pCurrentDataset.Delete()
@@ -388,8 +380,8 @@ Public Class RegionalAnalysisForm
             Else
                 ' Non-string values are joined without quotes, so they must print as valid numeric
                 ' literals.
-                strLayerName = RegionField & " = " & RegionValue
-                pFClassCursor = getCursor(pLayer, strLayerName)
+                strWhereClause = RegionField & " = " & RegionValue
+                pFClassCursor = getCursor(pLayer, strWhereClause)
                 If pFClassCursor Is Nothing Then
                     MsgBox("Unable to search the layer.", MsgBoxStyle.Critical, "frmRegionalAnalysis.RunRegionalSpatialStats")
                     pCurrentDataset.Delete()
@@ -403,8 +395,8 @@ Public Class RegionalAnalysisForm
         ' no features here.
         For i = 0 To UBound(ClassValues)
             If pClassFld.Type = esriFieldType.esriFieldTypeString Then
-                strLayerName = ClassField & " = '" & Replace(ClassValues(i) & "", "'", "''") & "'"
-                pFClassCursor = getCursor(pLayer, strLayerName)
+                strWhereClause = ClassField & " = '" & Replace(ClassValues(i) & "", "'", "''") & "'"
+                pFClassCursor = getCursor(pLayer, strWhereClause)
                 If pFClassCursor Is Nothing Then
                     MsgBox("Unable to search the layer.", MsgBoxStyle.Critical, "frmRegionalAnalysis.RunRegionalSpatialStats")
                     pCurrentDataset.Delete()
@@ -412,8 +404,8 @@ Public Class RegionalAnalysisForm
                 End If
                 strSQLLandscape = ClassField & " = '" & Replace(ClassValues(i) & "", "'", "''") & "'"
             Else
-                strLayerName = ClassField & " = " & ClassValues(i)
-                pFClassCursor = getCursor(pLayer, strLayerName)
+                strWhereClause = ClassField & " = " & ClassValues(i)
+                pFClassCursor = getCursor(pLayer, strWhereClause)
                 If pFClassCursor Is Nothing Then
                     MsgBox("Unable to search the layer.", MsgBoxStyle.Critical, "frmRegionalAnalysis.RunRegionalSpatialStats")
                     pCurrentDataset.Delete()
@@ -441,17 +433,15 @@ Public Class RegionalAnalysisForm
                 pOutputRow.Value(pOutputRow.Fields.FindField(RegionField)) = RegionValue
             End If
 
-            bIsMetric = Not blnLandscape
             blnIsPolygon = Not blnRaster
-            blnTemp = blnAsHectares
 
             ' Fresh cursors are opened for every statistic, so no statistic function is handed a
             ' cursor that an earlier one has already read.
             For j = 0 To UBound(CheckedBoxes)
-                strLayerName = ""
+                strWhereClause = ""
                 ' An empty where clause selects every feature of the copy. That makes TLA, TCA and
                 ' CAD at landscape level use the whole layer.
-                pFClassCursor = getCursor(pLayer, strLayerName)
+                pFClassCursor = getCursor(pLayer, strWhereClause)
                 If blnLandscape = False Then
                     strSQL = strRegionalSQL + " AND " + strSQLLandscape
                     pFClassCursor2 = getCursor(pLayer, strSQL)
@@ -462,7 +452,7 @@ Public Class RegionalAnalysisForm
                 currentFunctName = CheckedBoxes(j)
                 If currentFunctName = "CA" Then
                     bDesiredStatistic = GetCA(pFClassCursor2) / AreaDivisor
-                    strTempFileName = "CA"
+                    strStatField = "CA"
                 ElseIf currentFunctName = "TLA" Then
                     If blnLandscape = True Then
                         bDesiredStatistic = GetTLA(pFClassCursor) / AreaDivisor
@@ -471,71 +461,71 @@ Public Class RegionalAnalysisForm
                         ' area, not the area of this class.
                         bDesiredStatistic = GetTLA(getCursor(pLayer, strRegionalSQL)) / AreaDivisor
                     End If
-                    strTempFileName = "TLA"
+                    strStatField = "TLA"
                 ElseIf currentFunctName = "NumP" Then
                     bDesiredStatistic = GetNumOfPatches(pFClassCursor2)
-                    strTempFileName = "NumP"
+                    strStatField = "NumP"
                 ElseIf currentFunctName = "MPS" Then
                     bDesiredStatistic = GetMPS(pFClassCursor2) / AreaDivisor
-                    strTempFileName = "MPS"
+                    strStatField = "MPS"
                 ElseIf currentFunctName = "MedPS" Then
                     bDesiredStatistic = GetMedPS(pFClassCursor2) / AreaDivisor
-                    strTempFileName = "MedPS"
+                    strStatField = "MedPS"
                 ElseIf currentFunctName = "PSCoV" Then
                     bDesiredStatistic = GetPSCoV(pFClassCursor2)
-                    strTempFileName = "PSCoV"
+                    strStatField = "PSCoV"
                 ElseIf currentFunctName = "PSSD" Then
                     bDesiredStatistic = GetPSSD(pFClassCursor2) / AreaDivisor
-                    strTempFileName = "PSSD"
+                    strStatField = "PSSD"
                 ElseIf currentFunctName = "TE" Then
                     bDesiredStatistic = GetTE(pFClassCursor2)
-                    strTempFileName = "TE"
+                    strStatField = "TE"
                 ElseIf currentFunctName = "ED" Then
                     ' ED divides the TE and TLA values already written to this row, so TE and TLA
                     ' must come before ED in CheckedBoxes; strFunctList puts TLA at 1 and TE at 7,
                     ' ahead of ED at 8.
                     bDesiredStatistic = pOutputRow.Value(pOutputRow.Fields.FindField("TE")) / pOutputRow.Value(pOutputRow.Fields.FindField("TLA"))
-                    strTempFileName = "ED"
+                    strStatField = "ED"
                 ElseIf currentFunctName = "MPE" Then
                     bDesiredStatistic = GetMPE(pFClassCursor2)
-                    strTempFileName = "MPE"
+                    strStatField = "MPE"
                 ElseIf currentFunctName = "MSI" Then
                     bDesiredStatistic = GetMSI(pFClassCursor2, blnIsPolygon)
-                    strTempFileName = "MSI"
+                    strStatField = "MSI"
                 ElseIf currentFunctName = "AWMSI" Then
                     bDesiredStatistic = GetAWMSI(pFClassCursor2, blnIsPolygon)
-                    strTempFileName = "AWMSI"
+                    strStatField = "AWMSI"
                 ElseIf currentFunctName = "MPAR" Then
                     ' MPAR is perimeter per unit of area, so the area conversion is applied by
                     ' multiplying instead of dividing.
                     bDesiredStatistic = GetMPAR(pFClassCursor2) * AreaDivisor
-                    strTempFileName = "MPAR"
+                    strStatField = "MPAR"
                 ElseIf currentFunctName = "MPFD" Then
                     bDesiredStatistic = GetMPFD(pFClassCursor2, blnIsPolygon)
-                    strTempFileName = "MPFD"
+                    strStatField = "MPFD"
                 ElseIf currentFunctName = "AWMPFD" Then
                     bDesiredStatistic = GetAWMPFD(pFClassCursor2, blnIsPolygon)
-                    strTempFileName = "AWMPFD"
+                    strStatField = "AWMPFD"
                 ElseIf currentFunctName = "SDI" Then
                     bDesiredStatistic = GetSDI(pLayer, ClassField)
-                    strTempFileName = "SDI"
+                    strStatField = "SDI"
                 ElseIf currentFunctName = "SEI" Then
                     bDesiredStatistic = GetSEI(pLayer, ClassField)
-                    strTempFileName = "SEI"
+                    strStatField = "SEI"
                 ElseIf currentFunctName = "TCA" Then
                     bDesiredStatistic = GetTLA(pFClassCursor) / AreaDivisor
-                    strTempFileName = "TCA"
+                    strStatField = "TCA"
                 ElseIf currentFunctName = "CAD" Then
                     bDesiredStatistic = GetCAD(pFClassCursor2, pFClassCursor)
-                    strTempFileName = "CAD"
+                    strStatField = "CAD"
                 ElseIf currentFunctName = "TCAI" Then
                     bDesiredStatistic = GetTCAI(pFClassCursor2)
-                    strTempFileName = "TCAI"
+                    strStatField = "TCAI"
                 End If
 
                 ' The field must already exist. AddOtherFields creates one field for each name in
                 ' CheckedBoxes.
-                pOutputRow.Value(pOutputRow.Fields.FindField(strTempFileName)) = bDesiredStatistic
+                pOutputRow.Value(pOutputRow.Fields.FindField(strStatField)) = bDesiredStatistic
             Next
             pOutputRow.Store()
 
@@ -551,7 +541,6 @@ NextClassValue:
     ''' If the source cannot be copied, it returns Nothing.
     ''' </summary>
     Public Function CopyAndRemoveFields(ByRef strDirectory As String, ByRef fcOriginal As IFeatureClass, ByRef ClassField As String, ByRef RegionField As String) As IDataset
-        Dim intStart As Integer
         Dim pOriginalDataset As IDataset
         Dim pNewDataset As IDataset
         Dim pTempTable2 As ITable
@@ -678,15 +667,15 @@ NextClassValue:
 
     Private Sub txtTableName_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtTableName.Click
         GetSaveLocation()
-        txtTableName.Text = CmnDlgSave.Filename
+        txtTableName.Text = cmnDlgSave.FileName
     End Sub
     Sub GetSaveLocation(Optional ByRef blnOverwrite As Boolean = False)
         ' Confirming an overwrite here is final, since CreateOutputTable deletes the existing
         ' file.
-        CmnDlgSave.OverwritePrompt = True
-        CmnDlgSave.Filter = "DBase IV(*.dbf)|*.dbf"
-        CmnDlgSave.showdialog()
-        txtTableName.Text = CmnDlgSave.Filename
+        cmnDlgSave.OverwritePrompt = True
+        cmnDlgSave.Filter = "DBase IV(*.dbf)|*.dbf"
+        cmnDlgSave.ShowDialog()
+        txtTableName.Text = cmnDlgSave.FileName
     End Sub
 
     ''' <summary>
@@ -776,15 +765,12 @@ NextClassValue:
 
 
     Private Function AddOtherFields(ByRef TargetTable As ITable, ByRef FieldList() As String)
-        Dim FieldValue As String
-        Dim tField As ITable
         Dim pField As IField
         Dim sFieldName As String
         Dim pFieldType As esriFieldType
         Dim i As Short
         Dim lPrecision As Short
         Dim lScale As Short
-        Dim j As Short
         Dim pFieldEdit As IFieldEdit
 
         For i = 0 To UBound(FieldList)

@@ -18,7 +18,7 @@ Module SpatialStatisticFunctions
     ''' Population standard deviation of patch areas, taken in one pass as sqrt(sum of squares / n -
     ''' mean squared).
     ''' </summary>
-    Public Function getPSSD(ByRef fClassCursor As IFeatureCursor) As Double
+    Public Function GetPSSD(ByRef fClassCursor As IFeatureCursor) As Double
         '*************************************************************'
         'Modified: To include water bodies in dataset (i.e. a patch)
         'Date: July 26, 2005
@@ -61,14 +61,14 @@ Module SpatialStatisticFunctions
         Loop
 
         If lngNumOfPatches = 0 Then 'No patches
-            getPSSD = 0
+            GetPSSD = 0
         Else
             ' Example: areas 2 and 4 give sum 6, sum of squares 20 and mean 3. Then 20 - 9 * 2 =
             ' 2, 2 / 2 = 1 and sqrt 1 = 1.
             dblPart = dblSum / lngNumOfPatches
             dblPart1 = dblPart ^ 2 * lngNumOfPatches
             dblPart2 = dblI - dblPart1
-            getPSSD = (dblPart2 / lngNumOfPatches) ^ (1 / 2)
+            GetPSSD = (dblPart2 / lngNumOfPatches) ^ (1 / 2)
         End If
 
     End Function
@@ -361,7 +361,7 @@ Module SpatialStatisticFunctions
             dblPart = dblSum / lngNumOfPatches
             dblPart1 = dblPart ^ 2 * lngNumOfPatches
             dblPart2 = dblI - dblPart1
-            ' With the areas 2 and 4 from the getPSSD example, SD 1 over mean 3 gives 33.33.
+            ' With the areas 2 and 4 from the GetPSSD example, SD 1 over mean 3 gives 33.33.
             GetPSCoV = ((dblPart2 / lngNumOfPatches) ^ (1 / 2) / dblPart) * 100
         End If
 

@@ -91,7 +91,6 @@ Public NotInheritable Class SpatialStatsCommand
     ''' Occurs when this command is clicked
     ''' </summary>
     Public Overrides Sub OnClick()
-        Dim map As IMap = TryCast(m_application.Document, IMxDocument).FocusMap
         ' Enabled is checked again so the dialog opens only while the focus map has at least one
         ' layer.
         If Enabled Then
