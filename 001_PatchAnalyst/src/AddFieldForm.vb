@@ -47,12 +47,12 @@ Public Class AddFieldForm
             MsgBox("No field name provided", MsgBoxStyle.OkOnly, "Missing Information")
             Exit Sub
         End If
-        Dim TheField As String
+        Dim strFieldType As String
         Dim pType As ESRI.ArcGIS.Geodatabase.esriFieldType
-        TheField = cboFieldType.Text
+        strFieldType = cboFieldType.Text
         ' These strings must match the items added in Load exactly, or the Case Else message is
         ' shown.
-        Select Case TheField
+        Select Case strFieldType
             Case "Short Integer"
                 pType = esriFieldType.esriFieldTypeSmallInteger
             Case "Long Integer"

@@ -281,7 +281,7 @@ Public Class AttributeModellingForm
     Private Sub cmdImport_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdImport.Click
 
         Dim lngUbound As Short
-        Dim strInAnimal As String
+        Dim strLine As String
         Dim strHeaders() As String
 
         ' File dialogue declarations.
@@ -304,7 +304,7 @@ Public Class AttributeModellingForm
             ' The counts are Short, so a file over 32,767 lines raises an overflow, which ends the
             ' import here.
             Do While Not EOF(1)
-                strInAnimal = LineInput(1)
+                strLine = LineInput(1)
                 lngUbound = lngUbound + 1
             Loop
             FileClose(1)

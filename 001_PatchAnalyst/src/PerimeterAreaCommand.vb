@@ -121,18 +121,18 @@ Public NotInheritable Class PerimeterAreaCommand
         CheckAndSetMapUnits(m_application)
 
         'Get Confirmation Form
-        Dim confirmForm As MsgBoxResult = MsgBox("Calculate Area and Perimeter for " & doc.SelectedLayer.Name & "?", MsgBoxStyle.YesNo, "Confirm Change")
-        If confirmForm = MsgBoxResult.No Then
+        Dim confirmChange As MsgBoxResult = MsgBox("Calculate Area and Perimeter for " & doc.SelectedLayer.Name & "?", MsgBoxStyle.YesNo, "Confirm Change")
+        If confirmChange = MsgBoxResult.No Then
             Exit Sub
         End If
 
         Dim layer As ILayer = doc.SelectedLayer
         ' This command always passes False.
-        Dim recalc As Boolean = False
+        Dim runQuietly As Boolean = False
 
         ' Works on the layer captured just above, which is the one named in the confirmation
         ' message.
-        CommonProcesses.AddAreaAndPerimFields(layer, recalc)
+        CommonProcesses.AddAreaAndPerimFields(layer, runQuietly)
 
     End Sub
 
