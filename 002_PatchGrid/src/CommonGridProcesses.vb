@@ -487,14 +487,14 @@ Module CommonGridProcesses
             Dim pMap As IMap = pMxDoc.FocusMap
             ' The table is wrapped as a standalone table in the focus map. A table window opens
             ' only when displayTheTable is True.
-            Dim pTableCollection As IStandaloneTable = New StandaloneTableClass
-            pTableCollection.Table = pTable
-            Dim pAddTable As IStandaloneTableCollection = pMap
-            pAddTable.AddStandaloneTable(pTableCollection)
+            Dim pStandaloneTable As IStandaloneTable = New StandaloneTableClass
+            pStandaloneTable.Table = pTable
+            Dim pTableCollection As IStandaloneTableCollection = pMap
+            pTableCollection.AddStandaloneTable(pStandaloneTable)
             If displayTheTable Then
                 Dim pTableWindow As ITableWindow2 = New TableWindowClass
                 With pTableWindow
-                    .StandaloneTable = pTableCollection
+                    .StandaloneTable = pStandaloneTable
                     .ShowSelected = False
                     .TableSelectionAction = esriTableSelectionActions.esriTableSelectionActionHighlight
                     .ShowAliasNamesInColumnHeadings = True

@@ -134,16 +134,15 @@ Public NotInheritable Class GridClipCommand
             End If
             pLayer = pEnumLayer.Next
         End While
-        Dim MaybePolys As String
+        Dim clipGridName As String
         Dim InputData As String
 
         InputData = CustomInputModule.ListInput(vbCrLf & "Pick the Grid theme to clip", Grids, "Choose Theme to Clip")
 
 
         If InputData = "" Then Exit Sub
-        ' MaybePolys holds the chosen raster layer name, because Grids is reused next for the
-        ' polygon names.
-        MaybePolys = InputData
+        ' The chosen grid's name is kept, because Grids is reused next for the polygon names.
+        clipGridName = InputData
 
         'now select the polygon theme
         pEnumLayer = Map.Layers(Nothing, True)
@@ -203,7 +202,7 @@ Public NotInheritable Class GridClipCommand
 
         Dim InGrid As IRaster
         Dim pInRLayer As IRasterLayer
-        pInRLayer = CommonGridProcesses.FindLayerByName(Map, MaybePolys)
+        pInRLayer = CommonGridProcesses.FindLayerByName(Map, clipGridName)
         Dim pExtractOp As IExtractionOp
         pExtractOp = New RasterExtractionOp
 
