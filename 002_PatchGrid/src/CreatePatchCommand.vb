@@ -71,10 +71,8 @@ Public NotInheritable Class CreatePatchCommand
     Public ReadOnly Property Map() As esriOutput.IMap
         Get
             Dim pMxDoc As IMxDocument
-            Dim pMap As esriOutput.IMap
             pMxDoc = CType(m_application.Document, IMxDocument)
-            pMap = pMxDoc.FocusMap
-            Return pMap
+            Return pMxDoc.FocusMap
         End Get
     End Property
 #End Region
@@ -158,16 +156,16 @@ Public NotInheritable Class CreatePatchCommand
         End If
 
         Message = "Choose clumping method"
-        Dim ClumpyVal As String
-        ClumpyVal = CustomInputModule.ListInput(Message, New Object() {"4N - Use Orthogonals", "8N - Use Diagonals"}, "Clumping Method")
+        Dim clumpMethod As String
+        clumpMethod = CustomInputModule.ListInput(Message, New Object() {"4N - Use Orthogonals", "8N - Use Diagonals"}, "Clumping Method")
         Dim saveloc As String = CustomInputModule.GetDirectory("Select Folder to Save New Grid in")
         ' A cancelled folder or method dialog ends the command without a message.
         If saveloc = "" Then Exit Sub
-        If ClumpyVal = "" Then Exit Sub
+        If clumpMethod = "" Then Exit Sub
 
 
         ' Any answer other than the exact 4N text uses 8-neighbour connectivity.
-        If ClumpyVal = "4N - Use Orthogonals" Then
+        If clumpMethod = "4N - Use Orthogonals" Then
             RunClumper(pRasLay, ClassField, False, saveloc)
         Else
             RunClumper(pRasLay, ClassField, True, saveloc)
@@ -188,8 +186,8 @@ Public NotInheritable Class CreatePatchCommand
     ''' </summary>
     Sub RunClumper(ByRef InGrid As esriOutput.IRasterLayer, ByRef ClassName As String, ByRef as8N As Boolean, ByRef SaveLocation As String)
         ' Based on GeoAnalyst's Explore->Clump method.  Extracts basic properties of region groups from a grid file
-        Dim ClumpedOnce As Boolean
-        ClumpedOnce = False
+        Dim doEventsThisFlush As Boolean
+        doEventsThisFlush = False
         Dim pfrm As frmProgress
         Try
             ' This is to let us xfer info from original clumped file
@@ -260,13 +258,13 @@ Public NotInheritable Class CreatePatchCommand
             ' Value 9. Both are filled before the next NextRow because the cursor was opened with
             ' recycling.
             Dim aRow As esriGeodatabase.IRow = pTabCursor.NextRow
-            Dim cinter As Integer = 0
+            Dim reclassCode As Integer = 0
             While aRow IsNot Nothing
 
-                DictVal.Add(cinter, aRow.Value(ClassValueIndex))
-                pRemap.MapValue(CDbl(aRow.Value(ValueFieldIndex)), cinter)
+                DictVal.Add(reclassCode, aRow.Value(ClassValueIndex))
+                pRemap.MapValue(CDbl(aRow.Value(ValueFieldIndex)), reclassCode)
                 aRow = pTabCursor.NextRow
-                cinter += 1
+                reclassCode += 1
             End While
 
             Dim pReRaster As esriGeodatabase.IRaster
@@ -404,7 +402,7 @@ Public NotInheritable Class CreatePatchCommand
 
             Dim LinkIndex As Short
             LinkIndex = CShort(pTabCursor.FindField("Link"))
-            Dim thingy As Short = 0
+            Dim rowsSinceFlush As Short = 0
             Dim propertyRow As esriGeodatabase.IRow
             pfrm = New frmProgress(CType(m_application.hWnd, IntPtr))
             pfrm.lblProgress.Text = "Calculating Area and Perimeter"
@@ -444,17 +442,17 @@ Public NotInheritable Class CreatePatchCommand
                 ' The counter runs from 0 to 101, so edits are flushed every 102 rows. Messages
                 ' are pumped on every second flush, about every 204 rows, so the progress form can
                 ' repaint.
-                If thingy > 100 Then
+                If rowsSinceFlush > 100 Then
                     pTabCursor.Flush()
-                    thingy = 0
-                    If ClumpedOnce = True Then
+                    rowsSinceFlush = 0
+                    If doEventsThisFlush = True Then
                         System.Windows.Forms.Application.DoEvents()
-                        ClumpedOnce = False
+                        doEventsThisFlush = False
                     Else
-                        ClumpedOnce = True
+                        doEventsThisFlush = True
                     End If
                 Else
-                    thingy = CShort(thingy + 1)
+                    rowsSinceFlush = rowsSinceFlush + 1
                 End If
                 aRow = pTabCursor.NextRow
                 pfrm.Value = pfrm.Value + 1
@@ -464,8 +462,8 @@ Public NotInheritable Class CreatePatchCommand
             pfrm.Close()
             'Save the clumped file to disk.
             Dim Foldername As String
-            Dim TrueName As Boolean
-            TrueName = False
+            Dim nameFound As Boolean
+            nameFound = False
             Foldername = sworkspace & IO.Path.DirectorySeparatorChar & InGrid.Name
             Dim fnum As Integer
 
@@ -478,70 +476,70 @@ Public NotInheritable Class CreatePatchCommand
                 For fnum = 1 To 9
                     If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                         Foldername = Foldername & "_" & CStr(fnum)
-                        TrueName = True
+                        nameFound = True
                         Exit For
                     End If
 
                 Next
-                If TrueName = False Then
+                If nameFound = False Then
                     Foldername = sworkspace & IO.Path.DirectorySeparatorChar & Left(InGrid.Name, 10)
                     For fnum = 10 To 99
                         If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                             Foldername = Foldername & "_" & CStr(fnum)
-                            TrueName = True
+                            nameFound = True
                             Exit For
                         End If
 
                     Next
                 End If
-                If TrueName = False Then
+                If nameFound = False Then
                     Foldername = sworkspace & IO.Path.DirectorySeparatorChar & Left(InGrid.Name, 9)
                     For fnum = 100 To 999
                         If Directory.Exists(Foldername & "_" & CStr(fnum)) = False Then
                             Foldername = Foldername & "_" & CStr(fnum)
-                            TrueName = True
+                            nameFound = True
                             Exit For
                         End If
 
                     Next
                 End If
             End If
-            Dim DblTest As Boolean
+            Dim saveFailed As Boolean
 
             Try
                 ' MakePermanentRaster takes the workspace and the name separately, so only the
                 ' folder name is kept here.
                 Foldername = Replace(Foldername, sworkspace & IO.Path.DirectorySeparatorChar, "")
-                ' DblTest is True when MakePermanentRaster returns False or throws, and then the
+                ' saveFailed is True when MakePermanentRaster returns False or throws, and then the
                 ' unsaved pOut is shown instead of a layer opened from disk.
-                DblTest = Not CommonGridProcesses.MakePermanentRaster(pOut.CreateDefaultRaster, sworkspace, Foldername)
+                saveFailed = Not CommonGridProcesses.MakePermanentRaster(pOut.CreateDefaultRaster, sworkspace, Foldername)
 
             Catch ex As Exception
                 MsgBox("error here")
-                DblTest = True
+                saveFailed = True
             End Try
 
 
             ' Create new raster layer for output
-            Dim aout As esriOutput.IRasterLayer
-            aout = New esriOutput.RasterLayer
-            Dim worko As esriGeodatabase.IRasterDataset
-            If DblTest = True Then
-                worko = pOut
+            Dim pOutLayer As esriOutput.IRasterLayer
+            pOutLayer = New esriOutput.RasterLayer
+            Dim pOutDataset As esriGeodatabase.IRasterDataset
+            If saveFailed = True Then
+                pOutDataset = pOut
             Else
-                worko = CommonGridProcesses.OpenRasterDataset(sworkspace, Foldername)
+                pOutDataset = CommonGridProcesses.OpenRasterDataset(sworkspace, Foldername)
             End If
             Try
-                aout.CreateFromDataset(worko)
+                pOutLayer.CreateFromDataset(pOutDataset)
             Catch ex As Exception
                 MsgBox("Error encountered running clumper" & vbCrLf & ex.Message)
                 Exit Sub
             End Try
-            ChangeRenderToUVRenderer(aout, PropIDFieldName, DictVal)
-            pLay = aout
+            ChangeRenderToUVRenderer(pOutLayer, PropIDFieldName, DictVal)
+            pLay = pOutLayer
             ' The layer is named after the input and the field, for example "soils by OldValue".
             pLay.Name = InGrid.Name & " by " & PropIDFieldName
-            pMap.AddLayer(aout)
+            pMap.AddLayer(pOutLayer)
 
 
             Try
@@ -599,12 +597,12 @@ Public NotInheritable Class CreatePatchCommand
         ' The distinct class values, sorted so the legend runs in class order: grid values sharing
         ' a class share its entry. Array.Sort on Object needs the class values to be comparable
         ' with each other.
-        Dim aArray() As Object = DictValues.Values.Distinct().ToArray()
-        Array.Sort(aArray)
+        Dim classValues() As Object = DictValues.Values.Distinct().ToArray()
+        Array.Sort(classValues)
         Dim pColorRamp As esriSymb.IRandomColorRamp = New esriSymb.RandomColorRamp
         ' The ramp size is one colour per class, which matches the number of entries added
         ' below.
-        pColorRamp.Size = aArray.Length
+        pColorRamp.Size = classValues.Length
 
         ' A fixed seed gives the same colours for the same class count on every run.
         pColorRamp.Seed = 100
@@ -631,14 +629,14 @@ Public NotInheritable Class CreatePatchCommand
 
         ' There is a single heading, and it holds one class for each distinct DictValues entry.
         pRasUVRend.HeadingCount = 1
-        pRasUVRend.ClassCount(0) = aArray.Length
+        pRasUVRend.ClassCount(0) = classValues.Length
         pRasUVRend.Field = FieldName
 
         ' The colour for each class is picked by its sorted position.
 
         Dim pFillSym As ISimpleFillSymbol
-        For i As Integer = 0 To UBound(aArray)
-            Dim v As Object = aArray(i)
+        For i As Integer = 0 To UBound(classValues)
+            Dim v As Object = classValues(i)
             pRasUVRend.AddValue(0, i, v)
             pRasUVRend.Label(0, i) = CStr(v)
             pFillSym = New SimpleFillSymbol
