@@ -83,7 +83,7 @@ Public Class GridSpatialStatsForm
         End If
     End Sub
     Private Sub optClass_Click()
-        chkAdditionalClass.Enabled = (chkClass.CheckState = 1) 'checked
+        chkAdditionalClass.Enabled = (chkClass.CheckState = CheckState.Checked)
     End Sub
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 
@@ -415,10 +415,10 @@ Public Class GridSpatialStatsForm
         Dim pRowOut As IRow
         Dim bProcessed As Boolean, cDSet As IDataset
         Dim bLand As Boolean
-        Dim bCheckPassed As Boolean
+        Dim bUseDiagonals As Boolean
         Dim sNumClass As Integer
         Dim pOutFile As String
-        Dim coefficient As Double
+        Dim spaceRequiredGB As Double
         Dim envCache As Dictionary(Of String, String)
         Dim nDict As Dictionary(Of String, Integer), sList() As String
         Dim mapClasses As Dictionary(Of Object, Object)
@@ -426,13 +426,13 @@ Public Class GridSpatialStatsForm
         Dim newFields As IFieldsEdit, newField As IFieldEdit
         Dim cDiag As Boolean, convertedUnits As Integer
         Dim cNNDist As Boolean
-        Dim txtMapUnits As String
+        Dim txtGridSummary As String
         Dim pointerError As Integer
         Dim lFilePath As String
         Dim lFileName As String
         Dim lTableFileName As String
         Dim txtLCAList() As String
-        Dim Flt As System.Diagnostics.Process
+        Dim fragstatsProcess As System.Diagnostics.Process
         Dim rowsmat As Integer, colsmat As Integer, CellSizemat As Double, result As MsgBoxResult
         Dim sQ As String, sQGB As String, sQWarning As String, sQLocation As String
         Dim spaceRequired As Double
@@ -513,7 +513,7 @@ Public Class GridSpatialStatsForm
             ' only decides whether the weight file is passed.
             cNNDist = Not (SearchArray(ChosenStats, "MNN") = -1 And SearchArray(ChosenStats, "MPI") = -1)
             cDiag = Not SearchArray(ChosenStats, "CWED") = -1
-            bCheckPassed = as8N
+            bUseDiagonals = as8N
 
             pReclassOp = New RasterReclassOp
             If LCase(strClassField) = "value" Then
@@ -563,10 +563,10 @@ Public Class GridSpatialStatsForm
             envCache.Add("resolution", CellSizemat)
 
             ' This assumes 4 bytes per cell for the float export. For 5000 rows by 4000 columns,
-            ' that is 80,000,000 bytes, reported as 80 MB, with coefficient 0.08 for the GB
+            ' that is 80,000,000 bytes, reported as 80 MB, with spaceRequiredGB 0.08 for the GB
             ' message.
             spaceRequired = ((CDbl(rowsmat) * colsmat * 4) / 1000) / 1000
-            coefficient = spaceRequired / 1000
+            spaceRequiredGB = spaceRequired / 1000
 
             sNumClass = UBound(GetClassValues(pRasLayerIn, "value")) + 1
 
@@ -574,19 +574,19 @@ Public Class GridSpatialStatsForm
             sQWarning = "  If the drive runs out of space, no FRAGSTATS output will be reported."
 
             'over 1,000 MB, the requirement is reported in GB
-            sQGB = "This operation will require " & coefficient & "GB of free space on the drive where your temp disk is located. "
+            sQGB = "This operation will require " & spaceRequiredGB & "GB of free space on the drive where your temp disk is located. "
             sQLocation = "  The binary image file, and raw FRAGSTATS output are located in " & lFilePath2 & _
                 vbNewLine & vbNewLine & "CONTINUE?"
 
-            txtMapUnits = "Grid has " & rowsmat & " rows and " & colsmat & " columns, " & sNumClass & " classes, and a cell size of " & CellSizemat & " ."
+            txtGridSummary = "Grid has " & rowsmat & " rows and " & colsmat & " columns, " & sNumClass & " classes, and a cell size of " & CellSizemat & " ."
 
             ' The size prompt appears only with verbose tracking on. Answering No returns False
             ' before anything is exported.
             If TrackErrors Then
                 If spaceRequired < 1000 Then
-                    result = MsgBox(txtMapUnits & sQ & sQWarning & sQLocation, MsgBoxStyle.YesNo, "Space Requirements")
+                    result = MsgBox(txtGridSummary & sQ & sQWarning & sQLocation, MsgBoxStyle.YesNo, "Space Requirements")
                 Else
-                    result = MsgBox(txtMapUnits & sQGB & sQWarning & sQLocation, MsgBoxStyle.YesNo, "Space Requirements")
+                    result = MsgBox(txtGridSummary & sQGB & sQWarning & sQLocation, MsgBoxStyle.YesNo, "Space Requirements")
                 End If
                 If result = MsgBoxResult.No Then MsgBox("User chose to quit") : Exit Function
             End If
@@ -634,7 +634,7 @@ Public Class GridSpatialStatsForm
             envCache.Add("max_classes", "$")
             envCache.Add("id_image", "$")
             envCache.Add("desc_file", "$")
-            If bCheckPassed Then
+            If bUseDiagonals Then
                 envCache.Add("diags", "y")
             Else
                 envCache.Add("diags", "n")
@@ -689,16 +689,16 @@ Public Class GridSpatialStatsForm
 
             frmP.Show()
 
-            Flt = New System.Diagnostics.Process
-            Dim fStylePr As New System.Diagnostics.ProcessStartInfo(cmdLine, cmdString)
-            Flt.StartInfo = fStylePr
-            Flt.StartInfo.WindowStyle = ProcessWindowStyle.Normal
-            Flt.StartInfo.ErrorDialog = False
+            fragstatsProcess = New System.Diagnostics.Process
+            Dim fragstatsStartInfo As New System.Diagnostics.ProcessStartInfo(cmdLine, cmdString)
+            fragstatsProcess.StartInfo = fragstatsStartInfo
+            fragstatsProcess.StartInfo.WindowStyle = ProcessWindowStyle.Normal
+            fragstatsProcess.StartInfo.ErrorDialog = False
 
             ' Success is judged afterwards by whether the .land and .class files exist. The
             ' process exit code is not read.
-            Flt.Start()
-            Flt.WaitForExit()
+            fragstatsProcess.Start()
+            fragstatsProcess.WaitForExit()
 
             frmP.Close()
 

@@ -401,7 +401,7 @@ Public Class RegionalStatisticsForm
     ''' layer.
     ''' </summary>
     Public Sub RunGridRegionStats(ByRef strRasterLayer As String, ByRef strClassField As String, ByRef strRegionLayer As String, ByRef strRegionField As String, ByRef strClassOrLand As String, ByRef blnAsClass As Boolean, ByRef strStatsToRun As String, ByRef strOutputTable As String, ByRef blnAppend As Boolean, ByRef strVerbose As String)
-        Dim j() As String
+        Dim strStatNames() As String
         Dim strMetricFiles() As String
         Dim i As Integer
         ' strVerbose must be text CBool accepts, such as "True" or "False".
@@ -654,7 +654,7 @@ Public Class RegionalStatisticsForm
         pFieldsEdit.AddField(pField)
 
 
-        Dim pTableDevice As ITable
+        Dim pOutputTable As ITable
         Dim i2 As Short = 0
         Dim RunNo As Short = 0
         Dim answer As String
@@ -676,7 +676,7 @@ Public Class RegionalStatisticsForm
 
             TableWorkspace = New ShapefileWorkspaceFactory
             fwksFeature = TableWorkspace.OpenFromFile(strDir, 0)
-            pTableDevice = fwksFeature.CreateTable(Replace(strName, ".dbf", ""), pFields, Nothing, Nothing, "")
+            pOutputTable = fwksFeature.CreateTable(Replace(strName, ".dbf", ""), pFields, Nothing, Nothing, "")
         Else
             strDir = System.IO.Path.GetDirectoryName(strOutputTable)
             strName = System.IO.Path.GetFileName(strOutputTable)
@@ -685,7 +685,7 @@ Public Class RegionalStatisticsForm
             fwksFeature = TableWorkspace.OpenFromFile(strDir, 0)
             If File.Exists(strOutputTable) Then
                 Try
-                    pTableDevice = fwksFeature.OpenTable(strName)
+                    pOutputTable = fwksFeature.OpenTable(strName)
                 Catch ex As Exception
                     MsgBox("Cannot access " & strOutputTable & vbNewLine & "File may be opened somewhere else", MsgBoxStyle.Exclamation, "File Access Error")
                     Exit Sub
@@ -694,19 +694,19 @@ Public Class RegionalStatisticsForm
                 ' takes the highest Run value so new rows continue the numbering.
                 If blnAppend Then
                     For j1 = 0 To pFields.FieldCount - 1
-                        If pTableDevice.Fields.FindField(pFields.Field(j1).Name) = -1 Then
-                            pTableDevice.AddField(pFields.Field(j1))
+                        If pOutputTable.Fields.FindField(pFields.Field(j1).Name) = -1 Then
+                            pOutputTable.AddField(pFields.Field(j1))
                         End If
                     Next j1
-                    For j1 = 0 To pTableDevice.RowCount(Nothing) - 1
-                        pRow = pTableDevice.GetRow(j1)
+                    For j1 = 0 To pOutputTable.RowCount(Nothing) - 1
+                        pRow = pOutputTable.GetRow(j1)
                         Dim RunNumber As Short
                         RunNumber = pRow.Value(pRow.Fields.FindField("Run"))
                         If RunNumber > RunNo Then RunNo = RunNumber
                     Next j1
                 Else
                     Dim pTableDataset As IDataset
-                    pTableDataset = pTableDevice
+                    pTableDataset = pOutputTable
                     If pTableDataset.CanDelete Then
                         pTableDataset.Delete()
                     Else
@@ -715,16 +715,16 @@ Public Class RegionalStatisticsForm
                     End If
                     ' The extension is stripped because CreateTable takes the bare table name. For
                     ' example, "out.dbf" becomes "out".
-                    pTableDevice = fwksFeature.CreateTable(strName.Substring(0, InStrRev(strName, ".") - 1), pFields, Nothing, Nothing, "")
+                    pOutputTable = fwksFeature.CreateTable(strName.Substring(0, InStrRev(strName, ".") - 1), pFields, Nothing, Nothing, "")
                 End If
             Else
-                pTableDevice = fwksFeature.CreateTable(strName.Substring(0, InStrRev(strName, ".") - 1), pFields, Nothing, Nothing, "")
+                pOutputTable = fwksFeature.CreateTable(strName.Substring(0, InStrRev(strName, ".") - 1), pFields, Nothing, Nothing, "")
             End If
         End If
 
         ' The field list is reread from the actual table, so it reflects any columns an existing
         ' table already had.
-        pFields = pTableDevice.Fields
+        pFields = pOutputTable.Fields
 
         Dim NameLoc As Short
         Dim RunNameLoc As Short
@@ -732,11 +732,11 @@ Public Class RegionalStatisticsForm
         ' The metric list is split on commas after spaces are removed. For example, "CWED, MPI,
         ' CA" becomes CWED, MPI and CA. The fixed list ends without a comma, so there is no empty
         ' entry.
-        j = Split(Replace(strStatsToRun, " ", ""), ",")
+        strStatNames = Split(Replace(strStatsToRun, " ", ""), ",")
         Dim ClassPropLoc As Integer
         Dim ClassHistLoc As Integer
-        ClassPropLoc = pTableDevice.FindField("ClassProp")
-        ClassHistLoc = pTableDevice.FindField("ClassHist")
+        ClassPropLoc = pOutputTable.FindField("ClassProp")
+        ClassHistLoc = pOutputTable.FindField("ClassHist")
 
         Dim Landscape As Boolean, ClassLevel As Boolean, Mnn As Boolean, CWED As Boolean
         Dim IsHeader As Boolean
@@ -772,7 +772,7 @@ Public Class RegionalStatisticsForm
         Dim pSchemaLock As ESRI.ArcGIS.Geodatabase.ISchemaLock
         ' The schema lock is switched to exclusive only while a metric column is added, then set
         ' back to shared.
-        pSchemaLock = TryCast(pTableDevice, ESRI.ArcGIS.Geodatabase.ISchemaLock)
+        pSchemaLock = TryCast(pOutputTable, ESRI.ArcGIS.Geodatabase.ISchemaLock)
 
         Dim strSearchPrimary As String
         Dim pRClipped As IRaster
@@ -906,7 +906,7 @@ Public Class RegionalStatisticsForm
 
                             End If
 
-                            Dim StuffFromMetrics As String
+                            Dim strMetricLine As String
                             Dim protoMetricColl As Dictionary(Of String, Integer)
                             Dim protoMetricArray() As String
                             Dim k As Integer ' loops through the number of metric files outputted
@@ -940,39 +940,39 @@ Public Class RegionalStatisticsForm
 
                                 Using aReader As New StreamReader(strMetricFiles(k))
                                     Do Until aReader.EndOfStream
-                                        StuffFromMetrics = aReader.ReadLine
+                                        strMetricLine = aReader.ReadLine
                                         intCol = 0
-                                        StuffFromMetrics = Trim(StuffFromMetrics)
+                                        strMetricLine = Trim(strMetricLine)
                                         ' A line is a header when its first space-delimited token is
                                         ' "LID". Each header rebuilds the column-name-to-position map,
                                         ' and data lines are read with the most recent header's
                                         ' positions. A data line that comes before any header has no
                                         ' array to fill.
-                                        IsHeader = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))) = "LID"
+                                        IsHeader = Trim(strMetricLine.Substring(0, InStr(strMetricLine, " "))) = "LID"
                                         If IsHeader Then
                                             protoMetricColl = New Dictionary(Of String, Integer)
                                         End If
                                         ' This splits the trimmed line on spaces, and runs of spaces
                                         ' collapse because the remainder is trimmed each pass. For
                                         ' example, "LID TYPE CA NP" maps LID=0, TYPE=1, CA=2, NP=3.
-                                        Do Until StuffFromMetrics = ""
+                                        Do Until strMetricLine = ""
                                             If IsHeader Then
-                                                If InStr(StuffFromMetrics, " ") = 0 Then
-                                                    protoMetricColl.Add(StuffFromMetrics, intCol)
+                                                If InStr(strMetricLine, " ") = 0 Then
+                                                    protoMetricColl.Add(strMetricLine, intCol)
                                                 Else
-                                                    protoMetricColl.Add(Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " "))), intCol)
+                                                    protoMetricColl.Add(Trim(strMetricLine.Substring(0, InStr(strMetricLine, " "))), intCol)
                                                 End If
                                             Else
-                                                If InStr(StuffFromMetrics, " ") = 0 Then
-                                                    protoMetricArray(intCol) = StuffFromMetrics
+                                                If InStr(strMetricLine, " ") = 0 Then
+                                                    protoMetricArray(intCol) = strMetricLine
                                                 Else
-                                                    protoMetricArray(intCol) = Trim(StuffFromMetrics.Substring(0, InStr(StuffFromMetrics, " ")))
+                                                    protoMetricArray(intCol) = Trim(strMetricLine.Substring(0, InStr(strMetricLine, " ")))
                                                 End If
                                             End If
-                                            If InStr(StuffFromMetrics, " ") = 0 Then
-                                                StuffFromMetrics = ""
+                                            If InStr(strMetricLine, " ") = 0 Then
+                                                strMetricLine = ""
                                             Else
-                                                StuffFromMetrics = Trim(Mid(StuffFromMetrics, InStr(StuffFromMetrics, " ")))
+                                                strMetricLine = Trim(Mid(strMetricLine, InStr(strMetricLine, " ")))
                                             End If
                                             intCol = intCol + 1
                                         Loop
@@ -982,18 +982,18 @@ Public Class RegionalStatisticsForm
                                             ' A data line with more tokens than its header would index
                                             ' past the end.
                                             ReDim protoMetricArray(intCol - 1)
-                                            For intCol = 0 To UBound(j)
-                                                If varMetricNameTranslation.ContainsKey(j(intCol)) Then
-                                                    CurrentCol = varMetricNameTranslation.Item(j(intCol))
+                                            For intCol = 0 To UBound(strStatNames)
+                                                If varMetricNameTranslation.ContainsKey(strStatNames(intCol)) Then
+                                                    CurrentCol = varMetricNameTranslation.Item(strStatNames(intCol))
                                                 Else
-                                                    CurrentCol = j(intCol)
+                                                    CurrentCol = strStatNames(intCol)
                                                 End If
                                                 If protoMetricColl.ContainsKey(CurrentCol) Then
                                                     ' The output column uses the name as picked in the
                                                     ' form, while the file column is looked up under the
                                                     ' translated name. For example, table column "NumP"
                                                     ' is filled from file column "NP".
-                                                    RunNameLoc = pTableDevice.FindField(j(intCol))
+                                                    RunNameLoc = pOutputTable.FindField(strStatNames(intCol))
                                                     If RunNameLoc = -1 Then
                                                         ' A failure adding a column gives the shared lock back
                                                         ' and ends the region loop with its message.
@@ -1002,12 +1002,12 @@ Public Class RegionalStatisticsForm
                                                             pField = New Field
                                                             pFieldEdit = pField
                                                             With pFieldEdit
-                                                                .Name = j(intCol)
+                                                                .Name = strStatNames(intCol)
                                                                 .Type = esriFieldType.esriFieldTypeDouble
                                                                 .Precision = 30
                                                                 .Scale = 2
                                                             End With
-                                                            pTableDevice.AddField(pFieldEdit)
+                                                            pOutputTable.AddField(pFieldEdit)
                                                             Release(pField)
                                                             Release(pFieldEdit)
                                                             pSchemaLock.ChangeSchemaLock(ESRI.ArcGIS.Geodatabase.esriSchemaLock.esriSharedSchemaLock)
@@ -1020,7 +1020,7 @@ Public Class RegionalStatisticsForm
                                             Next
                                         Else
                                             Dim pRow2 As IRow
-                                            pRow2 = pTableDevice.CreateRow
+                                            pRow2 = pOutputTable.CreateRow
                                             pRow2.Value(pRow2.Fields.FindField("Name")) = strRasterLayer
                                             pRow2.Value(pRow2.Fields.FindField("Rundate")) = Now()
                                             ' All rows written for this region share one run number.
@@ -1042,14 +1042,14 @@ Public Class RegionalStatisticsForm
 
                                             End If
 
-                                            For intCol = 0 To UBound(j)
-                                                If varMetricNameTranslation.ContainsKey(j(intCol)) Then
-                                                    CurrentCol = varMetricNameTranslation.Item(j(intCol))
+                                            For intCol = 0 To UBound(strStatNames)
+                                                If varMetricNameTranslation.ContainsKey(strStatNames(intCol)) Then
+                                                    CurrentCol = varMetricNameTranslation.Item(strStatNames(intCol))
                                                 Else
-                                                    CurrentCol = j(intCol)
+                                                    CurrentCol = strStatNames(intCol)
                                                 End If
                                                 If protoMetricColl.ContainsKey(CurrentCol) Then
-                                                    RunNameLoc = pRow2.Fields.FindField(j(intCol))
+                                                    RunNameLoc = pRow2.Fields.FindField(strStatNames(intCol))
                                                     currentClass = protoMetricArray(protoMetricColl(CurrentCol))
                                                     lblStatus2.Text = CurrentCol & " :: " & currentClass
                                                     Me.Refresh()
@@ -1214,15 +1214,15 @@ Public Class RegionalStatisticsForm
             Me.Refresh()
             ' This counts rows per ClassHist bin and class, then sums CA and TE per region and
             ' class, each into its own table.
-            MyCrossTable = CrossTab(pTableDevice, "ClassHist", "Class")
+            MyCrossTable = CrossTab(pOutputTable, "ClassHist", "Class")
             Add_Table_TOC(m_pArcMapHook, MyCrossTable, False)
             lblStatus2.Text = "To show total area in each class"
             Me.Refresh()
-            MyCrossTable2 = CrossTabArea(pTableDevice, strRegionField, "Class", "CA", "SStatsByRgns--ClassAreaCrosstab")
+            MyCrossTable2 = CrossTabArea(pOutputTable, strRegionField, "Class", "CA", "SStatsByRgns--ClassAreaCrosstab")
             Add_Table_TOC(m_pArcMapHook, MyCrossTable2, False)
             lblStatus2.Text = "To show total edge for each class"
             Me.Refresh()
-            MyCrossTable3 = CrossTabArea(pTableDevice, strRegionField, "Class", "TE", "SStatsByRgns--TotalEdgeCrosstab")
+            MyCrossTable3 = CrossTabArea(pOutputTable, strRegionField, "Class", "TE", "SStatsByRgns--TotalEdgeCrosstab")
             Add_Table_TOC(m_pArcMapHook, MyCrossTable3, False)
 
         Catch ex As Exception
@@ -1570,7 +1570,7 @@ Public Class RegionalStatisticsForm
 
 
             Dim workspaceFactory As IWorkspaceFactory
-            Dim pTableDevice As ITable
+            Dim pOutputTable As ITable
             Dim RunNo As Integer
             workspaceFactory = New ShapefileWorkspaceFactory
             Dim fwksFeature As IFeatureWorkspace
@@ -1580,19 +1580,19 @@ Public Class RegionalStatisticsForm
             ' the highest existing Run plus one, while a new table starts at Run 0.
             If IO.File.Exists(TableDir & IO.Path.DirectorySeparatorChar & LongName & ".dbf") = False Then
 
-                pTableDevice = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
+                pOutputTable = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
             Else
-                pTableDevice = fwksFeature.OpenTable(LongName)
+                pOutputTable = fwksFeature.OpenTable(LongName)
                 For i = 0 To f.FieldCount - 1
-                    If pTableDevice.FindField(f.Field(i).Name) = -1 Then
-                        pTableDevice.AddField(f.Field(i))
+                    If pOutputTable.FindField(f.Field(i).Name) = -1 Then
+                        pOutputTable.AddField(f.Field(i))
                     End If
                 Next i
-                i = pTableDevice.FindField("Run")
+                i = pOutputTable.FindField("Run")
                 If i <> -1 Then
                     RunNo = 0
 
-                    pQ = pTableDevice.Search(Nothing, True)
+                    pQ = pOutputTable.Search(Nothing, True)
 
                     pRow = pQ.NextRow
                     Do Until pRow Is Nothing
@@ -1607,15 +1607,15 @@ Public Class RegionalStatisticsForm
 
             Dim NameLoc, runDateLoc, RunnoLoc, Class1Loc As Integer
             Dim Class1Name, Class2Name As String
-            NameLoc = pTableDevice.FindField("Name")
-            runDateLoc = pTableDevice.FindField("RunDate")
-            RunnoLoc = pTableDevice.FindField("Run")
-            Class1Loc = pTableDevice.FindField(ClassName1)
+            NameLoc = pOutputTable.FindField("Name")
+            runDateLoc = pOutputTable.FindField("RunDate")
+            RunnoLoc = pOutputTable.FindField("Run")
+            Class1Loc = pOutputTable.FindField(ClassName1)
             Dim qf As IQueryFilter
             qf = New QueryFilter
             For i = 0 To UBound(ClassesArray1)
                 Class1Name = CStr(ClassesArray1(i))
-                pRow = pTableDevice.CreateRow
+                pRow = pOutputTable.CreateRow
                 Dim ins As IObjectClass
                 ins = inTable
                 pRow.Value(NameLoc) = ins.AliasName
@@ -1648,7 +1648,7 @@ Public Class RegionalStatisticsForm
                 pRow.Store()
             Next i
 
-            CrossTab = pTableDevice
+            CrossTab = pOutputTable
 
         Catch ex As Exception
             MsgBox("Error Encountered. Unable to create crosstab")
@@ -1764,7 +1764,7 @@ Public Class RegionalStatisticsForm
 
 
         Dim workspaceFactory As IWorkspaceFactory
-        Dim pTableDevice As ITable
+        Dim pOutputTable As ITable
         Dim RunNo As Integer
         workspaceFactory = New ShapefileWorkspaceFactory
         Dim fwksFeature As IFeatureWorkspace
@@ -1772,19 +1772,19 @@ Public Class RegionalStatisticsForm
 
         If IO.File.Exists(TableDir & IO.Path.DirectorySeparatorChar & LongName & ".dbf") = False Then
 
-            pTableDevice = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
+            pOutputTable = fwksFeature.CreateTable(LongName, f, Nothing, Nothing, "")
         Else
-            pTableDevice = fwksFeature.OpenTable(LongName)
+            pOutputTable = fwksFeature.OpenTable(LongName)
             For i = 0 To f.FieldCount - 1
-                If pTableDevice.FindField(f.Field(i).Name) = -1 Then
-                    pTableDevice.AddField(f.Field(i))
+                If pOutputTable.FindField(f.Field(i).Name) = -1 Then
+                    pOutputTable.AddField(f.Field(i))
                 End If
             Next i
-            i = pTableDevice.FindField("Run")
+            i = pOutputTable.FindField("Run")
             If i <> -1 Then
                 RunNo = 0
 
-                pQ = pTableDevice.Search(Nothing, True)
+                pQ = pOutputTable.Search(Nothing, True)
 
                 pRow = pQ.NextRow
                 Do Until pRow Is Nothing
@@ -1799,15 +1799,15 @@ Public Class RegionalStatisticsForm
 
         Dim NameLoc, runDateLoc, RunnoLoc, Class1Loc As Integer
         Dim Class1Name, Class2Name As String
-        NameLoc = pTableDevice.FindField("Name")
-        runDateLoc = pTableDevice.FindField("RunDate")
-        RunnoLoc = pTableDevice.FindField("Run")
-        Class1Loc = pTableDevice.FindField(ClassName1)
+        NameLoc = pOutputTable.FindField("Name")
+        runDateLoc = pOutputTable.FindField("RunDate")
+        RunnoLoc = pOutputTable.FindField("Run")
+        Class1Loc = pOutputTable.FindField(ClassName1)
         Dim qf As IQueryFilter
         qf = New QueryFilter
         For i = 0 To UBound(ClassesArray1)
             Class1Name = CStr(ClassesArray1(i))
-            pRow = pTableDevice.CreateRow
+            pRow = pOutputTable.CreateRow
             Dim ins As IObjectClass
             ins = inTable
             pRow.Value(NameLoc) = ins.AliasName
@@ -1851,7 +1851,7 @@ Public Class RegionalStatisticsForm
 
         Next i
 
-        CrossTabArea = pTableDevice
+        CrossTabArea = pOutputTable
 
     End Function
 
